@@ -36,7 +36,7 @@ Public Class frmAntabell
 
     Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
 
-        Genealogen.bCancel = True
+        modStamtavla.bCancel = True
         Me.Dispose()
         Me.Close()
 
@@ -46,9 +46,11 @@ Public Class frmAntabell
 
         bStradonitz = optStradonitz.Checked
         bCreateAnsedlar = Me.chkCreateAnsedlar.Checked
-        bCancel = False
+        modStamtavla.bCancel = False
         bolSaveToFile = Me.chkCreateAnsedlar.Checked
         bCreateAntavlor = Me.chkCreateAntavlor.Checked
+        bNotis = Me.chkNotis.Checked
+        If IsNumeric(Me.cboAntalGenerationer.Text) Then intAntalGenerationer = CInt(Me.cboAntalGenerationer.Text)
         ' Non-numeric text leaves intMaxGen unchanged.
         If IsNumeric(Me.cboMaxGen.Text) Then intMaxGen = CInt(Me.cboMaxGen.Text)
 

@@ -4,7 +4,7 @@ Public Class frmAntavla
     End Sub
 
     Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
-        bCancel = True
+        modStamtavla.bCancel = True
         Dispose()
         Close()
     End Sub
@@ -12,6 +12,7 @@ Public Class frmAntavla
     Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
         If IsNumeric(cboMaxGen.Text) Then intMaxGen = CInt(cboMaxGen.Text)
         bolColor = rbColor.Checked
+        modStamtavla.bCancel = False
         Dispose()
         Close()
     End Sub

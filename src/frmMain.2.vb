@@ -18,6 +18,15 @@ Partial Public Class frmMain
     ''' Visited proband ids, stepped through by Back and Forward via GetSetHistory.
     ''' </summary>
     Private arrHistory As Long()
+    ''' <summary>
+    ''' Clipboard text saved by a label's Click and put back by its DoubleClick.
+    ''' </summary>
+    Private strClipboard As String
+    Public bolFormLoaded As Boolean
+    ''' <summary>
+    ''' Set by frmUpdate when the program is to close after an update.
+    ''' </summary>
+    Public bolShutdown As Boolean
 
     Friend WithEvents tsMain As System.Windows.Forms.ToolStrip
     Friend WithEvents ofd As System.Windows.Forms.OpenFileDialog
@@ -86,7 +95,7 @@ Partial Public Class frmMain
         frmLineage.ShowDialog()
     End Sub
 
-    Private Sub mnuMergeDuplicates_Click(sender As Object, e As EventArgs)
+    Private Sub mnuMergeDuplicates_Click(sender As Object, e As EventArgs) Handles mnuMergeDuplicates.Click
         frmMergeDuplicates.ShowDialog()
     End Sub
 
@@ -184,7 +193,9 @@ Partial Public Class frmMain
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     Private Sub mnuNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuNew.Click
-        tsMain.Items("New").PerformClick()
+        ' Mono's PerformClick raises only the item's Click, not tsMain's ItemClicked, so the
+        ' handler is called directly, for an enabled item as PerformClick does.
+        If tsMain.Items("New").Enabled Then tsMain_ItemClicked(tsMain, New ToolStripItemClickedEventArgs(tsMain.Items("New")))
     End Sub
 
     ''' <summary>
@@ -193,7 +204,8 @@ Partial Public Class frmMain
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     Private Sub mnuOpen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOpen.Click
-        tsMain.Items("Open").PerformClick()
+        ' As in mnuNew_Click.
+        If tsMain.Items("Open").Enabled Then tsMain_ItemClicked(tsMain, New ToolStripItemClickedEventArgs(tsMain.Items("Open")))
     End Sub
 
     ''' <summary>
@@ -201,7 +213,7 @@ Partial Public Class frmMain
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub mnuPlaces_Click(sender As Object, e As EventArgs)
+    Private Sub mnuPlaces_Click(sender As Object, e As EventArgs) Handles mnuPlaces.Click
         frmPlaces.ShowDialog()
     End Sub
 
@@ -210,11 +222,11 @@ Partial Public Class frmMain
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub mnuRemoveRelation_Click(sender As Object, e As EventArgs)
+    Private Sub mnuRemoveRelation_Click(sender As Object, e As EventArgs) Handles mnuRemoveRelation.Click
         frmDisconnect.ShowDialog()
     End Sub
 
-    Private Sub mnuSearchPersonsWithoutConnections_Click(sender As Object, e As EventArgs)
+    Private Sub mnuSearchPersonsWithoutConnections_Click(sender As Object, e As EventArgs) Handles mnuSearchPersonsWithoutConnections.Click
         frmSearchPersonsWithoutConnections.Show()
     End Sub
 
@@ -227,7 +239,7 @@ Partial Public Class frmMain
         frmSettings.ShowDialog()
     End Sub
 
-    Private Sub mnuSortFamily_Click(sender As Object, e As EventArgs)
+    Private Sub mnuSortFamily_Click(sender As Object, e As EventArgs) Handles mnuSortFamily.Click
         frmSortFamily.Show()
     End Sub
 
@@ -255,11 +267,11 @@ Partial Public Class frmMain
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub mnuTags_Click(sender As Object, e As EventArgs)
+    Private Sub mnuTags_Click(sender As Object, e As EventArgs) Handles mnuTags.Click
         frmTags.ShowDialog()
     End Sub
 
-    Private Sub pnlSiblings_VisibleChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub pnlSiblings_VisibleChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pnlSiblings.VisibleChanged
         ' Shrinking and restoring the height by one pixel leaves the size unchanged but makes the
         ' form lay out again after the panel is shown or hidden.
         Me.Height -= 1
@@ -273,6 +285,22 @@ Partial Public Class frmMain
     ''' <param name="e"></param>
     Private Sub tabMain_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tabMain.SelectedIndexChanged
         CheckFields()
+    End Sub
+
+    ''' <summary>
+    ''' Hantera familjemenyn: Redigera och Klona för den valda raden i familjelistan.
+    ''' </summary>
+    Private Sub cmsFamily_ItemClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles cmsFamily.ItemClicked
+        Select Case e.ClickedItem.Name
+            Case "Edit"
+                lngEdit = CType(lvwFamily.SelectedItems(0).Tag, Long)
+                frmEditPerson.ShowDialog()
+                GetProband(lngProband, True)
+            Case "Clone"
+                ' frmNewPerson_Load reads the Tag and the selected child.
+                cmsFamily.Tag = "Clone"
+                frmNewPerson.Show()
+        End Select
     End Sub
 
     ''' <summary>
@@ -331,7 +359,7 @@ Partial Public Class frmMain
     ''' <summary>
     ''' Hantera knapparna av typen ToolStripItem som ligger under toolstrip.
     ''' </summary>
-    Private Sub tsMain_ItemClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs)
+    Private Sub tsMain_ItemClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles tsMain.ItemClicked
         Dim strName As String = e.ClickedItem.Name
         Dim dlg As SaveFileDialog
 
@@ -609,6 +637,56 @@ Partial Public Class frmMain
         Else
             btnDown.Enabled = False
             btnUp.Enabled = False
+        End If
+    End Sub
+
+    Private Sub btnDown_Click(sender As Object, e As EventArgs) Handles btnDown.Click
+        MoveFamilyRow(SORTDIRECTION.Down)
+    End Sub
+
+    Private Sub btnUp_Click(sender As Object, e As EventArgs) Handles btnUp.Click
+        MoveFamilyRow(SORTDIRECTION.Up)
+    End Sub
+
+    ''' <summary>
+    ''' Moves the selected row of the family list one step: a child among its family's children, a
+    ''' spouse (that is, the family) among the proband's families. The list is then built again and
+    ''' the moved row selected, which sets the buttons again.
+    ''' </summary>
+    Private Sub MoveFamilyRow(sd As SORTDIRECTION)
+        If (lvwFamily.SelectedItems.Count = 1) Then
+            Dim lvi As ListViewItem = lvwFamily.SelectedItems(0)
+            Dim intFamiljenr As Integer = CInt(lvi.Group.Tag)
+            ' The same test for a child row as in CheckSortOrderButtons.
+            Dim bolChild As Boolean = (lvi.Text.StartsWith("  ") Or lvi.ImageKey = "Son" Or lvi.ImageKey = "Daughter")
+            Dim strTag As String = CStr(lvi.Tag)
+            Dim conn As OleDbConnection
+
+            Try
+                conn = GetConnection()
+                If (bolChild) Then
+                    ChangeSortOrderChildren(conn, intFamiljenr, CLng(strTag), sd)
+                Else
+                    ChangeSortOrderFamilies(conn, intFamiljenr, lngProband, sd)
+                End If
+                ListFamilies(conn, lngProband, lvwFamily)
+
+                If (conn.State = ConnectionState.Open) Then
+                    conn.Close()
+                End If
+                conn.Dispose()
+            Catch ex As Exception
+                MsgBox(ex.Message, 48, "MoveFamilyRow")
+            End Try
+
+            ' A family's first row is its spouse; a child is found by its id.
+            For Each lviMoved As ListViewItem In lvwFamily.Items
+                If (CInt(lviMoved.Group.Tag) = intFamiljenr AndAlso (Not (bolChild) OrElse CStr(lviMoved.Tag) = strTag)) Then
+                    lviMoved.Selected = True
+                    lviMoved.EnsureVisible()
+                    Exit For
+                End If
+            Next
         End If
     End Sub
 

@@ -258,10 +258,12 @@ Partial Public Class frmMain
         Dim lngTemp As Long = 0
         Select Case intAction
             Case -1 ' Historik bakåt
-                ' The index is moved before it is read and is not range-checked, so step back only
-                ' while Back is enabled.
-                intCurrentHistoryIndex -= 1
-                lngTemp = arr(intCurrentHistoryIndex)
+                ' The index is moved before it is read. At the first entry there is nothing
+                ' earlier, so the index stays and 0 is returned.
+                If intCurrentHistoryIndex > 0 Then
+                    intCurrentHistoryIndex -= 1
+                    lngTemp = arr(intCurrentHistoryIndex)
+                End If
             Case 0 ' Lägg till historik
                 ' A person equal to the current entry is not added again, so reloading the shown
                 ' person leaves the history unchanged.
@@ -274,7 +276,7 @@ Partial Public Class frmMain
                     arr(intCurrentHistoryIndex) = lngProband
                 End If
             Case 1 ' Historik framlänges
-                ' Same as stepping back: step forward only while Forward is enabled.
+                ' The index is not range-checked here, so step forward only while Forward is enabled.
                 intCurrentHistoryIndex += 1
                 lngTemp = arr(intCurrentHistoryIndex)
         End Select
@@ -565,8 +567,8 @@ Partial Public Class frmMain
 
     ''' <summary>
     ''' Index into arrHistory of the person shown; GetSetHistory keeps it and the Back and Forward
-    ''' buttons in step.
+    ''' buttons in step. -1 while the history is empty.
     ''' </summary>
-    Private intCurrentHistoryIndex As Integer
+    Private intCurrentHistoryIndex As Integer = -1
 
 End Class

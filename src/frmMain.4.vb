@@ -56,7 +56,7 @@ Partial Public Class frmMain
     Private Function IsVersionUpToDate() As Boolean
         IsVersionUpToDate = True
         Try
-            Dim req As HttpWebRequest = HttpWebRequest.Create("https://updates.example/applications/version.txt")
+            Dim req As HttpWebRequest = HttpWebRequest.Create(My.Settings.UpdateServer & "version.txt")
             req.UserAgent = Application.ProductName & " Update"
             req.Method = WebRequestMethods.Http.Get
 
@@ -71,8 +71,10 @@ Partial Public Class frmMain
 
                 If strSD.Length = strSA.Length Then
                     For i = 0 To strSD.Length - 1
-                        If strSD(i) > strSA(i) Then
-                            IsVersionUpToDate = True
+                        If Val(strSD(i)) > Val(strSA(i)) Then
+                            IsVersionUpToDate = False
+                            Exit For
+                        ElseIf Val(strSD(i)) < Val(strSA(i)) Then
                             Exit For
                         End If
                     Next

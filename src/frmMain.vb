@@ -4,12 +4,16 @@ Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
 #Region " Form load and exit "
-    Private Sub frmMain_Load(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub frmMain_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
 
         Try
             'Make sure the database and tables are up to date
             If IsVersionUpToDate() = False Then
                 frmUpdate.ShowDialog()
+                If bolShutdown Then
+                    Me.Close()
+                    Exit Sub
+                End If
             End If
             Me.Text = Application.ProductName & " " & Application.ProductVersion
 
@@ -268,7 +272,7 @@ Partial Public Class frmMain
         End Try
     End Sub
 
-    Private Sub frmMain_Resize(sender As Object, e As EventArgs)
+    Private Sub frmMain_Resize(sender As Object, e As EventArgs) Handles MyBase.Resize
         'Resizes the main sizes, not child forms
         If Not Me.WindowState = FormWindowState.Minimized Then
             ' The window is kept at least 800 by 600.
@@ -316,7 +320,7 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub frmMain_Shown(sender As Object, e As EventArgs)
+    Private Sub frmMain_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
         CheckFields()
     End Sub
 #End Region
@@ -553,7 +557,7 @@ Partial Public Class frmMain
 #End Region
 
 #Region "Menu"
-    Private Sub mnuEditProband_Click(sender As Object, e As EventArgs)
+    Private Sub mnuEditProband_Click(sender As Object, e As EventArgs) Handles mnuEditProband.Click
         ' An id of 0 means no current person, so a new person is created with no relation instead
         ' of edited.
         If lngProband > 0 Then
@@ -579,7 +583,7 @@ Partial Public Class frmMain
         GetProband(lngProband, True)
     End Sub
 
-    Private Sub mnuEditMother_Click(sender As Object, e As EventArgs)
+    Private Sub mnuEditMother_Click(sender As Object, e As EventArgs) Handles mnuEditMother.Click
         If lngMor > 0 Then
             lngEdit = lngMor
             frmEditPerson.ShowDialog()
@@ -590,17 +594,17 @@ Partial Public Class frmMain
         GetProband(lngProband, True)
     End Sub
 
-    Private Sub mnuAddSpouse_Click(sender As Object, e As EventArgs)
+    Private Sub mnuAddSpouse_Click(sender As Object, e As EventArgs) Handles mnuAddSpouse.Click
         Relation = RELATIONS.Gemål
         frmNewPerson.Show()
     End Sub
 
-    Private Sub mnuAddSon_Click(sender As Object, e As EventArgs)
+    Private Sub mnuAddSon_Click(sender As Object, e As EventArgs) Handles mnuAddSon.Click
         Relation = RELATIONS.Son
         frmNewPerson.Show()
     End Sub
 
-    Private Sub mnuAddDaughter_Click(sender As Object, e As EventArgs)
+    Private Sub mnuAddDaughter_Click(sender As Object, e As EventArgs) Handles mnuAddDaughter.Click
         Relation = RELATIONS.Dotter
         frmNewPerson.Show()
     End Sub
@@ -609,7 +613,7 @@ Partial Public Class frmMain
         frmAbout.ShowDialog()
     End Sub
 
-    Private Sub mnuChangeImageFolder_Click(sender As Object, e As EventArgs)
+    Private Sub mnuChangeImageFolder_Click(sender As Object, e As EventArgs) Handles mnuChangeImageFolder.Click
         frmChangeImageFolderPath.ShowDialog()
     End Sub
 

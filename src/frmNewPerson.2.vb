@@ -33,7 +33,7 @@ Partial Public Class frmNewPerson
                 If IsDate(strBirthDate) Or IsDate(strDeathDate) Then
                     If IsDate(strBirthDate) And IsDate(strDeathDate) Then
                         ' Check date sequence
-                        Dim lngNoOfDays As Long = DateDiff(DateInterval.Day, strDeathDate, strBirthDate)
+                        Dim lngNoOfDays As Long = DateDiff(DateInterval.Day, CDate(strDeathDate), CDate(strBirthDate))
                         If lngNoOfDays > 0 AndAlso MsgBox("Födelsedatumet måste komma före datumet då personen avlidit. Vill du fortsätta ändå?", MsgBoxStyle.YesNo + MsgBoxStyle.Question) = MsgBoxResult.No Then
                             blnContinue = False
                         End If

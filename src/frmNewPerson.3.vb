@@ -460,7 +460,7 @@ Partial Public Class frmNewPerson
                                 ' can be listed under it.
                                 If Not bolAddToParents Then
 
-                                    lngFamily = GetFreeFamiljeOrdning(Conn, lngFamiljenr)           ' Sortordning för personen i familjen.
+                                    lngFamily = GetFreeFamiljeOrdning(Conn, lngProband)           ' Sortordning för personen i familjen.
                                     SQLCmd.CommandText = "INSERT INTO Families (IndividualID, SortOrder, FamilyID) VALUES " &
                                                             "(" & lngProband.ToString & ", " & lngFamily.ToString & ", " & lngFamiljenr.ToString & ")"
                                     SQLCmd.ExecuteNonQuery()

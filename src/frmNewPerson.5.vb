@@ -468,7 +468,7 @@ Partial Public Class frmNewPerson
                         ' Only these relations are checked; any other relation returns "".
                         Select Case Relation
 
-                            Case RELATIONS.PARENT_FATHER, RELATIONS.PARENT_MOTHER
+                            Case RELATIONS.Son, RELATIONS.Dotter
 
                                 'Check that the new person is at least 16 years (192 months) younger than the proband
                                 If Not String.IsNullOrEmpty(strProbandBirthDate) AndAlso Not String.IsNullOrEmpty(strBirthDateNewPerson) AndAlso
@@ -497,7 +497,7 @@ Partial Public Class frmNewPerson
 
                             ' The arguments are reversed here, so the proband must be born at
                             ' least 192 months after the new person.
-                            Case RELATIONS.SPOUSE_MAN, RELATIONS.SPOUSE_WOMAN
+                            Case RELATIONS.Far, RELATIONS.Mor
 
                                 'Check that proband is at least 16 years (192 months) younger than the new person
                                 If Not String.IsNullOrEmpty(strProbandBirthDate) AndAlso Not String.IsNullOrEmpty(strBirthDateNewPerson) AndAlso

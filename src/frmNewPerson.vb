@@ -34,20 +34,20 @@ Partial Public Class frmNewPerson
     ''' Resets the shared menu tag and relation so the next form opened does not inherit "Clone"
     ''' mode or this relation.
     ''' </summary>
-    Private Sub frmNewPerson_FormClosed(sender As Object, e As FormClosedEventArgs)
+    Private Sub frmNewPerson_FormClosed(sender As Object, e As FormClosedEventArgs) Handles MyBase.FormClosed
 
         frmMain.cmsFamily.Tag = ""
         Relation = RELATIONS.Ingen
 
     End Sub
 
-    Private Sub frmNewPerson_Closing(sender As Object, e As System.ComponentModel.CancelEventArgs)
+    Private Sub frmNewPerson_Closing(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
 
         Me.Dispose()
 
     End Sub
 
-    Private Sub frmNewPerson_Load(sender As Object, e As EventArgs)
+    Private Sub frmNewPerson_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         Me.Text = "Lägg till person"
 
@@ -314,7 +314,7 @@ SkipRelations:
 
     End Sub
 
-    Private Sub frmNewPerson_Resize(sender As Object, e As EventArgs)
+    Private Sub frmNewPerson_Resize(sender As Object, e As EventArgs) Handles MyBase.Resize
 
         ' Layout is skipped while minimized so the minimum size and control widths are not
         ' computed from the minimized size.
@@ -440,7 +440,7 @@ SkipRelations:
 
     End Sub
 
-    Private Sub frmNewPerson_Shown(sender As Object, e As EventArgs)
+    Private Sub frmNewPerson_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
 
         txtFirstName.Focus()
 

@@ -665,7 +665,7 @@ Public Class frmPrint
     ''' the mother 3 and the father's mother 5. The two ByRef parameters are never assigned here,
     ''' and the recursive calls pass expressions, so the caller's variables keep their values.
     ''' </summary>
-    Private Sub GetParentRecursive(ByVal conn As OleDbConnection, ByVal dt As DataTable, ByVal lngPerson As Long, ByRef lngKekulesRelation As Long, ByRef intGeneration As Integer, ByVal decMaxGenerations As Decimal)
+    Friend Sub GetParentRecursive(ByVal conn As OleDbConnection, ByVal dt As DataTable, ByVal lngPerson As Long, ByRef lngKekulesRelation As Long, ByRef intGeneration As Integer, ByVal decMaxGenerations As Decimal)
         ' Recursive method, which collects ancestor-data in a datatable
 
         If intGeneration <= decMaxGenerations AndAlso conn.State = ConnectionState.Open Then
@@ -982,6 +982,20 @@ Public Class frmPrint
     ''' <summary>
     ''' Only the first Notes row is read, and no row gives an empty string.
     ''' </summary>
+    ''' <summary>
+    ''' Leaves strDate empty when the column is NULL or blank, else the stored date with its prefix
+    ''' (Cirka, Före, Efter) written before it in lower case.
+    ''' </summary>
+    Private Sub GetDateHTML(ByVal rs As OleDbDataReader, ByVal strColumn As String, ByRef strDate As String)
+        strDate = ""
+        If IsDBNull(rs(strColumn)) OrElse Len(Trim(rs(strColumn).ToString)) = 0 Then Exit Sub
+        Dim cbo As New ComboBox
+        EnumPrefixDate(cbo)
+        strDate = GetDateAndPrefix(Trim(rs(strColumn).ToString), cbo)
+        If cbo.SelectedIndex > 0 Then strDate = cbo.SelectedItem.ToString.ToLower & " " & strDate
+        cbo.Dispose()
+    End Sub
+
     Private Function GetDescription(ByVal conn As OleDbConnection, ByVal lngPersonnr As Long) As String
         ' A function, which returns the description from the notes
 
@@ -1364,7 +1378,7 @@ Public Class frmPrint
     ''' reversed to "mff", split into "mf f" and rendered "Morfars far". A number of 1 or less gives
     ''' an empty string.
     ''' </summary>
-    Private Function Kekules2Relation(ByVal Nr As Double) As String
+    Friend Function Kekules2Relation(ByVal Nr As Double) As String
 
         Dim sRelation As String = ""
         Do While Nr > 1

@@ -21,6 +21,7 @@ Public Class frmStamtavla
             modStamtavla.intMaxGen = CInt(cboMaxGen.Text)
         End If
         modStamtavla.bolSaveToFile = chkCreateFile.Checked
+        modStamtavla.bCancel = False
         Dispose()
         Me.Close()
 

@@ -45,7 +45,7 @@ Public Class frmUpdate
         End If
         Application.DoEvents()
         Thread.Sleep(1000)
-        Dim strLocation As String = "https://updates.example/applications/Släktforskaren.exe"
+        Dim strLocation As String = My.Settings.UpdateServer & "Släktforskaren.exe"
         Dim strSave As String = IO.Path.GetDirectoryName(Application.ExecutablePath) & "\" & "Släktforskaren.exe"
         Try
             Dim MyWebClient As New WebClient()

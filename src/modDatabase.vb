@@ -177,6 +177,48 @@ Module modDatabase
 
         conn.Dispose()
     End Sub
+    ''' <summary>
+    ''' Makes the tables that frmParishes lists. Counties gets the counties of frmParishes' county
+    ''' list with their county codes; the parish and municipality registers are not shipped.
+    ''' </summary>
+    Public Sub CreateTableParishes(strConn As String)
+        Dim conn As New OleDbConnection
+        Dim com As OleDbCommand
+
+        conn.ConnectionString = strConn
+
+        conn.Open()
+
+        If conn.State = ConnectionState.Open Then
+            com = New OleDbCommand
+            com.Connection = conn
+            Try
+                com.CommandText = "CREATE TABLE [Parishes] (Code nvarchar(6) WITH Compression, Parish nvarchar(100) WITH Compression)"
+                com.ExecuteNonQuery()
+                com.CommandText = "CREATE TABLE [Municipalities] (Code nvarchar(4) WITH Compression, Municipality nvarchar(100) WITH Compression)"
+                com.ExecuteNonQuery()
+                com.CommandText = "CREATE TABLE [Counties] (Code nvarchar(2) WITH Compression, County nvarchar(100) WITH Compression)"
+                com.ExecuteNonQuery()
+                com.CommandText = "INSERT INTO [Counties] (Code, County) VALUES (?, ?)"
+                For Each strCounty In {"01 Stockholms län", "03 Uppsala län", "04 Södermanlands län", "05 Östergötlands län", "06 Jönköpings län",
+                                       "07 Kronobergs län", "08 Kalmar län", "09 Gotlands län", "10 Blekinge län", "11 Kristianstads län",
+                                       "12 Malmöhus län", "13 Hallands län", "14 Göteborgs och Bohus län", "15 Älvsborgs län", "16 Skaraborgs län",
+                                       "17 Värmlands län", "18 Örebro län", "19 Västmanlands län", "20 Kopparbergs län", "21 Gävleborgs län",
+                                       "22 Västernorrlands län", "23 Jämtlands län", "24 Västerbottens län", "25 Norrbottens län"}
+                    com.Parameters.Clear()
+                    com.Parameters.AddWithValue("@Code", strCounty.Substring(0, 2))
+                    com.Parameters.AddWithValue("@County", strCounty.Substring(3))
+                    com.ExecuteNonQuery()
+                Next
+            Catch ex As OleDbException
+                MsgBox(ex.Message, MsgBoxStyle.Exclamation, "CreateTableParishes")
+            End Try
+            com.Dispose()
+            conn.Close()
+        End If
+
+        conn.Dispose()
+    End Sub
     Private Sub CreateTableCousins(strConn As String, strTable As String)
         Dim conn As New OleDbConnection
         Dim com As OleDbCommand

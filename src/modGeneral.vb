@@ -17,6 +17,22 @@ Module modGeneral
 
     Public Relation As RELATIONS = RELATIONS.Ingen
 
+    Enum SORTDIRECTION
+        Up
+        Down
+    End Enum
+
+    Structure PERSON
+        Public Personnr As String
+        Public Förnamn As String
+        Public Efternamn As String
+        Public Gender As String
+        Public BirthDate As String
+        Public BirthPlace As String
+        Public DeathDate As String
+        Public DeathPlace As String
+    End Structure
+
     ''' <summary>
     ''' Fills txt's suggestion list for "Place" or "Source". Any other strType leaves the command
     ''' text empty, so Fill throws and, like every error here, it is ignored. txt is then left

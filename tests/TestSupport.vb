@@ -1,0 +1,85 @@
+Imports Mono.Data.Sqlite
+
+''' <summary>
+''' Shared test helpers: a fresh database made by the program's own CreateDatabase, plain SQL on it
+''' through SQLite for seeding and checking rows, and the main window started as the program does.
+''' </summary>
+Friend Module TestSupport
+    Friend ReadOnly Property Settings As Global.Genealogen.My.MySettings
+        Get
+            Return Global.Genealogen.My.MySettings.Default
+        End Get
+    End Property
+
+    ''' <summary>Makes a new database with CreateDatabase and makes it the program's current one.</summary>
+    Friend Function NewDatabase() As String
+        Dim strFile As String = Path.Combine(Path.GetTempPath(), "gen_" & Guid.NewGuid().ToString("N") & ".mdb")
+        modDatabase.CreateDatabase(strFile, 5)
+        Settings.Database = strFile
+        Settings.Proband = 0
+        Return strFile
+    End Function
+
+    Friend Function ConnStr(strFile As String) As String
+        Return "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & strFile
+    End Function
+
+    ''' <summary>Runs SQL on the database file; values go in as positional parameters.</summary>
+    Friend Function Exec(strFile As String, strSql As String, ParamArray values() As Object) As Integer
+        Using cn As New SqliteConnection("Data Source=" & strFile), cmd As SqliteCommand = cn.CreateCommand()
+            cn.Open()
+            cmd.CommandText = strSql
+            For Each v In values
+                cmd.Parameters.Add(New SqliteParameter With {.Value = v})
+            Next
+            Return cmd.ExecuteNonQuery()
+        End Using
+    End Function
+
+    Friend Function Scalar(strFile As String, strSql As String, ParamArray values() As Object) As Object
+        Using cn As New SqliteConnection("Data Source=" & strFile), cmd As SqliteCommand = cn.CreateCommand()
+            cn.Open()
+            cmd.CommandText = strSql
+            For Each v In values
+                cmd.Parameters.Add(New SqliteParameter With {.Value = v})
+            Next
+            Return cmd.ExecuteScalar()
+        End Using
+    End Function
+
+    Friend Sub AddPerson(strFile As String, lngID As Long, strFirst As String, strLast As String, strGender As String, Optional strBirth As String = Nothing)
+        Exec(strFile, "INSERT INTO Individuals (IndividualID, FirstName, LastName, Gender, BirthDate) VALUES (?, ?, ?, ?, ?)", lngID, strFirst, strLast, strGender, If(strBirth, CObj(DBNull.Value)))
+    End Sub
+
+    ''' <summary>Adds a family of the given parents (0 = none) with the given children.</summary>
+    Friend Sub AddFamily(strFile As String, intFamily As Integer, lngFather As Long, lngMother As Long, ParamArray children() As Long)
+        Dim intOrder As Integer = 1
+        For Each lngParent In {lngFather, lngMother}
+            If lngParent > 0 Then Exec(strFile, "INSERT INTO Families (IndividualID, SortOrder, FamilyID) VALUES (?, ?, ?)", lngParent, intOrder, intFamily)
+        Next
+        For i = 0 To children.Length - 1
+            Exec(strFile, "INSERT INTO Children (FamilyID, SortOrder, IndividualID) VALUES (?, ?, ?)", intFamily, i + 1, children(i))
+        Next
+    End Sub
+
+    Friend Sub SetStartPerson(strFile As String, lngID As Long)
+        Exec(strFile, "INSERT INTO Settings (Setting, SettingValue) VALUES ('StartUp', ?)", lngID.ToString)
+    End Sub
+
+    ''' <summary>
+    ''' Shows the program's main form, the default instance that MyApplication starts, so that its
+    ''' Load reads Settings.xml and the database as at a real start.
+    ''' </summary>
+    Friend Function StartMainWindow() As frmMain
+        Dim frm As frmMain = Global.Genealogen.My.MyProject.Forms.frmMain
+        frm.Show()
+        Application.DoEvents()
+        Return frm
+    End Function
+
+    Friend Sub CloseMainWindow()
+        Global.Genealogen.My.MyProject.Forms.frmMain.Close()
+        Global.Genealogen.My.MyProject.Forms.frmMain = Nothing
+        Application.DoEvents()
+    End Sub
+End Module
