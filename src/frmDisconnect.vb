@@ -468,10 +468,10 @@ Public Class frmDisconnect
                         If intSingleParentChildren = 1 And intChildren = 1 Then
                             ' Det är ensamstående förälder och barn
                             ' Hela familjen ska raderas
+                            intSingleParentFamilySortOrder = GetSingleParentFamilySortOrder(strConn, lngProband, intFamily)
+
                             comm.CommandText = "DELETE FROM Families WHERE FamilyID = " & intFamily.ToString
                             comm.ExecuteNonQuery()
-
-                            intSingleParentFamilySortOrder = GetSingleParentFamilySortOrder(strConn, lngProband, intFamily)
 
                             comm.CommandText = "UPDATE Families SET SortOrder = SortOrder - 1 WHERE IndividualID = " & lngProband.ToString & " AND SortOrder > " & intSingleParentFamilySortOrder.ToString
                             comm.ExecuteNonQuery()

@@ -339,7 +339,6 @@ Partial Class frmMain
         Me.tabMain.Dock = System.Windows.Forms.DockStyle.Fill
         Me.tabMain.Location = New System.Drawing.Point(0, 63)
         Me.tabMain.Name = "tabMain"
-        Me.tabMain.SelectedIndex = 0
         Me.tabMain.Size = New System.Drawing.Size(800, 515)
         Me.tabMain.TabIndex = 2
         '

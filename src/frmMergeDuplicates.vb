@@ -301,7 +301,7 @@ Public Class frmMergeDuplicates
             If Not reader.IsClosed Then
                 If reader.HasRows Then
                     While reader.Read()
-                        If Not IsDBNull("Gender") Then
+                        If Not IsDBNull(reader("Gender")) Then
                             ' "M" sets the father and "F" the mother; any other value is skipped,
                             ' and a later row of the same gender overwrites an earlier one.
                             Select Case reader("Gender").ToString

@@ -466,7 +466,8 @@ Public Class frmPrint
                     ' Keep track of notes and images
                     Dim strSpouseString As String = ""
 
-                    ' Spouses
+                    ' Spouses; a person with no family gets an empty list
+                    If TABLE(i).Spouse Is Nothing Then ReDim TABLE(i).Spouse(-1)
                     For j As Integer = LBound(TABLE(i).Spouse) To UBound(TABLE(i).Spouse)
                         If TABLE(i).Spouse(j).SpouseNr > 0 Then
 

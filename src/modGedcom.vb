@@ -101,11 +101,11 @@ Module modGedcom
                 strReturn = StrConv(dtm.ToString("d MMM yyyy", Globalization.CultureInfo.CreateSpecificCulture("en-US")), VbStrConv.ProperCase)
             End If
         ElseIf InStr(strDate.ToLower, "cirka") > 0 Then
-            strReturn = "ABT " & strReturn.Replace("cirka", "").Trim
+            strReturn = "ABT " & Replace(strReturn, "cirka", "", Compare:=CompareMethod.Text).Trim
         ElseIf InStr(strDate.ToLower, "före") > 0 Then
-            strReturn = "BEF " & strReturn.Replace("före", "").Trim
+            strReturn = "BEF " & Replace(strReturn, "före", "", Compare:=CompareMethod.Text).Trim
         ElseIf InStr(strDate.ToLower, "efter") > 0 Then
-            strReturn = "AFT " & strReturn.Replace("efter", "").Trim
+            strReturn = "AFT " & Replace(strReturn, "efter", "", Compare:=CompareMethod.Text).Trim
         ElseIf arrDate.Length = 2 AndAlso Len(arrDate(0)) > 0 AndAlso Len(arrDate(1)) > 0 Then
             strReturn = "BET " & arrDate(0) & " AND " & arrDate(1)
         End If
@@ -1058,14 +1058,19 @@ Module modGedcom
 
             For Each stringLine As String In arrStrings
                 Dim length As Integer = Len(stringLine)
-                If Len(stringLine) = 0 Then intPosition = intPosition + 1
+                ' An empty line keeps the bare "2 CONT" written after the line before it.
+                If Len(stringLine) = 0 Then
+                    ReDim Preserve strLines(intPosition)
+                    If intPosition = 0 Then strLines(0) = "1 NOTE"
+                    intPosition = intPosition + 1
+                End If
                 For index As Integer = 1 To length Step maxlen
                     If intPosition = 0 Then
                         ReDim strLines(0)
                         strLines(0) = "1 NOTE " & Left(stringLine, maxlen)
                     Else
                         ReDim Preserve strLines(intPosition)
-                        If strLines(intPosition - 1).StartsWith("2 CONT") Then
+                        If strLines(intPosition) = "2 CONT" Then
                             strLines(intPosition) = "2 CONT " & Mid(stringLine, index, maxlen)
                         Else
                             strLines(intPosition) = "2 CONC " & Mid(stringLine, index, maxlen)
@@ -1077,6 +1082,8 @@ Module modGedcom
                 ReDim Preserve strLines(intPosition)
                 strLines(intPosition) = "2 CONT"
             Next
+            ' The mark after the last line starts no line.
+            ReDim Preserve strLines(intPosition - 1)
         End If
 
         Return strLines
@@ -1087,6 +1094,9 @@ Module modGedcom
     Public Sub ImportGedcom(strGedcomFile As String, strDatabase As String)
         Dim strFilename As String
 
+        Individuals.Clear()
+        Families.Clear()
+        Sources.Clear()
         ParseGedcom(strGedcomFile)
         strFilename = "Provider= Microsoft.Jet.OLEDB.4.0;Data source=" & strDatabase & ";"
         SaveSourcesToDatabase(strFilename, Sources)

@@ -694,9 +694,8 @@ Module modGeneral
             If conn.State = ConnectionState.Open Then
                 com = New OleDb.OleDbCommand
                 com.Connection = conn
-                ' This is an inner join, so tags that no individual uses are not listed.
-                com.CommandText = "SELECT t.TagID, t.Description, COUNT(ti.IndividualID) FROM [Tags] t, [TagsIndividuals] ti " & _
-                "WHERE t.TagID = ti.TagID GROUP BY t.TagID, t.Description ORDER BY t.Description"
+                com.CommandText = "SELECT t.TagID, t.Description, COUNT(ti.IndividualID) FROM [Tags] t LEFT JOIN [TagsIndividuals] ti " & _
+                "ON t.TagID = ti.TagID GROUP BY t.TagID, t.Description ORDER BY t.Description"
 
                 rs = com.ExecuteReader
                 If Not rs.IsClosed Then

@@ -64,7 +64,14 @@ Namespace Global.ADOX
                 Return strTable
             End Get
             Set(value As String)
-                Global.System.Data.OleDb.JetSql.Execute(strConnection, "ALTER TABLE """ & strTable.Replace("""", """""") & """ RENAME TO """ & value.Replace("""", """""") & """")
+                If value = strTable Then Exit Property
+                ' SQLite takes no rename that changes only the case, so that one goes through a
+                ' temporary name.
+                If String.Equals(value, strTable, StringComparison.OrdinalIgnoreCase) Then
+                    Global.System.Data.OleDb.JetSql.Execute(strConnection, "ALTER TABLE [" & strTable & "] RENAME TO [" & strTable & "_adox]")
+                    strTable &= "_adox"
+                End If
+                Global.System.Data.OleDb.JetSql.Execute(strConnection, "ALTER TABLE [" & strTable & "] RENAME TO [" & value & "]")
                 strTable = value
             End Set
         End Property
@@ -110,7 +117,8 @@ Namespace Global.ADOX
                 Return strColumn
             End Get
             Set(value As String)
-                Global.System.Data.OleDb.JetSql.Execute(strConnection, "ALTER TABLE """ & strTable.Replace("""", """""") & """ RENAME COLUMN """ & strColumn.Replace("""", """""") & """ TO """ & value.Replace("""", """""") & """")
+                If value = strColumn Then Exit Property
+                Global.System.Data.OleDb.JetSql.Execute(strConnection, "ALTER TABLE [" & strTable & "] RENAME COLUMN [" & strColumn & "] TO [" & value & "]")
                 strColumn = value
             End Set
         End Property

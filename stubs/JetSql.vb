@@ -246,11 +246,11 @@ Namespace Global.System.Data.OleDb
         End Function
 
         Private Shared Function GeneratedKeyName(strTable As String) As String
-            Dim intHash As Integer = 17
+            Dim lngHash As Long = 17
             For Each ch As Char In strTable.ToUpperInvariant
-                intHash = intHash * 31 + AscW(ch)
+                lngHash = (lngHash * 31 + AscW(ch)) And &H7FFFFFFFL
             Next
-            Dim strHex As String = (intHash And &H7FFFFFFF).ToString("X8")
+            Dim strHex As String = lngHash.ToString("X8")
             Return "Index_" & strHex.Substring(0, 4) & "_" & strHex.Substring(4)
         End Function
 
@@ -806,6 +806,11 @@ Namespace Global.System.Data.OleDb
                     End If
                 Next
                 If typSeen IsNot Nothing Then typFields(i) = typSeen
+                If typSeen Is GetType(Double) Then
+                    For Each row As Object() In rowsRead
+                        If TypeOf row(i) Is Integer OrElse TypeOf row(i) Is Long Then row(i) = CDbl(row(i))
+                    Next
+                End If
             Next
             Return New OleDbDataReader(strNames, typFields, rowsRead)
         End Function

@@ -141,6 +141,8 @@ Public Class NewPersonTests
         AddPerson(strFile, 1, "Erik", "Berg", "M", "1850-01-01")
         AddPerson(strFile, 2, "Maria", "Lind", "F", "1852-01-01")
         AddFamily(strFile, 1, 1, 2)
+        ' For Maria this is her second family.
+        Exec(strFile, "UPDATE Families SET SortOrder = 2 WHERE IndividualID = 2")
         StartMain(1)
 
         frm.mnuAddSon.PerformClick()

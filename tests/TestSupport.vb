@@ -1,5 +1,8 @@
 Imports Mono.Data.Sqlite
 
+' The program reads and writes dates with Swedish regional settings (month names, IsDate).
+<Assembly: SetCulture("sv-SE")>
+
 ''' <summary>
 ''' Shared test helpers: a fresh database made by the program's own CreateDatabase, plain SQL on it
 ''' through SQLite for seeding and checking rows, and the main window started as the program does.
