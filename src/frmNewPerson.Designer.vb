@@ -119,7 +119,7 @@ Partial Class frmNewPerson
         '
         Me.rbNewPerson.AutoSize = True
         Me.rbNewPerson.Checked = True
-        Me.rbNewPerson.Location = New System.Drawing.Point(12, 46)
+        Me.rbNewPerson.Location = New System.Drawing.Point(12, 44)
         Me.rbNewPerson.Name = "rbNewPerson"
         Me.rbNewPerson.Size = New System.Drawing.Size(77, 17)
         Me.rbNewPerson.TabIndex = 1
@@ -130,7 +130,7 @@ Partial Class frmNewPerson
         'rbExistingPerson
         '
         Me.rbExistingPerson.AutoSize = True
-        Me.rbExistingPerson.Location = New System.Drawing.Point(120, 46)
+        Me.rbExistingPerson.Location = New System.Drawing.Point(120, 44)
         Me.rbExistingPerson.Name = "rbExistingPerson"
         Me.rbExistingPerson.Size = New System.Drawing.Size(103, 17)
         Me.rbExistingPerson.TabIndex = 2
@@ -144,10 +144,10 @@ Partial Class frmNewPerson
         Me.tabMain.Controls.Add(Me.Marriage)
         Me.tabMain.Controls.Add(Me.Death)
         Me.tabMain.Controls.Add(Me.Tags)
-        Me.tabMain.Location = New System.Drawing.Point(12, 72)
+        Me.tabMain.Location = New System.Drawing.Point(12, 66)
         Me.tabMain.Name = "tabMain"
         Me.tabMain.SelectedIndex = 0
-        Me.tabMain.Size = New System.Drawing.Size(500, 420)
+        Me.tabMain.Size = New System.Drawing.Size(500, 427)
         Me.tabMain.TabIndex = 3
         '
         'General
@@ -164,7 +164,7 @@ Partial Class frmNewPerson
         Me.General.Location = New System.Drawing.Point(4, 22)
         Me.General.Name = "General"
         Me.General.Padding = New System.Windows.Forms.Padding(3)
-        Me.General.Size = New System.Drawing.Size(492, 394)
+        Me.General.Size = New System.Drawing.Size(492, 401)
         Me.General.TabIndex = 0
         Me.General.Text = "Allmänt"
         Me.General.UseVisualStyleBackColor = True
@@ -172,7 +172,7 @@ Partial Class frmNewPerson
         'lblFirstName
         '
         Me.lblFirstName.AutoSize = True
-        Me.lblFirstName.Location = New System.Drawing.Point(6, 15)
+        Me.lblFirstName.Location = New System.Drawing.Point(6, 11)
         Me.lblFirstName.Name = "lblFirstName"
         Me.lblFirstName.Size = New System.Drawing.Size(46, 13)
         Me.lblFirstName.TabIndex = 0
@@ -180,7 +180,7 @@ Partial Class frmNewPerson
         '
         'txtFirstName
         '
-        Me.txtFirstName.Location = New System.Drawing.Point(130, 12)
+        Me.txtFirstName.Location = New System.Drawing.Point(120, 8)
         Me.txtFirstName.Name = "txtFirstName"
         Me.txtFirstName.Size = New System.Drawing.Size(348, 20)
         Me.txtFirstName.TabIndex = 1
@@ -188,7 +188,7 @@ Partial Class frmNewPerson
         'lblLastName
         '
         Me.lblLastName.AutoSize = True
-        Me.lblLastName.Location = New System.Drawing.Point(6, 41)
+        Me.lblLastName.Location = New System.Drawing.Point(6, 36)
         Me.lblLastName.Name = "lblLastName"
         Me.lblLastName.Size = New System.Drawing.Size(58, 13)
         Me.lblLastName.TabIndex = 2
@@ -196,7 +196,7 @@ Partial Class frmNewPerson
         '
         'txtLastName
         '
-        Me.txtLastName.Location = New System.Drawing.Point(130, 38)
+        Me.txtLastName.Location = New System.Drawing.Point(120, 33)
         Me.txtLastName.Name = "txtLastName"
         Me.txtLastName.Size = New System.Drawing.Size(348, 20)
         Me.txtLastName.TabIndex = 3
@@ -204,7 +204,7 @@ Partial Class frmNewPerson
         'lblSex
         '
         Me.lblSex.AutoSize = True
-        Me.lblSex.Location = New System.Drawing.Point(6, 67)
+        Me.lblSex.Location = New System.Drawing.Point(6, 61)
         Me.lblSex.Name = "lblSex"
         Me.lblSex.Size = New System.Drawing.Size(22, 13)
         Me.lblSex.TabIndex = 4
@@ -213,7 +213,7 @@ Partial Class frmNewPerson
         'optMale
         '
         Me.optMale.AutoSize = True
-        Me.optMale.Location = New System.Drawing.Point(130, 65)
+        Me.optMale.Location = New System.Drawing.Point(120, 59)
         Me.optMale.Name = "optMale"
         Me.optMale.Size = New System.Drawing.Size(46, 17)
         Me.optMale.TabIndex = 5
@@ -223,7 +223,7 @@ Partial Class frmNewPerson
         'optFemale
         '
         Me.optFemale.AutoSize = True
-        Me.optFemale.Location = New System.Drawing.Point(200, 65)
+        Me.optFemale.Location = New System.Drawing.Point(190, 59)
         Me.optFemale.Name = "optFemale"
         Me.optFemale.Size = New System.Drawing.Size(57, 17)
         Me.optFemale.TabIndex = 6
@@ -233,7 +233,7 @@ Partial Class frmNewPerson
         'lblDescription
         '
         Me.lblDescription.AutoSize = True
-        Me.lblDescription.Location = New System.Drawing.Point(6, 93)
+        Me.lblDescription.Location = New System.Drawing.Point(6, 86)
         Me.lblDescription.Name = "lblDescription"
         Me.lblDescription.Size = New System.Drawing.Size(70, 13)
         Me.lblDescription.TabIndex = 7
@@ -243,9 +243,9 @@ Partial Class frmNewPerson
         '
         Me.txtComment.Multiline = True
         Me.txtComment.ScrollBars = System.Windows.Forms.ScrollBars.Vertical
-        Me.txtComment.Location = New System.Drawing.Point(10, 110)
+        Me.txtComment.Location = New System.Drawing.Point(10, 102)
         Me.txtComment.Name = "txtComment"
-        Me.txtComment.Size = New System.Drawing.Size(472, 272)
+        Me.txtComment.Size = New System.Drawing.Size(472, 279)
         Me.txtComment.TabIndex = 8
         '
         'Birth
@@ -265,7 +265,7 @@ Partial Class frmNewPerson
         Me.Birth.Location = New System.Drawing.Point(4, 22)
         Me.Birth.Name = "Birth"
         Me.Birth.Padding = New System.Windows.Forms.Padding(3)
-        Me.Birth.Size = New System.Drawing.Size(492, 394)
+        Me.Birth.Size = New System.Drawing.Size(492, 401)
         Me.Birth.TabIndex = 1
         Me.Birth.Text = "Födelse"
         Me.Birth.UseVisualStyleBackColor = True
@@ -273,7 +273,7 @@ Partial Class frmNewPerson
         'lblBirthDate
         '
         Me.lblBirthDate.AutoSize = True
-        Me.lblBirthDate.Location = New System.Drawing.Point(6, 15)
+        Me.lblBirthDate.Location = New System.Drawing.Point(6, 11)
         Me.lblBirthDate.Name = "lblBirthDate"
         Me.lblBirthDate.Size = New System.Drawing.Size(76, 13)
         Me.lblBirthDate.TabIndex = 0
@@ -283,14 +283,14 @@ Partial Class frmNewPerson
         '
         Me.cboBirthDate.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cboBirthDate.FormattingEnabled = True
-        Me.cboBirthDate.Location = New System.Drawing.Point(130, 12)
+        Me.cboBirthDate.Location = New System.Drawing.Point(120, 8)
         Me.cboBirthDate.Name = "cboBirthDate"
         Me.cboBirthDate.Size = New System.Drawing.Size(100, 21)
         Me.cboBirthDate.TabIndex = 1
         '
         'txtBirthDate
         '
-        Me.txtBirthDate.Location = New System.Drawing.Point(236, 12)
+        Me.txtBirthDate.Location = New System.Drawing.Point(226, 8)
         Me.txtBirthDate.Name = "txtBirthDate"
         Me.txtBirthDate.Size = New System.Drawing.Size(242, 20)
         Me.txtBirthDate.TabIndex = 2
@@ -298,7 +298,7 @@ Partial Class frmNewPerson
         'lblBaptismDate
         '
         Me.lblBaptismDate.AutoSize = True
-        Me.lblBaptismDate.Location = New System.Drawing.Point(6, 41)
+        Me.lblBaptismDate.Location = New System.Drawing.Point(6, 36)
         Me.lblBaptismDate.Name = "lblBaptismDate"
         Me.lblBaptismDate.Size = New System.Drawing.Size(52, 13)
         Me.lblBaptismDate.TabIndex = 3
@@ -308,14 +308,14 @@ Partial Class frmNewPerson
         '
         Me.cboBaptismDate.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cboBaptismDate.FormattingEnabled = True
-        Me.cboBaptismDate.Location = New System.Drawing.Point(130, 38)
+        Me.cboBaptismDate.Location = New System.Drawing.Point(120, 33)
         Me.cboBaptismDate.Name = "cboBaptismDate"
         Me.cboBaptismDate.Size = New System.Drawing.Size(100, 21)
         Me.cboBaptismDate.TabIndex = 4
         '
         'txtBaptismDate
         '
-        Me.txtBaptismDate.Location = New System.Drawing.Point(236, 38)
+        Me.txtBaptismDate.Location = New System.Drawing.Point(226, 33)
         Me.txtBaptismDate.Name = "txtBaptismDate"
         Me.txtBaptismDate.Size = New System.Drawing.Size(242, 20)
         Me.txtBaptismDate.TabIndex = 5
@@ -323,7 +323,7 @@ Partial Class frmNewPerson
         'lblBirthPlace
         '
         Me.lblBirthPlace.AutoSize = True
-        Me.lblBirthPlace.Location = New System.Drawing.Point(6, 67)
+        Me.lblBirthPlace.Location = New System.Drawing.Point(6, 61)
         Me.lblBirthPlace.Name = "lblBirthPlace"
         Me.lblBirthPlace.Size = New System.Drawing.Size(64, 13)
         Me.lblBirthPlace.TabIndex = 6
@@ -331,7 +331,7 @@ Partial Class frmNewPerson
         '
         'txtBirthPlace
         '
-        Me.txtBirthPlace.Location = New System.Drawing.Point(130, 64)
+        Me.txtBirthPlace.Location = New System.Drawing.Point(120, 58)
         Me.txtBirthPlace.Name = "txtBirthPlace"
         Me.txtBirthPlace.Size = New System.Drawing.Size(348, 20)
         Me.txtBirthPlace.TabIndex = 7
@@ -339,7 +339,7 @@ Partial Class frmNewPerson
         'lblBirthComment
         '
         Me.lblBirthComment.AutoSize = True
-        Me.lblBirthComment.Location = New System.Drawing.Point(6, 93)
+        Me.lblBirthComment.Location = New System.Drawing.Point(6, 86)
         Me.lblBirthComment.Name = "lblBirthComment"
         Me.lblBirthComment.Size = New System.Drawing.Size(58, 13)
         Me.lblBirthComment.TabIndex = 8
@@ -347,7 +347,7 @@ Partial Class frmNewPerson
         '
         'txtBirthComment
         '
-        Me.txtBirthComment.Location = New System.Drawing.Point(130, 90)
+        Me.txtBirthComment.Location = New System.Drawing.Point(120, 83)
         Me.txtBirthComment.Name = "txtBirthComment"
         Me.txtBirthComment.Size = New System.Drawing.Size(348, 20)
         Me.txtBirthComment.TabIndex = 9
@@ -355,7 +355,7 @@ Partial Class frmNewPerson
         'lblBirthSource
         '
         Me.lblBirthSource.AutoSize = True
-        Me.lblBirthSource.Location = New System.Drawing.Point(6, 119)
+        Me.lblBirthSource.Location = New System.Drawing.Point(6, 111)
         Me.lblBirthSource.Name = "lblBirthSource"
         Me.lblBirthSource.Size = New System.Drawing.Size(34, 13)
         Me.lblBirthSource.TabIndex = 10
@@ -363,7 +363,7 @@ Partial Class frmNewPerson
         '
         'txtBirthSource
         '
-        Me.txtBirthSource.Location = New System.Drawing.Point(130, 116)
+        Me.txtBirthSource.Location = New System.Drawing.Point(120, 108)
         Me.txtBirthSource.Name = "txtBirthSource"
         Me.txtBirthSource.Size = New System.Drawing.Size(348, 20)
         Me.txtBirthSource.TabIndex = 11
@@ -392,7 +392,7 @@ Partial Class frmNewPerson
         Me.Marriage.Location = New System.Drawing.Point(4, 22)
         Me.Marriage.Name = "Marriage"
         Me.Marriage.Padding = New System.Windows.Forms.Padding(3)
-        Me.Marriage.Size = New System.Drawing.Size(492, 394)
+        Me.Marriage.Size = New System.Drawing.Size(492, 401)
         Me.Marriage.TabIndex = 2
         Me.Marriage.Text = "Vigsel"
         Me.Marriage.UseVisualStyleBackColor = True
@@ -400,7 +400,7 @@ Partial Class frmNewPerson
         'Label2
         '
         Me.Label2.AutoSize = True
-        Me.Label2.Location = New System.Drawing.Point(6, 15)
+        Me.Label2.Location = New System.Drawing.Point(6, 11)
         Me.Label2.Name = "Label2"
         Me.Label2.Size = New System.Drawing.Size(70, 13)
         Me.Label2.TabIndex = 0
@@ -410,14 +410,14 @@ Partial Class frmNewPerson
         '
         Me.cboWeddingDate.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cboWeddingDate.FormattingEnabled = True
-        Me.cboWeddingDate.Location = New System.Drawing.Point(130, 12)
+        Me.cboWeddingDate.Location = New System.Drawing.Point(120, 8)
         Me.cboWeddingDate.Name = "cboWeddingDate"
         Me.cboWeddingDate.Size = New System.Drawing.Size(100, 21)
         Me.cboWeddingDate.TabIndex = 1
         '
         'txtWeddingDate
         '
-        Me.txtWeddingDate.Location = New System.Drawing.Point(236, 12)
+        Me.txtWeddingDate.Location = New System.Drawing.Point(226, 8)
         Me.txtWeddingDate.Name = "txtWeddingDate"
         Me.txtWeddingDate.Size = New System.Drawing.Size(242, 20)
         Me.txtWeddingDate.TabIndex = 2
@@ -425,7 +425,7 @@ Partial Class frmNewPerson
         'lblWeddingPlace
         '
         Me.lblWeddingPlace.AutoSize = True
-        Me.lblWeddingPlace.Location = New System.Drawing.Point(6, 41)
+        Me.lblWeddingPlace.Location = New System.Drawing.Point(6, 36)
         Me.lblWeddingPlace.Name = "lblWeddingPlace"
         Me.lblWeddingPlace.Size = New System.Drawing.Size(58, 13)
         Me.lblWeddingPlace.TabIndex = 3
@@ -433,7 +433,7 @@ Partial Class frmNewPerson
         '
         'txtWeddingPlace
         '
-        Me.txtWeddingPlace.Location = New System.Drawing.Point(130, 38)
+        Me.txtWeddingPlace.Location = New System.Drawing.Point(120, 33)
         Me.txtWeddingPlace.Name = "txtWeddingPlace"
         Me.txtWeddingPlace.Size = New System.Drawing.Size(348, 20)
         Me.txtWeddingPlace.TabIndex = 4
@@ -441,7 +441,7 @@ Partial Class frmNewPerson
         'lblWeddingComment
         '
         Me.lblWeddingComment.AutoSize = True
-        Me.lblWeddingComment.Location = New System.Drawing.Point(6, 67)
+        Me.lblWeddingComment.Location = New System.Drawing.Point(6, 61)
         Me.lblWeddingComment.Name = "lblWeddingComment"
         Me.lblWeddingComment.Size = New System.Drawing.Size(58, 13)
         Me.lblWeddingComment.TabIndex = 5
@@ -449,7 +449,7 @@ Partial Class frmNewPerson
         '
         'txtWeddingComment
         '
-        Me.txtWeddingComment.Location = New System.Drawing.Point(130, 64)
+        Me.txtWeddingComment.Location = New System.Drawing.Point(120, 58)
         Me.txtWeddingComment.Name = "txtWeddingComment"
         Me.txtWeddingComment.Size = New System.Drawing.Size(348, 20)
         Me.txtWeddingComment.TabIndex = 6
@@ -457,7 +457,7 @@ Partial Class frmNewPerson
         'lblWeddingSource
         '
         Me.lblWeddingSource.AutoSize = True
-        Me.lblWeddingSource.Location = New System.Drawing.Point(6, 93)
+        Me.lblWeddingSource.Location = New System.Drawing.Point(6, 86)
         Me.lblWeddingSource.Name = "lblWeddingSource"
         Me.lblWeddingSource.Size = New System.Drawing.Size(34, 13)
         Me.lblWeddingSource.TabIndex = 7
@@ -465,7 +465,7 @@ Partial Class frmNewPerson
         '
         'txtWeddingSource
         '
-        Me.txtWeddingSource.Location = New System.Drawing.Point(130, 90)
+        Me.txtWeddingSource.Location = New System.Drawing.Point(120, 83)
         Me.txtWeddingSource.Name = "txtWeddingSource"
         Me.txtWeddingSource.Size = New System.Drawing.Size(348, 20)
         Me.txtWeddingSource.TabIndex = 8
@@ -473,7 +473,7 @@ Partial Class frmNewPerson
         'lblDivorce
         '
         Me.lblDivorce.AutoSize = True
-        Me.lblDivorce.Location = New System.Drawing.Point(6, 119)
+        Me.lblDivorce.Location = New System.Drawing.Point(6, 111)
         Me.lblDivorce.Name = "lblDivorce"
         Me.lblDivorce.Size = New System.Drawing.Size(64, 13)
         Me.lblDivorce.TabIndex = 9
@@ -483,14 +483,14 @@ Partial Class frmNewPerson
         '
         Me.cboDivorceDate.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cboDivorceDate.FormattingEnabled = True
-        Me.cboDivorceDate.Location = New System.Drawing.Point(130, 116)
+        Me.cboDivorceDate.Location = New System.Drawing.Point(120, 108)
         Me.cboDivorceDate.Name = "cboDivorceDate"
         Me.cboDivorceDate.Size = New System.Drawing.Size(100, 21)
         Me.cboDivorceDate.TabIndex = 10
         '
         'txtDivorce
         '
-        Me.txtDivorce.Location = New System.Drawing.Point(236, 116)
+        Me.txtDivorce.Location = New System.Drawing.Point(226, 108)
         Me.txtDivorce.Name = "txtDivorce"
         Me.txtDivorce.Size = New System.Drawing.Size(242, 20)
         Me.txtDivorce.TabIndex = 11
@@ -498,7 +498,7 @@ Partial Class frmNewPerson
         'lblEngagementDate
         '
         Me.lblEngagementDate.AutoSize = True
-        Me.lblEngagementDate.Location = New System.Drawing.Point(6, 145)
+        Me.lblEngagementDate.Location = New System.Drawing.Point(6, 136)
         Me.lblEngagementDate.Name = "lblEngagementDate"
         Me.lblEngagementDate.Size = New System.Drawing.Size(100, 13)
         Me.lblEngagementDate.TabIndex = 12
@@ -508,14 +508,14 @@ Partial Class frmNewPerson
         '
         Me.cboEngagementDate.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cboEngagementDate.FormattingEnabled = True
-        Me.cboEngagementDate.Location = New System.Drawing.Point(130, 142)
+        Me.cboEngagementDate.Location = New System.Drawing.Point(120, 133)
         Me.cboEngagementDate.Name = "cboEngagementDate"
         Me.cboEngagementDate.Size = New System.Drawing.Size(100, 21)
         Me.cboEngagementDate.TabIndex = 13
         '
         'txtEngagementDate
         '
-        Me.txtEngagementDate.Location = New System.Drawing.Point(236, 142)
+        Me.txtEngagementDate.Location = New System.Drawing.Point(226, 133)
         Me.txtEngagementDate.Name = "txtEngagementDate"
         Me.txtEngagementDate.Size = New System.Drawing.Size(242, 20)
         Me.txtEngagementDate.TabIndex = 14
@@ -523,7 +523,7 @@ Partial Class frmNewPerson
         'lblEngagementPlace
         '
         Me.lblEngagementPlace.AutoSize = True
-        Me.lblEngagementPlace.Location = New System.Drawing.Point(6, 171)
+        Me.lblEngagementPlace.Location = New System.Drawing.Point(6, 161)
         Me.lblEngagementPlace.Name = "lblEngagementPlace"
         Me.lblEngagementPlace.Size = New System.Drawing.Size(88, 13)
         Me.lblEngagementPlace.TabIndex = 15
@@ -531,7 +531,7 @@ Partial Class frmNewPerson
         '
         'txtEngagementPlace
         '
-        Me.txtEngagementPlace.Location = New System.Drawing.Point(130, 168)
+        Me.txtEngagementPlace.Location = New System.Drawing.Point(120, 158)
         Me.txtEngagementPlace.Name = "txtEngagementPlace"
         Me.txtEngagementPlace.Size = New System.Drawing.Size(348, 20)
         Me.txtEngagementPlace.TabIndex = 16
@@ -539,7 +539,7 @@ Partial Class frmNewPerson
         'lblWeddingText
         '
         Me.lblWeddingText.AutoSize = True
-        Me.lblWeddingText.Location = New System.Drawing.Point(6, 197)
+        Me.lblWeddingText.Location = New System.Drawing.Point(6, 186)
         Me.lblWeddingText.Name = "lblWeddingText"
         Me.lblWeddingText.Size = New System.Drawing.Size(28, 13)
         Me.lblWeddingText.TabIndex = 17
@@ -549,9 +549,9 @@ Partial Class frmNewPerson
         '
         Me.txtWeddingText.Multiline = True
         Me.txtWeddingText.ScrollBars = System.Windows.Forms.ScrollBars.Vertical
-        Me.txtWeddingText.Location = New System.Drawing.Point(130, 194)
+        Me.txtWeddingText.Location = New System.Drawing.Point(120, 183)
         Me.txtWeddingText.Name = "txtWeddingText"
-        Me.txtWeddingText.Size = New System.Drawing.Size(348, 190)
+        Me.txtWeddingText.Size = New System.Drawing.Size(348, 197)
         Me.txtWeddingText.TabIndex = 18
         '
         'Death
@@ -573,7 +573,7 @@ Partial Class frmNewPerson
         Me.Death.Location = New System.Drawing.Point(4, 22)
         Me.Death.Name = "Death"
         Me.Death.Padding = New System.Windows.Forms.Padding(3)
-        Me.Death.Size = New System.Drawing.Size(492, 394)
+        Me.Death.Size = New System.Drawing.Size(492, 401)
         Me.Death.TabIndex = 3
         Me.Death.Text = "Död"
         Me.Death.UseVisualStyleBackColor = True
@@ -581,7 +581,7 @@ Partial Class frmNewPerson
         'lblDeathDate
         '
         Me.lblDeathDate.AutoSize = True
-        Me.lblDeathDate.Location = New System.Drawing.Point(6, 15)
+        Me.lblDeathDate.Location = New System.Drawing.Point(6, 11)
         Me.lblDeathDate.Name = "lblDeathDate"
         Me.lblDeathDate.Size = New System.Drawing.Size(58, 13)
         Me.lblDeathDate.TabIndex = 0
@@ -591,14 +591,14 @@ Partial Class frmNewPerson
         '
         Me.cboDeathDate.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cboDeathDate.FormattingEnabled = True
-        Me.cboDeathDate.Location = New System.Drawing.Point(130, 12)
+        Me.cboDeathDate.Location = New System.Drawing.Point(120, 8)
         Me.cboDeathDate.Name = "cboDeathDate"
         Me.cboDeathDate.Size = New System.Drawing.Size(100, 21)
         Me.cboDeathDate.TabIndex = 1
         '
         'txtDeathDate
         '
-        Me.txtDeathDate.Location = New System.Drawing.Point(236, 12)
+        Me.txtDeathDate.Location = New System.Drawing.Point(226, 8)
         Me.txtDeathDate.Name = "txtDeathDate"
         Me.txtDeathDate.Size = New System.Drawing.Size(242, 20)
         Me.txtDeathDate.TabIndex = 2
@@ -606,7 +606,7 @@ Partial Class frmNewPerson
         'lblFuneralDate
         '
         Me.lblFuneralDate.AutoSize = True
-        Me.lblFuneralDate.Location = New System.Drawing.Point(6, 41)
+        Me.lblFuneralDate.Location = New System.Drawing.Point(6, 36)
         Me.lblFuneralDate.Name = "lblFuneralDate"
         Me.lblFuneralDate.Size = New System.Drawing.Size(100, 13)
         Me.lblFuneralDate.TabIndex = 3
@@ -616,14 +616,14 @@ Partial Class frmNewPerson
         '
         Me.cboFuneralDate.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cboFuneralDate.FormattingEnabled = True
-        Me.cboFuneralDate.Location = New System.Drawing.Point(130, 38)
+        Me.cboFuneralDate.Location = New System.Drawing.Point(120, 33)
         Me.cboFuneralDate.Name = "cboFuneralDate"
         Me.cboFuneralDate.Size = New System.Drawing.Size(100, 21)
         Me.cboFuneralDate.TabIndex = 4
         '
         'txtFuneralDate
         '
-        Me.txtFuneralDate.Location = New System.Drawing.Point(236, 38)
+        Me.txtFuneralDate.Location = New System.Drawing.Point(226, 33)
         Me.txtFuneralDate.Name = "txtFuneralDate"
         Me.txtFuneralDate.Size = New System.Drawing.Size(242, 20)
         Me.txtFuneralDate.TabIndex = 5
@@ -631,7 +631,7 @@ Partial Class frmNewPerson
         'lblDeathPlace
         '
         Me.lblDeathPlace.AutoSize = True
-        Me.lblDeathPlace.Location = New System.Drawing.Point(6, 67)
+        Me.lblDeathPlace.Location = New System.Drawing.Point(6, 61)
         Me.lblDeathPlace.Name = "lblDeathPlace"
         Me.lblDeathPlace.Size = New System.Drawing.Size(46, 13)
         Me.lblDeathPlace.TabIndex = 6
@@ -639,7 +639,7 @@ Partial Class frmNewPerson
         '
         'txtDeathPlace
         '
-        Me.txtDeathPlace.Location = New System.Drawing.Point(130, 64)
+        Me.txtDeathPlace.Location = New System.Drawing.Point(120, 58)
         Me.txtDeathPlace.Name = "txtDeathPlace"
         Me.txtDeathPlace.Size = New System.Drawing.Size(348, 20)
         Me.txtDeathPlace.TabIndex = 7
@@ -647,7 +647,7 @@ Partial Class frmNewPerson
         'lblDeathCause
         '
         Me.lblDeathCause.AutoSize = True
-        Me.lblDeathCause.Location = New System.Drawing.Point(6, 93)
+        Me.lblDeathCause.Location = New System.Drawing.Point(6, 86)
         Me.lblDeathCause.Name = "lblDeathCause"
         Me.lblDeathCause.Size = New System.Drawing.Size(58, 13)
         Me.lblDeathCause.TabIndex = 8
@@ -655,7 +655,7 @@ Partial Class frmNewPerson
         '
         'txtDeathCause
         '
-        Me.txtDeathCause.Location = New System.Drawing.Point(130, 90)
+        Me.txtDeathCause.Location = New System.Drawing.Point(120, 83)
         Me.txtDeathCause.Name = "txtDeathCause"
         Me.txtDeathCause.Size = New System.Drawing.Size(348, 20)
         Me.txtDeathCause.TabIndex = 9
@@ -663,7 +663,7 @@ Partial Class frmNewPerson
         'lblDeathComment
         '
         Me.lblDeathComment.AutoSize = True
-        Me.lblDeathComment.Location = New System.Drawing.Point(6, 119)
+        Me.lblDeathComment.Location = New System.Drawing.Point(6, 111)
         Me.lblDeathComment.Name = "lblDeathComment"
         Me.lblDeathComment.Size = New System.Drawing.Size(58, 13)
         Me.lblDeathComment.TabIndex = 10
@@ -671,7 +671,7 @@ Partial Class frmNewPerson
         '
         'txtDeathComment
         '
-        Me.txtDeathComment.Location = New System.Drawing.Point(130, 116)
+        Me.txtDeathComment.Location = New System.Drawing.Point(120, 108)
         Me.txtDeathComment.Name = "txtDeathComment"
         Me.txtDeathComment.Size = New System.Drawing.Size(348, 20)
         Me.txtDeathComment.TabIndex = 11
@@ -679,7 +679,7 @@ Partial Class frmNewPerson
         'lblDeathSource
         '
         Me.lblDeathSource.AutoSize = True
-        Me.lblDeathSource.Location = New System.Drawing.Point(6, 145)
+        Me.lblDeathSource.Location = New System.Drawing.Point(6, 136)
         Me.lblDeathSource.Name = "lblDeathSource"
         Me.lblDeathSource.Size = New System.Drawing.Size(34, 13)
         Me.lblDeathSource.TabIndex = 12
@@ -687,7 +687,7 @@ Partial Class frmNewPerson
         '
         'txtDeathSource
         '
-        Me.txtDeathSource.Location = New System.Drawing.Point(130, 142)
+        Me.txtDeathSource.Location = New System.Drawing.Point(120, 133)
         Me.txtDeathSource.Name = "txtDeathSource"
         Me.txtDeathSource.Size = New System.Drawing.Size(348, 20)
         Me.txtDeathSource.TabIndex = 13
@@ -698,7 +698,7 @@ Partial Class frmNewPerson
         Me.Tags.Location = New System.Drawing.Point(4, 22)
         Me.Tags.Name = "Tags"
         Me.Tags.Padding = New System.Windows.Forms.Padding(3)
-        Me.Tags.Size = New System.Drawing.Size(492, 394)
+        Me.Tags.Size = New System.Drawing.Size(492, 401)
         Me.Tags.TabIndex = 4
         Me.Tags.Text = "Taggar"
         Me.Tags.UseVisualStyleBackColor = True
@@ -709,7 +709,7 @@ Partial Class frmNewPerson
         Me.lvwTags.HideSelection = False
         Me.lvwTags.Location = New System.Drawing.Point(3, 3)
         Me.lvwTags.Name = "lvwTags"
-        Me.lvwTags.Size = New System.Drawing.Size(486, 388)
+        Me.lvwTags.Size = New System.Drawing.Size(486, 395)
         Me.lvwTags.TabIndex = 0
         Me.lvwTags.UseCompatibleStateImageBehavior = False
         '
@@ -723,9 +723,9 @@ Partial Class frmNewPerson
         Me.gbMain.Controls.Add(Me.txtSearchBirthDate)
         Me.gbMain.Controls.Add(Me.btnSearch)
         Me.gbMain.Controls.Add(Me.lvwSearch)
-        Me.gbMain.Location = New System.Drawing.Point(12, 72)
+        Me.gbMain.Location = New System.Drawing.Point(12, 66)
         Me.gbMain.Name = "gbMain"
-        Me.gbMain.Size = New System.Drawing.Size(500, 420)
+        Me.gbMain.Size = New System.Drawing.Size(500, 427)
         Me.gbMain.TabIndex = 4
         Me.gbMain.TabStop = False
         Me.gbMain.Text = "Sök person"
@@ -734,7 +734,7 @@ Partial Class frmNewPerson
         'lblSearchFirstName
         '
         Me.lblSearchFirstName.AutoSize = True
-        Me.lblSearchFirstName.Location = New System.Drawing.Point(10, 23)
+        Me.lblSearchFirstName.Location = New System.Drawing.Point(10, 21)
         Me.lblSearchFirstName.Name = "lblSearchFirstName"
         Me.lblSearchFirstName.Size = New System.Drawing.Size(46, 13)
         Me.lblSearchFirstName.TabIndex = 0
@@ -742,7 +742,7 @@ Partial Class frmNewPerson
         '
         'txtSearchFirstName
         '
-        Me.txtSearchFirstName.Location = New System.Drawing.Point(130, 20)
+        Me.txtSearchFirstName.Location = New System.Drawing.Point(120, 18)
         Me.txtSearchFirstName.Name = "txtSearchFirstName"
         Me.txtSearchFirstName.Size = New System.Drawing.Size(200, 20)
         Me.txtSearchFirstName.TabIndex = 1
@@ -750,7 +750,7 @@ Partial Class frmNewPerson
         'lblSearchLastName
         '
         Me.lblSearchLastName.AutoSize = True
-        Me.lblSearchLastName.Location = New System.Drawing.Point(10, 49)
+        Me.lblSearchLastName.Location = New System.Drawing.Point(10, 46)
         Me.lblSearchLastName.Name = "lblSearchLastName"
         Me.lblSearchLastName.Size = New System.Drawing.Size(58, 13)
         Me.lblSearchLastName.TabIndex = 2
@@ -758,7 +758,7 @@ Partial Class frmNewPerson
         '
         'txtSearchLastName
         '
-        Me.txtSearchLastName.Location = New System.Drawing.Point(130, 46)
+        Me.txtSearchLastName.Location = New System.Drawing.Point(120, 43)
         Me.txtSearchLastName.Name = "txtSearchLastName"
         Me.txtSearchLastName.Size = New System.Drawing.Size(200, 20)
         Me.txtSearchLastName.TabIndex = 3
@@ -766,7 +766,7 @@ Partial Class frmNewPerson
         'lblSearchBirthDate
         '
         Me.lblSearchBirthDate.AutoSize = True
-        Me.lblSearchBirthDate.Location = New System.Drawing.Point(10, 75)
+        Me.lblSearchBirthDate.Location = New System.Drawing.Point(10, 71)
         Me.lblSearchBirthDate.Name = "lblSearchBirthDate"
         Me.lblSearchBirthDate.Size = New System.Drawing.Size(58, 13)
         Me.lblSearchBirthDate.TabIndex = 4
@@ -774,14 +774,14 @@ Partial Class frmNewPerson
         '
         'txtSearchBirthDate
         '
-        Me.txtSearchBirthDate.Location = New System.Drawing.Point(130, 72)
+        Me.txtSearchBirthDate.Location = New System.Drawing.Point(120, 68)
         Me.txtSearchBirthDate.Name = "txtSearchBirthDate"
         Me.txtSearchBirthDate.Size = New System.Drawing.Size(100, 20)
         Me.txtSearchBirthDate.TabIndex = 5
         '
         'btnSearch
         '
-        Me.btnSearch.Location = New System.Drawing.Point(130, 98)
+        Me.btnSearch.Location = New System.Drawing.Point(120, 93)
         Me.btnSearch.Name = "btnSearch"
         Me.btnSearch.Size = New System.Drawing.Size(100, 23)
         Me.btnSearch.TabIndex = 6
@@ -791,16 +791,16 @@ Partial Class frmNewPerson
         'lvwSearch
         '
         Me.lvwSearch.HideSelection = False
-        Me.lvwSearch.Location = New System.Drawing.Point(10, 130)
+        Me.lvwSearch.Location = New System.Drawing.Point(10, 122)
         Me.lvwSearch.Name = "lvwSearch"
-        Me.lvwSearch.Size = New System.Drawing.Size(480, 272)
+        Me.lvwSearch.Size = New System.Drawing.Size(480, 279)
         Me.lvwSearch.TabIndex = 7
         Me.lvwSearch.UseCompatibleStateImageBehavior = False
         '
         'gbParents
         '
         Me.gbParents.Controls.Add(Me.lvwParents)
-        Me.gbParents.Location = New System.Drawing.Point(12, 363)
+        Me.gbParents.Location = New System.Drawing.Point(12, 357)
         Me.gbParents.Name = "gbParents"
         Me.gbParents.Size = New System.Drawing.Size(500, 120)
         Me.gbParents.TabIndex = 5

@@ -5,14 +5,14 @@ Imports System.Threading
 Public Class frmUpdate
 
     Private Sub btnNo_Click(sender As Object, e As EventArgs) Handles btnNo.Click
-        Me.Dispose()
         Me.Close()
+        Me.Dispose()
     End Sub
 
     Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click
         frmMain.bolShutdown = True
-        Me.Dispose()
         Me.Close()
+        Me.Dispose()
     End Sub
 
     Private Sub btnYes_Click(sender As Object, e As EventArgs) Handles btnYes.Click

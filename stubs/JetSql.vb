@@ -63,7 +63,7 @@ Namespace Global.System.Data.OleDb
         <ThreadStatic> Friend Shared strPendingError As String
 
         Shared Sub New()
-            For Each typ As Type In {GetType(JetNoCase), GetType(JetLike), GetType(JetLike3), GetType(JetAdd), GetType(JetCat), GetType(JetInStr),
+            For Each typ As Type In {GetType(JetNoCase), GetType(JetLike), GetType(JetAdd), GetType(JetCat), GetType(JetInStr),
                                      GetType(JetLeft), GetType(JetRight), GetType(JetRound), GetType(JetDateDiff), GetType(JetToday),
                                      GetType(JetIsDate), GetType(JetOne)}
                 Global.Mono.Data.Sqlite.SqliteFunction.RegisterFunction(typ)
@@ -175,8 +175,8 @@ Namespace Global.System.Data.OleDb
 
         Private Shared Function UserTables(cnn As Global.Mono.Data.Sqlite.SqliteConnection) As List(Of String)
             Dim lst As New List(Of String)
-            For Each r As Object() In Rows(cnn, "SELECT name FROM sqlite_master WHERE type = 'table' AND name NOT LIKE 'sqlite!_%' ESCAPE '!' ORDER BY name")
-                lst.Add(CStr(r(0)))
+            For Each r As Object() In Rows(cnn, "SELECT name FROM sqlite_master WHERE type = 'table' ORDER BY name")
+                If Not CStr(r(0)).StartsWith("sqlite_", StringComparison.OrdinalIgnoreCase) Then lst.Add(CStr(r(0)))
             Next
             Return lst
         End Function
@@ -402,10 +402,6 @@ Namespace Global.System.Data.OleDb
             Return lst
         End Function
 
-        Private Shared Function Words(strText As String) As List(Of JetToken)
-            Return Parse(strText)
-        End Function
-
         Private Shared Function Call1(strFunction As String, args As List(Of List(Of JetToken)), Optional bolSpace As Boolean = True) As List(Of JetToken)
             Dim lst As New List(Of JetToken) From {New JetToken("w"c, strFunction, bolSpace), JetToken.Group(JoinCommas(args))}
             lst(1).Space = False
@@ -463,9 +459,8 @@ Namespace Global.System.Data.OleDb
         Private Shared Function TranslateCall(tok As JetToken, args As List(Of JetToken)) As List(Of JetToken)
             Dim parts As List(Of List(Of JetToken)) = SplitCommas(args)
             Select Case tok.Text.ToUpperInvariant
-                Case "SWITCH", "IIF"
+                Case "SWITCH"
                     Dim lst As New List(Of JetToken) From {New JetToken("w"c, "CASE", False)}
-                    If tok.Text.ToUpperInvariant = "IIF" AndAlso parts.Count = 3 Then parts.Insert(2, Words("1"))
                     For i As Integer = 0 To parts.Count - 2 Step 2
                         lst.Add(New JetToken("w"c, "WHEN"))
                         lst.Add(JetToken.Group(parts(i)))
@@ -484,15 +479,13 @@ Namespace Global.System.Data.OleDb
                     Return New List(Of JetToken) From {grp}
                 Case "LEN" : Return Call1("length", parts, tok.Space)
                 Case "MID" : Return Call1("substr", parts, tok.Space)
-                Case "UCASE" : Return Call1("upper", parts, tok.Space)
-                Case "LCASE" : Return Call1("lower", parts, tok.Space)
                 Case "INSTR" : Return Call1("jet_instr", parts, tok.Space)
                 Case "LEFT" : Return Call1("jet_left", parts, tok.Space)
                 Case "RIGHT" : Return Call1("jet_right", parts, tok.Space)
                 Case "ROUND" : Return Call1("jet_round", parts, tok.Space)
                 Case "DATEDIFF" : Return Call1("jet_datediff", parts, tok.Space)
                 Case "ISDATE" : Return Call1("jet_isdate", parts, tok.Space)
-                Case "DATE", "NOW" : Return Call1("jet_date", New List(Of List(Of JetToken)) From {New List(Of JetToken)}, tok.Space)
+                Case "DATE" : Return Call1("jet_date", New List(Of List(Of JetToken)) From {New List(Of JetToken)}, tok.Space)
             End Select
             Return Nothing
         End Function
@@ -511,7 +504,7 @@ Namespace Global.System.Data.OleDb
             Dim expr As List(Of JetToken) = lst.GetRange(1, intFrom - 1)
             If SplitCommas(expr).Count <> 1 Then Exit Sub
             If expr.Count > 0 Then expr(0).Space = False
-            Dim args As New List(Of List(Of JetToken)) From {Words("COUNT(*) OVER ()"), expr}
+            Dim args As New List(Of List(Of JetToken)) From {Parse("COUNT(*) OVER ()"), expr}
             lst.RemoveRange(1, intFrom - 1)
             lst.InsertRange(1, Call1("jet_one", args))
         End Sub
@@ -692,8 +685,12 @@ Namespace Global.System.Data.OleDb
 #Region "Running statements"
 
         Private Shared Function CleanMessage(ex As Exception) As String
-            Dim s As String = ex.Message
-            Return s.Replace("SQLite error" & vbLf, "").Replace(vbCr, " ").Replace(vbLf, " ").Trim
+            Dim s As String = Text.RegularExpressions.Regex.Replace(ex.Message, "^\s*SQLite error\s*", "").Replace(vbCr, " ").Replace(vbLf, " ").Trim
+            Dim m As Text.RegularExpressions.Match = Text.RegularExpressions.Regex.Match(s, "^no such table: (?:\w+\.)?(.+)$")
+            If m.Success Then Return "The Microsoft Jet database engine cannot find the input table or query '" & m.Groups(1).Value & "'.  Make sure it exists and that its name is spelled correctly."
+            ' Jet takes an unknown name for a parameter.
+            If s.StartsWith("no such column:") Then Return "No value given for one or more required parameters."
+            Return s
         End Function
 
         Private Shared Function MakeCommand(cnn As Global.Mono.Data.Sqlite.SqliteConnection, lst As List(Of JetToken), lstValues As List(Of Object)) As Global.Mono.Data.Sqlite.SqliteCommand
@@ -1114,10 +1111,6 @@ Namespace Global.System.Data.OleDb
         Private Shared ReadOnly dicPatterns As New Dictionary(Of String, Text.RegularExpressions.Regex)
 
         Public Overrides Function Invoke(args() As Object) As Object
-            Return Match(args)
-        End Function
-
-        Friend Shared Function Match(args() As Object) As Object
             If JetSql.IsNullValue(args(0)) OrElse JetSql.IsNullValue(args(1)) Then Return DBNull.Value
             Dim strPattern As String = JetSql.JetText(args(0))
             Dim rx As Text.RegularExpressions.Regex = Nothing
@@ -1148,14 +1141,6 @@ Namespace Global.System.Data.OleDb
                 End If
             End SyncLock
             Return If(rx.IsMatch(JetSql.JetText(args(1))), 1L, 0L)
-        End Function
-    End Class
-
-    <Global.Mono.Data.Sqlite.SqliteFunctionAttribute(Name:="like", Arguments:=3, FuncType:=Global.Mono.Data.Sqlite.FunctionType.Scalar)>
-    Friend NotInheritable Class JetLike3
-        Inherits Global.Mono.Data.Sqlite.SqliteFunction
-        Public Overrides Function Invoke(args() As Object) As Object
-            Return JetLike.Match(args)
         End Function
     End Class
 

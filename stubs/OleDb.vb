@@ -13,7 +13,6 @@ Namespace Global.System.Data.OleDb
 
     Public NotInheritable Class OleDbSchemaGuid
         Public Shared ReadOnly Primary_Keys As New Guid("c8b522c5-5cf3-11ce-ade5-00aa0044773d")
-        Public Shared ReadOnly Tables As New Guid("c8b52229-5cf3-11ce-ade5-00aa0044773d")
     End Class
 
     Public Class OleDbException
@@ -54,14 +53,9 @@ Namespace Global.System.Data.OleDb
             End Get
         End Property
 
-        Public ReadOnly Property DataSource As String
-            Get
-                Return JetSql.DataSourceOf(strConnection)
-            End Get
-        End Property
-
         Public Sub Open()
             If cnnState = ConnectionState.Open Then Throw New InvalidOperationException("The connection was not closed. The connection's current state is open.")
+            If strConnection = "" Then Throw New InvalidOperationException("The ConnectionString property has not been initialized.")
             cnnSqlite = JetSql.OpenFile(JetSql.DataSourceOf(strConnection))
             cnnState = ConnectionState.Open
         End Sub
@@ -78,10 +72,6 @@ Namespace Global.System.Data.OleDb
         Public Sub Dispose() Implements IDisposable.Dispose
             Close()
         End Sub
-
-        Public Function CreateCommand() As OleDbCommand
-            Return New OleDbCommand("", Me)
-        End Function
 
         Friend Sub CheckOpen()
             If cnnState <> ConnectionState.Open Then Throw New InvalidOperationException("ExecuteReader requires an open and available Connection. The connection's current state is closed.")
@@ -109,7 +99,6 @@ Namespace Global.System.Data.OleDb
             Dim strTable As String = Nothing
             If Restrictions IsNot Nothing AndAlso Restrictions.Length > 2 AndAlso Restrictions(2) IsNot Nothing Then strTable = CStr(Restrictions(2))
             If schema = OleDbSchemaGuid.Primary_Keys Then Return JetSql.PrimaryKeysSchema(cnnSqlite, strTable)
-            If schema = OleDbSchemaGuid.Tables Then Return JetSql.TablesSchema(cnnSqlite, strTable, Nothing)
             Throw New ArgumentException("The schema is not supported.")
         End Function
     End Class
@@ -120,9 +109,6 @@ Namespace Global.System.Data.OleDb
         Public Property OleDbType As OleDbType = OleDbType.VarWChar
         Public Property Size As Integer
         Public Property SourceColumn As String = ""
-
-        Public Sub New()
-        End Sub
 
         Public Sub New(strName As String, objValue As Object)
             ParameterName = strName
@@ -139,7 +125,6 @@ Namespace Global.System.Data.OleDb
 
     ''' <summary>Parameters bind by position, as with Jet; the names only find a parameter in the collection.</summary>
     Public Class OleDbParameterCollection
-        Implements IEnumerable
 
         Private ReadOnly lstParameters As New List(Of OleDbParameter)
 
@@ -168,18 +153,6 @@ Namespace Global.System.Data.OleDb
             lstParameters.Clear()
         End Sub
 
-        Public ReadOnly Property Count As Integer
-            Get
-                Return lstParameters.Count
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(intIndex As Integer) As OleDbParameter
-            Get
-                Return lstParameters(intIndex)
-            End Get
-        End Property
-
         Default Public ReadOnly Property Item(strName As String) As OleDbParameter
             Get
                 For Each p As OleDbParameter In lstParameters
@@ -188,10 +161,6 @@ Namespace Global.System.Data.OleDb
                 Throw New IndexOutOfRangeException("An OleDbParameter with ParameterName '" & strName & "' is not contained by this OleDbParameterCollection.")
             End Get
         End Property
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return lstParameters.GetEnumerator()
-        End Function
 
         Friend Function Values() As List(Of Object)
             Dim lst As New List(Of Object)
@@ -207,15 +176,9 @@ Namespace Global.System.Data.OleDb
 
         Public Property CommandText As String = ""
         Public Property Connection As OleDbConnection
-        Public Property CommandTimeout As Integer = 30
-        Public Property CommandType As CommandType = CommandType.Text
         Public ReadOnly Property Parameters As New OleDbParameterCollection
 
         Public Sub New()
-        End Sub
-
-        Public Sub New(strSql As String)
-            CommandText = strSql
         End Sub
 
         Public Sub New(strSql As String, cnn As OleDbConnection)
@@ -233,22 +196,8 @@ Namespace Global.System.Data.OleDb
             Return JetSql.Query(OpenConnection(), CommandText, Parameters.Values())
         End Function
 
-        Public Function ExecuteReader(behavior As CommandBehavior) As OleDbDataReader
-            Dim rdr As OleDbDataReader = ExecuteReader()
-            If (behavior And CommandBehavior.CloseConnection) <> 0 Then rdr.cnnClose = Connection
-            Return rdr
-        End Function
-
         Public Function ExecuteNonQuery() As Integer
             Return JetSql.NonQuery(OpenConnection(), CommandText, Parameters.Values())
-        End Function
-
-        Public Function ExecuteScalar() As Object
-            Dim rdr As OleDbDataReader = ExecuteReader()
-            Dim objResult As Object = Nothing
-            If rdr.Read() AndAlso rdr.FieldCount > 0 Then objResult = rdr(0)
-            rdr.Close()
-            Return objResult
         End Function
 
         Public Sub Dispose() Implements IDisposable.Dispose
@@ -264,7 +213,6 @@ Namespace Global.System.Data.OleDb
         Private ReadOnly lstRows As List(Of Object())
         Private intRow As Integer = -1
         Private bolClosed As Boolean = False
-        Friend cnnClose As OleDbConnection
 
         Friend Sub New(names() As String, types() As Type, rows As List(Of Object()))
             strNames = names
@@ -296,18 +244,8 @@ Namespace Global.System.Data.OleDb
             End Get
         End Property
 
-        Public ReadOnly Property RecordsAffected As Integer
-            Get
-                Return -1
-            End Get
-        End Property
-
         Public Sub Close()
             bolClosed = True
-            If cnnClose IsNot Nothing Then
-                cnnClose.Close()
-                cnnClose = Nothing
-            End If
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
@@ -318,11 +256,11 @@ Namespace Global.System.Data.OleDb
             Return strNames(intIndex)
         End Function
 
-        Public Function GetFieldType(intIndex As Integer) As Type
+        Friend Function GetFieldType(intIndex As Integer) As Type
             Return typFields(intIndex)
         End Function
 
-        Public Function GetOrdinal(strName As String) As Integer
+        Private Function GetOrdinal(strName As String) As Integer
             For i As Integer = 0 To strNames.Length - 1
                 If strNames(i) = strName Then Return i
             Next
@@ -332,7 +270,7 @@ Namespace Global.System.Data.OleDb
             Throw New IndexOutOfRangeException(strName)
         End Function
 
-        Public Function GetValue(intIndex As Integer) As Object
+        Private Function GetValue(intIndex As Integer) As Object
             If bolClosed Then Throw New InvalidOperationException("Invalid attempt to read when reader is closed.")
             If intRow < 0 OrElse intRow >= lstRows.Count Then Throw New InvalidOperationException("No data exists for the row/column.")
             Return lstRows(intRow)(intIndex)
@@ -349,30 +287,6 @@ Namespace Global.System.Data.OleDb
                 Return GetValue(GetOrdinal(strName))
             End Get
         End Property
-
-        Public Function IsDBNull(intIndex As Integer) As Boolean
-            Return TypeOf GetValue(intIndex) Is DBNull
-        End Function
-
-        Public Function GetString(intIndex As Integer) As String
-            Return CStr(GetValue(intIndex))
-        End Function
-
-        Public Function GetInt32(intIndex As Integer) As Integer
-            Return CInt(GetValue(intIndex))
-        End Function
-
-        Public Function GetDouble(intIndex As Integer) As Double
-            Return CDbl(GetValue(intIndex))
-        End Function
-
-        Public Function GetValues(values() As Object) As Integer
-            Dim n As Integer = Math.Min(values.Length, strNames.Length)
-            For i As Integer = 0 To n - 1
-                values(i) = GetValue(i)
-            Next
-            Return n
-        End Function
     End Class
 
     Public Class OleDbDataAdapter
@@ -380,19 +294,12 @@ Namespace Global.System.Data.OleDb
 
         Public Property SelectCommand As OleDbCommand
 
-        Public Sub New()
-        End Sub
-
         Public Sub New(cmd As OleDbCommand)
             SelectCommand = cmd
         End Sub
 
         Public Sub New(strSql As String, cnn As OleDbConnection)
             SelectCommand = New OleDbCommand(strSql, cnn)
-        End Sub
-
-        Public Sub New(strSql As String, strConnect As String)
-            SelectCommand = New OleDbCommand(strSql, New OleDbConnection(strConnect))
         End Sub
 
         ''' <summary>Adds missing columns (also when there are no rows) and fills columns already made by name.</summary>
@@ -434,10 +341,6 @@ Namespace Global.System.Data.OleDb
         Public Function Fill(ds As DataSet, strTable As String) As Integer
             If Not ds.Tables.Contains(strTable) Then ds.Tables.Add(strTable)
             Return Fill(ds.Tables(strTable))
-        End Function
-
-        Public Function Fill(ds As DataSet) As Integer
-            Return Fill(ds, "Table")
         End Function
 
         Public Sub Dispose() Implements IDisposable.Dispose

@@ -1,0 +1,324 @@
+Imports System.Reflection
+
+''' <summary>
+''' The data dialogs of the main window on a family: Johan Berg (1) and Maja Ek (2) with son Karl
+''' Berg (3, the start person), Karl married to Anna Dal (4) with daughter Lisa (5), and Per (6) and
+''' Eva Lund (7) without connections. Steps that end in a message box call the form's own function
+''' behind it.
+''' </summary>
+<TestFixture, Apartment(System.Threading.ApartmentState.STA)>
+Public Class DataDialogTests
+    Private strFile As String
+    Private strConn As String
+    Private frmMainWindow As frmMain
+
+    <SetUp>
+    Public Sub MakeFamily()
+        strFile = NewDatabase()
+        strConn = ConnStr(strFile)
+        AddPerson(strFile, 1, "Johan", "Berg", "M", "1820")
+        AddPerson(strFile, 2, "Maja", "Ek", "F", "1822")
+        AddPerson(strFile, 3, "Karl", "Berg", "M", "1850")
+        AddPerson(strFile, 4, "Anna", "Dal", "F", "1852")
+        AddPerson(strFile, 5, "Lisa", "Berg", "F", "1880")
+        AddPerson(strFile, 6, "Per", "Lund", "M")
+        AddPerson(strFile, 7, "Eva", "Lund", "F")
+        AddFamily(strFile, 1, 1, 2, 3)
+        AddFamily(strFile, 2, 3, 4, 5)
+        Exec(strFile, "UPDATE Individuals SET BirthPlace = 'Uppsala', BirthSource = 1 WHERE IndividualID IN (1, 3)")
+        Exec(strFile, "UPDATE Individuals SET DeathPlace = 'Stockholm', DeathSource = 2 WHERE IndividualID = 1")
+        Exec(strFile, "INSERT INTO Marriages (FamilyID, MarriagePlace, MarriageSource) VALUES (1, 'Uppsala', 1)")
+        Exec(strFile, "INSERT INTO Sources (ID, Title) VALUES (1, 'Husförhör'), (2, 'Kyrkbok'), (3, 'Bouppteckning')")
+        SetStartPerson(strFile, 3)
+        modXML.WriteXML(Global.Genealogen.My.MyProject.Application.Info.DirectoryPath & "\Settings.xml")
+        frmMainWindow = StartMainWindow()
+        ' Settings.xml beside the exe is shared with other test runs, so the database is set again.
+        Settings.Database = strFile
+        frmMainWindow.strConn = strConn
+        frmMainWindow.GetProband(3)
+    End Sub
+
+    <TearDown>
+    Public Sub CloseWindow()
+        CloseMainWindow()
+    End Sub
+
+    ''' <summary>Calls a form's own private function, as its handler would after the message box.</summary>
+    Private Function Run(obj As Object, strName As String, ParamArray args() As Object) As Object
+        Return obj.GetType().GetMethod(strName, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(obj, args)
+    End Function
+
+    ''' <summary>Clicks a toolbar item the way the mouse does, so the strip's ItemClicked runs.</summary>
+    Private Shared Sub ClickItem(ts As ToolStrip, strName As String)
+        Dim r As Rectangle = ts.Items(strName).Bounds
+        For Each strEvent In {"OnMouseMove", "OnMouseDown", "OnMouseUp"}
+            Dim btn As MouseButtons = If(strEvent = "OnMouseMove", MouseButtons.None, MouseButtons.Left)
+            GetType(ToolStrip).GetMethod(strEvent, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ts, {New MouseEventArgs(btn, 1, r.Left + r.Width \ 2, r.Top + r.Height \ 2, 0)})
+        Next
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Runs act, answering each message box it shows with Yes (OK when it asks nothing); returns their texts.</summary>
+    Private Shared Function AnsweringYes(act As Action) As String
+        Dim lstTexts As New List(Of String)
+        Dim tmr As New Timer With {.Interval = 50}
+        AddHandler tmr.Tick, Sub()
+                                 For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                     If f.GetType().Name = "MessageBoxForm" AndAlso f.DialogResult = DialogResult.None Then
+                                         Dim strText As String = CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))
+                                         lstTexts.Add(strText)
+                                         f.DialogResult = If(strText.EndsWith("?"), DialogResult.Yes, DialogResult.OK)
+                                     End If
+                                 Next
+                             End Sub
+        tmr.Start()
+        Try
+            act()
+        Finally
+            tmr.Dispose()
+        End Try
+        Return String.Join("|", lstTexts)
+    End Function
+
+    Private Function Texts(lvw As ListView) As String
+        Return String.Join(",", lvw.Items.Cast(Of ListViewItem).Select(Function(x) x.Text))
+    End Function
+
+    Private Sub DoubleClick(lvw As ListView, intIndex As Integer)
+        lvw.Items(intIndex).Selected = True
+        GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(lvw, {EventArgs.Empty})
+    End Sub
+
+    <Test>
+    Public Sub ImagesLinkCaptionStepAndDelete()
+        Dim strDir As String = Path.Combine(Path.GetTempPath(), "img_" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(strDir)
+        Dim arrFiles As String() = {Path.Combine(strDir, "a.png"), Path.Combine(strDir, "b.png")}
+        For Each strImage In arrFiles
+            Using bmp As New Bitmap(8, 8)
+                bmp.Save(strImage, Imaging.ImageFormat.Png)
+            End Using
+        Next
+        Dim frm As New frmImages
+        frm.Show()
+        ' What the Open button does after the file dialog and the caption box.
+        Run(frm, "AddImage", strConn, 3L, arrFiles(0), "Karl som ung")
+        Run(frm, "AddImage", strConn, 3L, arrFiles(1), "")
+        frm.btnNext.PerformClick()
+        Assert.AreEqual(arrFiles(1), frm.lblFile.Text)
+        frm.txtImageCaption.Text = "Karl som gammal"
+        ClickItem(frm.tsImages, "Save")
+        Assert.AreEqual("Karl som gammal", Scalar(strFile, "SELECT ImageCaption FROM Images WHERE SortOrder = 2"))
+        frm.btnPrevious.PerformClick()
+        Assert.AreEqual("Karl som ung", frm.txtImageCaption.Text)
+        AnsweringYes(Sub() ClickItem(frm.tsImages, "Delete"))
+        Assert.AreEqual(arrFiles(1) & "|1", Scalar(strFile, "SELECT group_concat(ImageFile || '|' || SortOrder) FROM Images WHERE IndividualID = 3"))
+        Assert.AreEqual(arrFiles(1), frm.lblFile.Text)
+        frm.Close()
+    End Sub
+
+    <Test>
+    Public Sub SoldierStepChangeAddAndDelete()
+        Exec(strFile, "INSERT INTO Soldiers (IndividualID, SortOrder, Regiment) VALUES (3, 1, 'Upplands regemente'), (3, 2, 'Västmanlands regemente')")
+        Dim frm As New frmSoldier
+        frm.Show()
+        Assert.AreEqual("Upplands regemente", frm.txtRegemente.Text)
+        frm.btnNext.PerformClick()
+        frm.txtTitel.Text = "Korpral"
+        ClickItem(frm.tsSoldier, "Save")
+        Assert.AreEqual("Korpral", Scalar(strFile, "SELECT Title FROM Soldiers WHERE SortOrder = 2"))
+        frm = New frmSoldier
+        frm.Show()
+        ClickItem(frm.tsSoldier, "New")
+        frm.txtRegemente.Text = "Kalmar regemente"
+        ClickItem(frm.tsSoldier, "Save")
+        frm = New frmSoldier
+        frm.Show()
+        AnsweringYes(Sub() ClickItem(frm.tsSoldier, "Delete"))
+        Assert.AreEqual("Västmanlands regemente", frm.txtRegemente.Text)
+        Assert.AreEqual("1 Västmanlands regemente,2 Kalmar regemente", Scalar(strFile, "SELECT group_concat(SortOrder || ' ' || Regiment) FROM (SELECT * FROM Soldiers ORDER BY SortOrder)"))
+        frm.Close()
+    End Sub
+
+    <Test>
+    Public Sub TagsCreateListRenameAndDeleteUnused()
+        For Each strTag In {"Släkt", "Gård"}
+            Dim frmNew As New frmNewTag
+            frmNew.Show()
+            frmNew.txtTag.Text = strTag
+            frmNew.btnOK.PerformClick()
+        Next
+        Exec(strFile, "INSERT INTO TagsIndividuals (TagID, IndividualID) SELECT TagID, 3 FROM Tags WHERE Description = 'Släkt'")
+        Dim frm As frmTags = Global.Genealogen.My.MyProject.Forms.frmTags
+        frm.Show()
+        ' New tags are listed too, each with the number of persons that carry it.
+        Assert.AreEqual("Gård 0,Släkt 1", String.Join(",", frm.lvwTags.Items.Cast(Of ListViewItem).Select(Function(x) x.Text & " " & x.SubItems(1).Text)))
+        frm.lvwTags.Items(0).Selected = True
+        Dim frmEdit As New frmEditTag
+        frmEdit.Show()
+        frmEdit.txtTag.Text = "Gården"
+        frmEdit.btnOK.PerformClick()
+        Assert.AreEqual("Gården,Släkt", Scalar(strFile, "SELECT group_concat(Description) FROM (SELECT * FROM Tags ORDER BY Description)"))
+        frm.lvwTags.Items(1).Selected = True
+        Assert.AreEqual("Taggen går inte att ta bort eftersom den används.", AnsweringYes(Sub() ClickItem(frm.tsTags, "Delete")))
+        frm.lvwTags.Items(0).Selected = True
+        AnsweringYes(Sub() ClickItem(frm.tsTags, "Delete"))
+        Assert.AreEqual("Släkt", Scalar(strFile, "SELECT group_concat(Description) FROM Tags"))
+        frm.Close()
+    End Sub
+
+    <Test>
+    Public Sub NewTagWithExistingNameIsRefused()
+        Exec(strFile, "INSERT INTO Tags (Description) VALUES ('Släkt')")
+        Dim frmNew As New frmNewTag
+        frmNew.Show()
+        frmNew.txtTag.Text = "Släkt"
+        Assert.AreEqual("Släkt finns redan.", AnsweringYes(Sub() frmNew.btnOK.PerformClick()))
+        Assert.AreEqual(1L, Scalar(strFile, "SELECT COUNT(*) FROM Tags"))
+        frmNew.Close()
+    End Sub
+
+    <Test>
+    Public Sub SourcesShowUsersRenameMergeAndDelete()
+        Dim frm As New frmSources
+        frm.Show()
+        Assert.AreEqual("Bouppteckning,Husförhör,Kyrkbok", Texts(frm.lvwSources))
+        frm.lvwSources.Items(1).Selected = True
+        Assert.AreEqual("Johan,Karl", Texts(frm.lvwIndividuals))
+        Assert.AreEqual(1, frm.lvwMarriages.Items.Count)
+        Assert.IsFalse(frm.btnDelete.Enabled)
+        frm.txtSource.Text = "Husförhörslängd"
+        frm.btnSave.PerformClick()
+        Assert.AreEqual("Husförhörslängd", Scalar(strFile, "SELECT Title FROM Sources WHERE ID = 1"))
+        ' A title that another source has merges the two.
+        frm.lvwSources.Items(2).Selected = True
+        frm.txtSource.Text = "Husförhörslängd"
+        frm.btnSave.PerformClick()
+        Assert.AreEqual("2,3", Scalar(strFile, "SELECT group_concat(ID) FROM Sources"))
+        Assert.AreEqual(2L, Scalar(strFile, "SELECT COUNT(*) FROM Individuals WHERE BirthSource = 2"))
+        frm.lvwSources.Items(0).Selected = True
+        Assert.IsTrue(frm.btnDelete.Enabled)
+        AnsweringYes(Sub() frm.btnDelete.PerformClick())
+        Assert.AreEqual("Kyrkbok", Scalar(strFile, "SELECT group_concat(Title) FROM Sources"))
+        frm.Close()
+    End Sub
+
+    <Test>
+    Public Sub PlacesShowUsersRenameAndOpenPerson()
+        Dim frm As New frmPlaces
+        frm.Show()
+        CollectionAssert.AreEquivalent({"Stockholm", "Uppsala"}, frm.lvwPlace.Items.Cast(Of ListViewItem).Select(Function(x) x.Text))
+        frm.lvwPlace.Items.Cast(Of ListViewItem).First(Function(x) x.Text = "Uppsala").Selected = True
+        Assert.AreEqual("Johan Berg,Karl Berg", Texts(frm.lvwIndividuals))
+        Assert.AreEqual("Johan Berg,Maja Ek", Texts(frm.lvwFamilies))
+        frm.txtEditplace.Text = "Upsala"
+        frm.btnOK.PerformClick()
+        Assert.AreEqual(3L, Scalar(strFile, "SELECT (SELECT COUNT(*) FROM Individuals WHERE BirthPlace = 'Upsala') + (SELECT COUNT(*) FROM Marriages WHERE MarriagePlace = 'Upsala')"))
+        frm.lvwPlace.Items.Cast(Of ListViewItem).First(Function(x) x.Text = "Upsala").Selected = True
+        DoubleClick(frm.lvwIndividuals, 0)
+        Assert.AreEqual(1L, frmMainWindow.lngProband)
+        StringAssert.Contains("Johan Berg", frmMainWindow.lblProband.Text)
+    End Sub
+
+    <Test>
+    Public Sub ParishesMakesTablesAndFilters()
+        Dim frm As New frmParishes
+        frm.Show()
+        Assert.AreEqual(24L, Scalar(strFile, "SELECT COUNT(*) FROM Counties"))
+        Exec(strFile, "INSERT INTO Municipalities (Code, Municipality) VALUES ('0380', 'Uppsala'), ('0180', 'Stockholm')")
+        Exec(strFile, "INSERT INTO Parishes (Code, Parish) VALUES ('038001', 'Uppsala domkyrkoförsamling'), ('038000', 'Gamla Uppsala'), ('018001', 'Stockholms domkyrkoförsamling')")
+        frm.cboStatus.SelectedIndex = 1
+        Assert.AreEqual("Stockholms domkyrkoförsamling,Gamla Uppsala,Uppsala domkyrkoförsamling", Texts(frm.lvwParishes))
+        frm.cboStatus.SelectedIndex = 0
+        Assert.AreEqual("Stockholms domkyrkoförsamling,Uppsala domkyrkoförsamling", Texts(frm.lvwParishes))
+        frm.cboCounty.SelectedItem = "Uppsala län"
+        Assert.AreEqual("Uppsala domkyrkoförsamling", Texts(frm.lvwParishes))
+        frm.cboCounty.SelectedIndex = 0
+        frm.txtSearch.Text = "stockholm"
+        Assert.AreEqual("Stockholms domkyrkoförsamling", Texts(frm.lvwParishes))
+        frm.Close()
+    End Sub
+
+    <Test>
+    Public Sub DisconnectRemovesChildSpouseAndBothParents()
+        Dim frm As New frmDisconnect
+        frm.Show()
+        Assert.AreEqual("Johan Berg Förälder,Maja Ek Förälder,Anna Dal Gemål,Lisa Berg Barn", String.Join(",", frm.lvwRelatives.Items.Cast(Of ListViewItem).Select(Function(x) x.Text & " " & x.SubItems(1).Text)))
+        For Each intIndex In {3, 2, 0}
+            frm.lvwRelatives.Items(intIndex).Selected = True
+            AnsweringYes(Sub() frm.btnRemoveRelation.PerformClick())
+        Next
+        Assert.AreEqual(0, frm.lvwRelatives.Items.Count)
+        Assert.AreEqual(0L, Scalar(strFile, "SELECT COUNT(*) FROM Children WHERE IndividualID IN (3, 5)"))
+        Assert.AreEqual(0L, Scalar(strFile, "SELECT COUNT(*) FROM Families WHERE IndividualID IN (3, 4)"))
+        frm.Close()
+    End Sub
+
+    <Test>
+    Public Sub DisconnectOnlyChildOfSingleParentClosesGapInFamilyOrder()
+        ' Per's families in order: 10 with Eva, 11 alone with Olle, 12 with Stina.
+        AddPerson(strFile, 8, "Olle", "Lund", "M")
+        AddPerson(strFile, 9, "Stina", "Ås", "F")
+        Exec(strFile, "INSERT INTO Families (IndividualID, SortOrder, FamilyID) VALUES (6, 1, 10), (7, 1, 10), (6, 2, 11), (6, 3, 12), (9, 1, 12)")
+        Exec(strFile, "INSERT INTO Children (FamilyID, SortOrder, IndividualID) VALUES (11, 1, 8)")
+        frmMainWindow.GetProband(6)
+        Dim frm As New frmDisconnect
+        frm.Show()
+        frm.lvwRelatives.Items.Cast(Of ListViewItem).First(Function(x) x.Text = "Olle Lund").Selected = True
+        AnsweringYes(Sub() frm.btnRemoveRelation.PerformClick())
+        Assert.AreEqual("10:1,12:2", Scalar(strFile, "SELECT group_concat(FamilyID || ':' || SortOrder) FROM (SELECT * FROM Families WHERE IndividualID = 6 ORDER BY FamilyID)"))
+        frm.Close()
+    End Sub
+
+    <Test>
+    Public Sub MergeDuplicatesKeepsChosenFieldsAndFamilies()
+        AddPerson(strFile, 12, "Carl", "Berg", "M", "1850-04-01")
+        AddPerson(strFile, 13, "Kerstin", "Holm", "F")
+        AddFamily(strFile, 20, 12, 13)
+        Dim frm As New frmMergeDuplicates
+        frm.Show()
+        Assert.AreEqual("Johan Berg (1820-)", frm.txtFather1.Text)
+        Assert.AreEqual("Maja Ek (1822-)", frm.txtMother1.Text)
+        ' What frmSearch does with the person picked as Person 2.
+        frm.lngDuplicate = 12
+        frm.GetInfo(strConn, 12, 2)
+        frm.rbBirthDate2.Checked = True
+        frm.btnMerge.PerformClick()
+        Assert.AreEqual("Karl 1850-04-01", Scalar(strFile, "SELECT FirstName || ' ' || BirthDate FROM Individuals WHERE IndividualID = 3"))
+        Assert.AreEqual(0L, Scalar(strFile, "SELECT COUNT(*) FROM Individuals WHERE IndividualID = 12"))
+        Assert.AreEqual(3L, Scalar(strFile, "SELECT IndividualID FROM Families WHERE FamilyID = 20 AND IndividualID <> 13"))
+    End Sub
+
+    <Test>
+    Public Sub PersonsWithoutConnectionsListAndOpen()
+        Dim frm As New frmSearchPersonsWithoutConnections
+        frm.Show()
+        frm.btnSearch.PerformClick()
+        Assert.AreEqual("Per,Eva", Texts(frm.lvwPersonsWithoutConnections))
+        Assert.AreEqual("Träffar: 2", frm.lblCount.Text)
+        DoubleClick(frm.lvwPersonsWithoutConnections, 1)
+        Assert.AreEqual(7L, frmMainWindow.lngProband)
+        StringAssert.Contains("Eva Lund", frmMainWindow.lblProband.Text)
+    End Sub
+
+    <Test>
+    Public Sub ChangeImageFolderMovesEveryPath()
+        Exec(strFile, "INSERT INTO Images (IndividualID, SortOrder, ImageFile) VALUES (6, 1, 'C:\gamla\a.jpg'), (6, 2, 'C:\gamla\b.jpg'), (7, 1, 'D:\foto\c.png')")
+        Dim frm As New frmChangeImageFolderPath
+        frm.Show()
+        frm.txtFolder.Text = "E:\bilder"
+        Assert.AreEqual("Bildmapp ändrad i databasen.", AnsweringYes(Sub() frm.btnChangePicturesFolder.PerformClick()))
+        Assert.AreEqual("E:\bilder\a.jpg,E:\bilder\b.jpg,E:\bilder\c.png", Scalar(strFile, "SELECT group_concat(ImageFile) FROM (SELECT * FROM Images ORDER BY ImageFile)"))
+        frm.Close()
+    End Sub
+
+    <Test>
+    Public Sub DeletePersonRemovesPersonAndLinksAndShowsFather()
+        Exec(strFile, "INSERT INTO Soldiers (IndividualID, SortOrder, Regiment) VALUES (3, 1, 'Upplands regemente')")
+        Assert.AreEqual("Är du säker på att du vill radera Karl Berg?", AnsweringYes(Sub() frmMainWindow.mnuDelete.PerformClick()))
+        Assert.AreEqual(0L, Scalar(strFile, "SELECT (SELECT COUNT(*) FROM Individuals WHERE IndividualID = 3) + (SELECT COUNT(*) FROM Children WHERE IndividualID = 3) + (SELECT COUNT(*) FROM Families WHERE IndividualID = 3) + (SELECT COUNT(*) FROM Soldiers)"))
+        Assert.AreEqual("4:5", Scalar(strFile, "SELECT CAST(f.IndividualID AS INTEGER) || ':' || CAST(c.IndividualID AS INTEGER) FROM Families f, Children c WHERE f.FamilyID = 2 AND c.FamilyID = 2"))
+        Assert.AreEqual(1L, frmMainWindow.lngProband)
+        StringAssert.Contains("Johan Berg", frmMainWindow.lblProband.Text)
+    End Sub
+End Class
