@@ -11,8 +11,9 @@ Public Class frmChangeImageFolderPath
     End Structure
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
-        Dispose()
+        ' Close before Dispose: under Mono a modal dialog disposed before Close leaves its owner disabled.
         Me.Close()
+        Dispose()
     End Sub
 
     Private Sub btnChangePicturesFolder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnChangePicturesFolder.Click

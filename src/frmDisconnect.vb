@@ -4,8 +4,9 @@ Imports Genealogen.modGeneral
 
 Public Class frmDisconnect
     Private Sub btnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
-        Dispose()
+        ' Close before Dispose: under Mono a modal dialog disposed before Close leaves its owner disabled.
         Me.Close()
+        Dispose()
     End Sub
 
     Private Sub btnRemoveRelation_Click(sender As Object, e As EventArgs) Handles btnRemoveRelation.Click

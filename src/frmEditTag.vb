@@ -8,8 +8,9 @@ Public Class frmEditTag
 
     'Stänger fönstret
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
-        Me.Dispose()
+        ' Close before Dispose: under Mono a modal dialog disposed before Close leaves its owner disabled.
         Me.Close()
+        Me.Dispose()
     End Sub
 
     Private Sub frmEditTag_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -51,7 +52,8 @@ Public Class frmEditTag
         ' With no single selection nothing is saved and the dialog stays open.
         If frmTags.lvwTags.SelectedItems.Count = 1 Then
             EditTag(frmMain.strConn, txtTag.Text, frmTags.lvwTags.SelectedItems(0).Tag)
-            Me.Dispose() : Me.Close()
+            ' Close before Dispose: under Mono a modal dialog disposed before Close leaves its owner disabled.
+            Me.Close() : Me.Dispose()
         End If
     End Sub
 

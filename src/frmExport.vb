@@ -1,7 +1,8 @@
 Public Class frmExport
 
     Private Sub btnClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClose.Click
-        Me.Dispose() : Me.Close()
+        ' Close before Dispose: under Mono a modal dialog disposed before Close leaves its owner disabled.
+        Me.Close() : Me.Dispose()
     End Sub
 
     Private Sub btnExport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnExport.Click

@@ -31,7 +31,8 @@ Public Class frmHelp
                 ' printer and settings.
                 wb.ShowPrintPreviewDialog()
             Case "Exit"
-                Me.Dispose() : Me.Close()
+                ' Close before Dispose: under Mono a modal dialog disposed before Close leaves its owner disabled.
+                Me.Close() : Me.Dispose()
         End Select
     End Sub
 

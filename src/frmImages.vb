@@ -149,8 +149,9 @@ Public Class frmImages
                 End If
 
             Case "Exit"
-                Me.Dispose()
+                ' Close before Dispose: under Mono a modal dialog disposed before Close leaves its owner disabled.
                 Me.Close()
+                Me.Dispose()
         End Select
     End Sub
 

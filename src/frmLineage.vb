@@ -4,8 +4,9 @@ Imports System.Data.OleDb
 Public Class frmLineage
 
     Private Sub btnClose_Click(sender As Object, e As EventArgs) Handles btnClose.Click
-        Dispose()
+        ' Close before Dispose: under Mono a modal dialog disposed before Close leaves its owner disabled.
         Me.Close()
+        Dispose()
     End Sub
 
     Private Sub btnLineage_Click(sender As Object, e As EventArgs) Handles btnLineage.Click

@@ -294,6 +294,8 @@ Partial Public Class frmMain
         Select Case e.ClickedItem.Name
             Case "Edit"
                 lngEdit = CType(lvwFamily.SelectedItems(0).Tag, Long)
+                ' The menu is closed first; left open it would stay up after the dialog.
+                cmsFamily.Close()
                 frmEditPerson.ShowDialog()
                 GetProband(lngProband, True)
             Case "Clone"

@@ -321,6 +321,8 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub frmMain_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
+        ' Mono raises Shown even after Load has closed the form for an update.
+        If bolShutdown Then Exit Sub
         CheckFields()
     End Sub
 #End Region

@@ -15,9 +15,10 @@ Public Class frmMergeDuplicates
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
 
-        Me.Dispose()
-
+        ' Close before Dispose: under Mono a modal dialog disposed before Close leaves its owner disabled.
         Me.Close()
+
+        Me.Dispose()
 
     End Sub
 
@@ -39,9 +40,10 @@ Public Class frmMergeDuplicates
 
         End If
 
-        Me.Dispose()
-
+        ' Close before Dispose: under Mono a modal dialog disposed before Close leaves its owner disabled.
         Me.Close()
+
+        Me.Dispose()
 
     End Sub
 

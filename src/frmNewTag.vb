@@ -3,8 +3,9 @@ Imports System.Data.OleDb
 Public Class frmNewTag
 
     Private Sub btnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
-        Me.Dispose()
+        ' Close before Dispose: under Mono a modal dialog disposed before Close leaves its owner disabled.
         Me.Close()
+        Me.Dispose()
     End Sub
 
     Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click
@@ -14,8 +15,9 @@ Public Class frmNewTag
         If Not TagExist(frmMain.strConn, txtTag.Text) Then
 
             AddTag(frmMain.strConn, txtTag.Text)
-            Me.Dispose()
+            ' Close before Dispose: under Mono a modal dialog disposed before Close leaves its owner disabled.
             Me.Close()
+            Me.Dispose()
 
         Else
 

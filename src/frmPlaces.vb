@@ -7,8 +7,9 @@ Imports System.Data.OleDb
 Public Class frmPlaces
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
-        Me.Dispose()
+        ' Close before Dispose: under Mono a modal dialog disposed before Close leaves its owner disabled.
         Me.Close()
+        Me.Dispose()
     End Sub
 
     ''' <summary>
@@ -100,8 +101,9 @@ Public Class frmPlaces
             ' not the family.
             frmMain.lngProband = CLng(lvwFamilies.SelectedItems.Item(0).Tag)
             frmMain.GetProband(frmMain.lngProband, True)
-            Me.Dispose()
+            ' Close before Dispose: under Mono a modal dialog disposed before Close leaves its owner disabled.
             Me.Close()
+            Me.Dispose()
         End If
     End Sub
 
@@ -109,8 +111,9 @@ Public Class frmPlaces
         If lvwIndividuals.SelectedItems.Count = 1 Then
             frmMain.lngProband = CLng(lvwIndividuals.SelectedItems.Item(0).Tag)
             frmMain.GetProband(frmMain.lngProband, True)
-            Me.Dispose()
+            ' Close before Dispose: under Mono a modal dialog disposed before Close leaves its owner disabled.
             Me.Close()
+            Me.Dispose()
         End If
     End Sub
 

@@ -26,8 +26,9 @@ Public Class frmSettings
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
-        Dispose()
+        ' Close before Dispose: under Mono a modal dialog disposed before Close leaves its owner disabled.
         Close()
+        Dispose()
     End Sub
 
     Private Sub btnFont_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFont.Click
@@ -56,8 +57,9 @@ Public Class frmSettings
         WriteXML(My.Application.Info.DirectoryPath & "\Settings.xml")
         ' Runs after the settings are updated, since it reads every value back from My.Settings.
         SwitchSettings()
-        Dispose()
+        ' Close before Dispose: under Mono a modal dialog disposed before Close leaves its owner disabled.
         Close()
+        Dispose()
     End Sub
 
     Private Sub btnReset_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReset.Click

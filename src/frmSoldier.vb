@@ -116,16 +116,18 @@ Public Class frmSoldier
                 Else
                     UpdateSoldier(frmMain.strConn, frmMain.lngProband, txtRegemente.Text, txtKompani.Text, txtRote.Text, txtRoteNr.Text, txtTitel.Text, txtAntagning.Text, txtAvsked.Text)
                 End If
-                Me.Dispose()
+                ' Close before Dispose: under Mono a modal dialog disposed before Close leaves its owner disabled.
                 Me.Close()
+                Me.Dispose()
             Case "Delete"
                 If MsgBox("Är du säker på att du vill ta bort denna tjänstgöring?", MsgBoxStyle.Question Or MsgBoxStyle.YesNo, "Radera tjänstgöring") = MsgBoxResult.Yes Then
                     ' With no record loaded the index is -1, so SortOrder 0 is passed.
                     DeleteSoldier(frmMain.strConn, frmMain.lngProband, intCurrentSoldier + 1)
                 End If
             Case "Exit"
-                Me.Dispose()
+                ' Close before Dispose: under Mono a modal dialog disposed before Close leaves its owner disabled.
                 Me.Close()
+                Me.Dispose()
         End Select
 
     End Sub

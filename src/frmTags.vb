@@ -77,8 +77,9 @@ Public Class frmTags
                     End If
                 End If
             Case "Exit"
-                Me.Dispose()
+                ' Close before Dispose: under Mono a modal dialog disposed before Close leaves its owner disabled.
                 Me.Close()
+                Me.Dispose()
         End Select
     End Sub
     Private Sub DeleteTag(ByVal strConn As String, ByVal strTagID As String)

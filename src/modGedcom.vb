@@ -1281,13 +1281,13 @@ Module modGedcom
                             cmd.Parameters.Add("@strEngagementPlace", OleDb.OleDbType.VarWChar, Len(strEngagementPlace), "EngagementPlace")
 
                             cmd.Parameters("@ID").Value = intFamilyID
-                            cmd.Parameters("@strMarriageDate").Value = strMarriageDate
-                            cmd.Parameters("@strMarriagePlace").Value = strMarriagePlace
-                            cmd.Parameters("@strMarriageNote").Value = strMarriageNote
-                            cmd.Parameters("@strMarriageBanns").Value = strBanns
-                            cmd.Parameters("@strDivorceDate").Value = strDivorceDate
-                            cmd.Parameters("@strEngagementDate").Value = strEngagementDate
-                            cmd.Parameters("@strEngagementPlace").Value = strEngagementPlace
+                            cmd.Parameters("@strMarriageDate").Value = IIf(Len(strMarriageDate) > 0, strMarriageDate, DBNull.Value)
+                            cmd.Parameters("@strMarriagePlace").Value = IIf(Len(strMarriagePlace) > 0, strMarriagePlace, DBNull.Value)
+                            cmd.Parameters("@strMarriageNote").Value = IIf(Len(strMarriageNote) > 0, strMarriageNote, DBNull.Value)
+                            cmd.Parameters("@strMarriageBanns").Value = IIf(Len(strBanns) > 0, strBanns, DBNull.Value)
+                            cmd.Parameters("@strDivorceDate").Value = IIf(Len(strDivorceDate) > 0, strDivorceDate, DBNull.Value)
+                            cmd.Parameters("@strEngagementDate").Value = IIf(Len(strEngagementDate) > 0, strEngagementDate, DBNull.Value)
+                            cmd.Parameters("@strEngagementPlace").Value = IIf(Len(strEngagementPlace) > 0, strEngagementPlace, DBNull.Value)
                             cmd.ExecuteNonQuery()
 
                         End If
