@@ -37,8 +37,9 @@ Public Class frmAntabell
     Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
 
         modStamtavla.bCancel = True
-        Me.Dispose()
+        ' Close before Dispose: under Mono a modal dialog disposed before Close leaves its owner disabled.
         Me.Close()
+        Me.Dispose()
 
     End Sub
 
@@ -54,8 +55,8 @@ Public Class frmAntabell
         ' Non-numeric text leaves intMaxGen unchanged.
         If IsNumeric(Me.cboMaxGen.Text) Then intMaxGen = CInt(Me.cboMaxGen.Text)
 
-        Me.Dispose()
         Me.Close()
+        Me.Dispose()
 
     End Sub
 

@@ -5,16 +5,17 @@ Public Class frmAntavla
 
     Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
         modStamtavla.bCancel = True
-        Dispose()
+        ' Close before Dispose: under Mono a modal dialog disposed before Close leaves its owner disabled.
         Close()
+        Dispose()
     End Sub
 
     Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
         If IsNumeric(cboMaxGen.Text) Then intMaxGen = CInt(cboMaxGen.Text)
         bolColor = rbColor.Checked
         modStamtavla.bCancel = False
-        Dispose()
         Close()
+        Dispose()
     End Sub
 
     Private Sub frmAntavla_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load

@@ -218,8 +218,9 @@ Partial Public Class frmEditPerson
 
             If conn.State = ConnectionState.Open Then
 
-                Dim strBirthSourceID As String = IIf(Len(txtBirthSource.Text) > 0, GetSourceID(conn, txtBirthSource.Text), "")
-                Dim strDeathSourceID As String = IIf(Len(txtDeathSource.Text) > 0, GetSourceID(conn, txtDeathSource.Text), "")
+                ' If, unlike IIf, calls GetSourceID only for a title, so no empty Sources row is added.
+                Dim strBirthSourceID As String = If(Len(txtBirthSource.Text) > 0, GetSourceID(conn, txtBirthSource.Text), "")
+                Dim strDeathSourceID As String = If(Len(txtDeathSource.Text) > 0, GetSourceID(conn, txtDeathSource.Text), "")
                 Dim strSex As String = ""
 
                 If optMale.Checked Then

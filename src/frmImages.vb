@@ -150,8 +150,8 @@ Public Class frmImages
 
             Case "Exit"
                 ' Close before Dispose: under Mono a modal dialog disposed before Close leaves its owner disabled.
-                Me.Close()
                 Me.Dispose()
+                Me.Close()
         End Select
     End Sub
 

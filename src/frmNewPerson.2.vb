@@ -334,8 +334,8 @@ Partial Public Class frmNewPerson
                 objConn.Open()
                 If objConn.State = ConnectionState.Open Then
                     ' Extract sources
-                    Dim strBirthSourceID As String = IIf(Len(strBirthSource) > 0, GetSourceID(objConn, strBirthSource), "")
-                    Dim strDeathSourceID As String = IIf(Len(strDeathSource) > 0, GetSourceID(objConn, strDeathSource), "")
+                    Dim strBirthSourceID As String = If(Len(strBirthSource) > 0, GetSourceID(objConn, strBirthSource), "")
+                    Dim strDeathSourceID As String = If(Len(strDeathSource) > 0, GetSourceID(objConn, strDeathSource), "")
 
                     ' Format the date in "yyyy-mm-dd" 
                     Dim strBirthDateFormat As String = FormatDateSQL(strBirthDate, True)

@@ -232,7 +232,7 @@ Partial Public Class frmNewPerson
                             Dim strWeddingComment As String = IIf(Len(txtWeddingComment.Text) > 0, "'" & Replace(txtWeddingComment.Text, "'", "''") & "'", "NULL")
                             ' The source is stored as the value returned by GetSourceID, wrapped
                             ' in quotes but not escaped.
-                            Dim strWeddingSource As String = IIf(Len(txtWeddingSource.Text) > 0, "'" & GetSourceID(Conn, txtWeddingSource.Text) & "'", "NULL")
+                            Dim strWeddingSource As String = If(Len(txtWeddingSource.Text) > 0, "'" & GetSourceID(Conn, txtWeddingSource.Text) & "'", "NULL")
                             Dim strEngagementDate As String = FormatDateSQL(txtEngagementDate.Text, False)
                             Dim strEngagementPlace As String = IIf(Len(txtEngagementPlace.Text) > 0, "'" & Replace(txtEngagementPlace.Text, "'", "''") & "'", "NULL")
                             Dim strDivorce As String = FormatDateSQL(txtDivorce.Text, False)

@@ -388,10 +388,10 @@ Public Class frmSoldier
                                 End If
                                 intOrd += 1
                             Loop
-                            ' Stepping forward is enabled only when there is more than one record.
-                            If UBound(arrSoldat) > 0 Then
-                                btnNext.Enabled = True
-                            End If
+                            ' The first record is shown, so stepping back is off and stepping forward is
+                            ' enabled only when there is more than one record (also after a delete).
+                            btnPrevious.Enabled = False
+                            btnNext.Enabled = (UBound(arrSoldat) > 0)
                         Else
                             frmMain.tsInput.Items("Soldier").Image = frmMain.ils16.Images("Soldier")
                         End If

@@ -4,8 +4,9 @@ Public Class frmStamtabell
 
         ' Cancel leaves bCreateFile and bolIncludeText at their earlier values.
         modStamtabell.bCancel = True
-        Dispose()
+        ' Close before Dispose: under Mono a modal dialog disposed before Close leaves its owner disabled.
         Me.Close()
+        Dispose()
 
     End Sub
 
@@ -15,8 +16,8 @@ Public Class frmStamtabell
         modStamtabell.bCancel = False
         modStamtabell.bCreateFile = chkCreateFile.Checked
         modStamtabell.bolIncludeText = chkIncludeDescription.Checked
-        Dispose()
         Me.Close()
+        Dispose()
 
     End Sub
 

@@ -9,8 +9,9 @@ Public Class frmStamtavla
     Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
 
         modStamtavla.bCancel = True
-        Dispose()
+        ' Close before Dispose: under Mono a modal dialog disposed before Close leaves its owner disabled.
         Me.Close()
+        Dispose()
 
     End Sub
 
@@ -22,8 +23,8 @@ Public Class frmStamtavla
         End If
         modStamtavla.bolSaveToFile = chkCreateFile.Checked
         modStamtavla.bCancel = False
-        Dispose()
         Me.Close()
+        Dispose()
 
     End Sub
 

@@ -759,7 +759,8 @@ Module modGedcom
                     strNote = strNote & arrLines(i).Replace("2 CONC ", "").Replace("3 CONC ", "")
                 ElseIf arrElements(1).ToUpper = "CONT" Then
                     If arrLines(i).ToUpper.EndsWith("CONT") = True And Len(arrLines(i)) = 6 Then
-                        strNote = strNote & vbCrLf & vbCrLf
+                        ' A bare CONT is an empty line; the next CONT starts its own line.
+                        strNote = strNote & vbCrLf
                     Else
                         strNote = strNote & vbCrLf & arrLines(i).Replace("2 CONT ", "").Replace("3 CONT ", "")
                     End If

@@ -118,6 +118,21 @@ Public Class DataDialogTests
     End Sub
 
     <Test>
+    Public Sub ImagesExitLeavesMainWindowEnabled()
+        Dim tmr As New Timer With {.Interval = 100}
+        AddHandler tmr.Tick, Sub()
+                                 For Each frm In Application.OpenForms.OfType(Of frmImages)().ToList()
+                                     tmr.Stop()
+                                     ClickItem(frm.tsImages, "Exit")
+                                 Next
+                             End Sub
+        tmr.Start()
+        ClickItem(frmMainWindow.tsInput, "Image")
+        tmr.Dispose()
+        Assert.IsTrue(frmMainWindow.Enabled)
+    End Sub
+
+    <Test>
     Public Sub SoldierStepChangeAddAndDelete()
         Exec(strFile, "INSERT INTO Soldiers (IndividualID, SortOrder, Regiment) VALUES (3, 1, 'Upplands regemente'), (3, 2, 'Västmanlands regemente')")
         Dim frm As New frmSoldier
@@ -134,9 +149,11 @@ Public Class DataDialogTests
         ClickItem(frm.tsSoldier, "Save")
         frm = New frmSoldier
         frm.Show()
+        frm.btnNext.PerformClick()
         AnsweringYes(Sub() ClickItem(frm.tsSoldier, "Delete"))
-        Assert.AreEqual("Västmanlands regemente", frm.txtRegemente.Text)
-        Assert.AreEqual("1 Västmanlands regemente,2 Kalmar regemente", Scalar(strFile, "SELECT group_concat(SortOrder || ' ' || Regiment) FROM (SELECT * FROM Soldiers ORDER BY SortOrder)"))
+        Assert.AreEqual("Upplands regemente", frm.txtRegemente.Text)
+        Assert.IsFalse(frm.btnPrevious.Enabled)
+        Assert.AreEqual("1 Upplands regemente,2 Kalmar regemente", Scalar(strFile, "SELECT group_concat(SortOrder || ' ' || Regiment) FROM (SELECT * FROM Soldiers ORDER BY SortOrder)"))
         frm.Close()
     End Sub
 

@@ -84,7 +84,7 @@ Public Class NewPersonTests
         Assert.AreEqual(1, Count("Individuals WHERE IndividualID = 1 AND FirstName = 'Anna' AND Gender = 'F' AND BirthDate = '1850-03-05'"))
         Assert.AreEqual("1", Scalar(strFile, "SELECT SettingValue FROM Settings WHERE Setting = 'StartUp'"))
         Assert.AreEqual("Piga", Scalar(strFile, "SELECT Description FROM Notes WHERE IndividualID = 1"))
-        Assert.AreEqual(0, Count("Families") + Count("Children"))
+        Assert.AreEqual(0, Count("Families") + Count("Children") + Count("Sources"))
         StringAssert.Contains("Anna Berg", frm.lblProband.Text)
     End Sub
 
