@@ -150,8 +150,8 @@ Public Class frmImages
 
             Case "Exit"
                 ' Close before Dispose: under Mono a modal dialog disposed before Close leaves its owner disabled.
-                Me.Dispose()
                 Me.Close()
+                Me.Dispose()
         End Select
     End Sub
 

@@ -19,20 +19,27 @@ Public Class frmSearch
         SetColumns(lvwRelatives, {"Släktskap", "Förnamn", "Efternamn", "Född", "Födelseort"})
         SetColumns(lvwRelation1, {"Förnamn", "Efternamn", "Född"})
         SetColumns(lvwRelation2, {"Förnamn", "Efternamn", "Född"})
-        SetColumns(lvwRelation, {"Gemensam ana", "Led från person 1", "Led från person 2"})
+        SetColumns(lvwRelation, {"Gemensam ana", "Led från person 1", "Led från person 2"}, 220)
         SetColumns(lvwSoldiers, {"Förnamn", "Efternamn", "Född", "Regemente", "Kompani", "Rote", "Rotenummer", "Titel", "Antagning", "Avsked"})
         lvwRelation.SmallImageList = frmMain.ils16
+        ShowProband()
     End Sub
 
     Private Sub frmSearch_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
         ' The window stays open beside the main window, so the current person may have changed.
+        ShowProband()
+    End Sub
+
+    Private Sub ShowProband()
         lblProband.Text = "Syskon, kusiner, sysslingar, bryllingar och pysslingar till " & GetName(frmMain.strConn, frmMain.lngProband)
     End Sub
 
-    Private Sub SetColumns(ByVal lvw As ListView, ByVal arrColumns As String())
+    Private Sub SetColumns(ByVal lvw As ListView, ByVal arrColumns As String(), Optional ByVal intWidth As Integer = 110)
         With lvw
+            ' Load runs again when the form is shown anew after a modal close.
+            .Columns.Clear()
             For Each strColumn As String In arrColumns
-                .Columns.Add(strColumn, 110)
+                .Columns.Add(strColumn, intWidth)
             Next
             .FullRowSelect = True
             .MultiSelect = False
@@ -49,6 +56,7 @@ Public Class frmSearch
 
     Private Sub btnSearchRelatives_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSearchRelatives.Click
         Cursor = Cursors.WaitCursor
+        ShowProband()
         SearchRelatives(frmMain.strConn, frmMain.lngProband, lvwRelatives)
         lblCountRelatives.Text = "Träffar: " & lvwRelatives.Items.Count.ToString
         Cursor = Cursors.Default
@@ -116,7 +124,7 @@ Public Class frmSearch
             Close()
         Else
             frmMain.GetProband(lngPerson, True)
-            lblProband.Text = "Syskon, kusiner, sysslingar, bryllingar och pysslingar till " & GetName(frmMain.strConn, lngPerson)
+            ShowProband()
         End If
     End Sub
 

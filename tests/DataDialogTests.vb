@@ -119,15 +119,13 @@ Public Class DataDialogTests
 
     <Test>
     Public Sub ImagesExitLeavesMainWindowEnabled()
-        Dim tmr As New Timer With {.Interval = 100}
+        Dim frm As New frmImages
+        Dim tmr As New Timer With {.Interval = 300}
         AddHandler tmr.Tick, Sub()
-                                 For Each frm In Application.OpenForms.OfType(Of frmImages)().ToList()
-                                     tmr.Stop()
-                                     ClickItem(frm.tsImages, "Exit")
-                                 Next
+                                 If frm.Visible Then Run(frm, "tsImages_ItemClicked", frm.tsImages, New ToolStripItemClickedEventArgs(frm.tsImages.Items("Exit")))
                              End Sub
         tmr.Start()
-        ClickItem(frmMainWindow.tsInput, "Image")
+        frm.ShowDialog()
         tmr.Dispose()
         Assert.IsTrue(frmMainWindow.Enabled)
     End Sub

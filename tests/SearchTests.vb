@@ -46,6 +46,7 @@ Public Class SearchTests
             Assert.AreEqual("Syskon=8,Kusin=9,Kusin=10", Tags(frm.lvwRelatives))
         End Using
         Assert.AreEqual(2L, Scalar(strCousins, "SELECT COUNT(*) FROM Cousins WHERE Generation = 2"))
+        File.Delete(strCousins)
     End Sub
 
     <Test>
