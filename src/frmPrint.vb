@@ -982,9 +982,6 @@ Public Class frmPrint
     End Function
 
     ''' <summary>
-    ''' Only the first Notes row is read, and no row gives an empty string.
-    ''' </summary>
-    ''' <summary>
     ''' Leaves strDate empty when the column is NULL or blank, else the stored date with its prefix
     ''' (Cirka, Före, Efter) written before it in lower case.
     ''' </summary>
@@ -998,6 +995,9 @@ Public Class frmPrint
         cbo.Dispose()
     End Sub
 
+    ''' <summary>
+    ''' Only the first Notes row is read, and no row gives an empty string.
+    ''' </summary>
     Private Function GetDescription(ByVal conn As OleDbConnection, ByVal lngPersonnr As Long) As String
         ' A function, which returns the description from the notes
 
