@@ -27,6 +27,8 @@ Public Class frmSources
         ' Reloaded because a merge removes a source row and a new title changes the sort order.
         SaveSource(frmMain.strConn, lvwSources.SelectedItems(0).Tag, txtSource.Text)
         ListSources(frmMain.strConn, lvwSources)
+        ' The reload drops the selection, but Mono raises no SelectedIndexChanged for it.
+        lvwSources_SelectedIndexChanged(lvwSources, EventArgs.Empty)
     End Sub
 
     Private Sub frmSources_Closing(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.Closing

@@ -347,6 +347,12 @@ Module modDatabase
                         com.CommandText = "DELETE FROM [Notis] WHERE IndividualID = " & lngPersonnr.ToString
                         intAffected += com.ExecuteNonQuery()
                     End If
+                    ' Delete the person's tags
+                    If TableExists(strConn, "TagsIndividuals") Then
+                        com.CommandText = "DELETE FROM [TagsIndividuals] WHERE IndividualID = ?"
+                        com.Parameters.AddWithValue("@IndividualID", lngPersonnr)
+                        intAffected += com.ExecuteNonQuery()
+                    End If
                     com.Dispose()
                     conn.Close()
                 End If

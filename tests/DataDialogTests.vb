@@ -3,8 +3,8 @@ Imports System.Reflection
 ''' <summary>
 ''' The data dialogs of the main window on a family: Johan Berg (1) and Maja Ek (2) with son Karl
 ''' Berg (3, the start person), Karl married to Anna Dal (4) with daughter Lisa (5), and Per (6) and
-''' Eva Lund (7) without connections. Steps that end in a message box call the form's own function
-''' behind it.
+''' Eva Lund (7) without connections. Message boxes are answered Yes; where a file dialog or a
+''' nested modal loop stands in the way, the form's own function behind it is called.
 ''' </summary>
 <TestFixture, Apartment(System.Threading.ApartmentState.STA)>
 Public Class DataDialogTests
@@ -43,7 +43,7 @@ Public Class DataDialogTests
         CloseMainWindow()
     End Sub
 
-    ''' <summary>Calls a form's own private function, as its handler would after the message box.</summary>
+    ''' <summary>Calls a form's own private function, as its handler does.</summary>
     Private Function Run(obj As Object, strName As String, ParamArray args() As Object) As Object
         Return obj.GetType().GetMethod(strName, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(obj, args)
     End Function
@@ -205,6 +205,7 @@ Public Class DataDialogTests
         frm.txtSource.Text = "Husförhörslängd"
         frm.btnSave.PerformClick()
         Assert.AreEqual("Husförhörslängd", Scalar(strFile, "SELECT Title FROM Sources WHERE ID = 1"))
+        Assert.IsFalse(frm.btnSave.Enabled)
         ' A title that another source has merges the two.
         frm.lvwSources.Items(2).Selected = True
         frm.txtSource.Text = "Husförhörslängd"
@@ -330,8 +331,9 @@ Public Class DataDialogTests
     <Test>
     Public Sub DeletePersonRemovesPersonAndLinksAndShowsFather()
         Exec(strFile, "INSERT INTO Soldiers (IndividualID, SortOrder, Regiment) VALUES (3, 1, 'Upplands regemente')")
+        Exec(strFile, "INSERT INTO TagsIndividuals (TagID, IndividualID) VALUES (1, 3)")
         Assert.AreEqual("Är du säker på att du vill radera Karl Berg?", AnsweringYes(Sub() frmMainWindow.mnuDelete.PerformClick()))
-        Assert.AreEqual(0L, Scalar(strFile, "SELECT (SELECT COUNT(*) FROM Individuals WHERE IndividualID = 3) + (SELECT COUNT(*) FROM Children WHERE IndividualID = 3) + (SELECT COUNT(*) FROM Families WHERE IndividualID = 3) + (SELECT COUNT(*) FROM Soldiers)"))
+        Assert.AreEqual(0L, Scalar(strFile, "SELECT (SELECT COUNT(*) FROM Individuals WHERE IndividualID = 3) + (SELECT COUNT(*) FROM Children WHERE IndividualID = 3) + (SELECT COUNT(*) FROM Families WHERE IndividualID = 3) + (SELECT COUNT(*) FROM Soldiers) + (SELECT COUNT(*) FROM TagsIndividuals)"))
         Assert.AreEqual("4:5", Scalar(strFile, "SELECT CAST(f.IndividualID AS INTEGER) || ':' || CAST(c.IndividualID AS INTEGER) FROM Families f, Children c WHERE f.FamilyID = 2 AND c.FamilyID = 2"))
         Assert.AreEqual(1L, frmMainWindow.lngProband)
         StringAssert.Contains("Johan Berg", frmMainWindow.lblProband.Text)
