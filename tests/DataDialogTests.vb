@@ -48,36 +48,8 @@ Public Class DataDialogTests
         Return obj.GetType().GetMethod(strName, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(obj, args)
     End Function
 
-    ''' <summary>Clicks a toolbar item the way the mouse does, so the strip's ItemClicked runs.</summary>
-    Private Shared Sub ClickItem(ts As ToolStrip, strName As String)
-        Dim r As Rectangle = ts.Items(strName).Bounds
-        For Each strEvent In {"OnMouseMove", "OnMouseDown", "OnMouseUp"}
-            Dim btn As MouseButtons = If(strEvent = "OnMouseMove", MouseButtons.None, MouseButtons.Left)
-            GetType(ToolStrip).GetMethod(strEvent, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ts, {New MouseEventArgs(btn, 1, r.Left + r.Width \ 2, r.Top + r.Height \ 2, 0)})
-        Next
-        Application.DoEvents()
-    End Sub
-
-    ''' <summary>Runs act, answering each message box it shows with Yes (OK when it asks nothing); returns their texts.</summary>
     Private Shared Function AnsweringYes(act As Action) As String
-        Dim lstTexts As New List(Of String)
-        Dim tmr As New Timer With {.Interval = 50}
-        AddHandler tmr.Tick, Sub()
-                                 For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                     If f.GetType().Name = "MessageBoxForm" AndAlso f.DialogResult = DialogResult.None Then
-                                         Dim strText As String = CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))
-                                         lstTexts.Add(strText)
-                                         f.DialogResult = If(strText.EndsWith("?"), DialogResult.Yes, DialogResult.OK)
-                                     End If
-                                 Next
-                             End Sub
-        tmr.Start()
-        Try
-            act()
-        Finally
-            tmr.Dispose()
-        End Try
-        Return String.Join("|", lstTexts)
+        Return String.Join("|", Answering(DialogResult.Yes, act))
     End Function
 
     Private Function Texts(lvw As ListView) As String

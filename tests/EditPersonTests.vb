@@ -4,16 +4,6 @@
 <TestFixture, Apartment(System.Threading.ApartmentState.STA)>
 Public Class EditPersonTests
 
-    ''' <summary>Clicks a toolbar item the way the mouse does, so the strip's ItemClicked runs.</summary>
-    Private Shared Sub ClickItem(ts As ToolStrip, strName As String)
-        Dim r As Rectangle = ts.Items(strName).Bounds
-        For Each strEvent In {"OnMouseMove", "OnMouseDown", "OnMouseUp"}
-            Dim btn As MouseButtons = If(strEvent = "OnMouseMove", MouseButtons.None, MouseButtons.Left)
-            GetType(ToolStrip).GetMethod(strEvent, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(ts, {New MouseEventArgs(btn, 1, r.Left + r.Width \ 2, r.Top + r.Height \ 2, 0)})
-        Next
-        Application.DoEvents()
-    End Sub
-
     <Test>
     Public Sub EditKeepsDatePrefixNoteAndTagsAndRefreshesMainWindow()
         Dim strFile As String = NewDatabase()

@@ -35,37 +35,6 @@ Public Class NewPersonTests
         End Get
     End Property
 
-    ''' <summary>Clicks a toolbar item the way the mouse does, so the strip's ItemClicked runs (only for an enabled item).</summary>
-    Private Shared Sub ClickItem(ts As ToolStrip, strName As String)
-        Dim r As Rectangle = ts.Items(strName).Bounds
-        For Each strEvent In {"OnMouseMove", "OnMouseDown", "OnMouseUp"}
-            Dim btn As MouseButtons = If(strEvent = "OnMouseMove", MouseButtons.None, MouseButtons.Left)
-            GetType(ToolStrip).GetMethod(strEvent, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ts, {New MouseEventArgs(btn, 1, r.Left + r.Width \ 2, r.Top + r.Height \ 2, 0)})
-        Next
-        Application.DoEvents()
-    End Sub
-
-    ''' <summary>Runs act, answering every message box it shows with the given button; returns their texts.</summary>
-    Private Shared Function Answering(answer As DialogResult, act As Action) As List(Of String)
-        Dim lstTexts As New List(Of String)
-        Dim tmr As New Timer With {.Interval = 50}
-        AddHandler tmr.Tick, Sub()
-                                 For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                     If f.GetType().Name = "MessageBoxForm" AndAlso f.DialogResult = DialogResult.None Then
-                                         lstTexts.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
-                                         f.DialogResult = answer
-                                     End If
-                                 Next
-                             End Sub
-        tmr.Start()
-        Try
-            act()
-        Finally
-            tmr.Dispose()
-        End Try
-        Return lstTexts
-    End Function
-
     Private Function Count(strSql As String, ParamArray values() As Object) As Integer
         Return CInt(Scalar(strFile, "SELECT COUNT(*) FROM " & strSql, values))
     End Function

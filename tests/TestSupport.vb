@@ -1,4 +1,5 @@
 Imports Mono.Data.Sqlite
+Imports System.Reflection
 
 ' The program reads and writes dates with Swedish regional settings (month names, IsDate).
 <Assembly: SetCulture("sv-SE")>
@@ -85,4 +86,36 @@ Friend Module TestSupport
         Global.Genealogen.My.MyProject.Forms.frmMain = Nothing
         Application.DoEvents()
     End Sub
+
+    ''' <summary>Clicks a toolbar item the way the mouse does, so the strip's ItemClicked runs (only for an enabled item).</summary>
+    Friend Sub ClickItem(ts As ToolStrip, strName As String)
+        Dim r As Rectangle = ts.Items(strName).Bounds
+        For Each strEvent In {"OnMouseMove", "OnMouseDown", "OnMouseUp"}
+            Dim btn As MouseButtons = If(strEvent = "OnMouseMove", MouseButtons.None, MouseButtons.Left)
+            GetType(ToolStrip).GetMethod(strEvent, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ts, {New MouseEventArgs(btn, 1, r.Left + r.Width \ 2, r.Top + r.Height \ 2, 0)})
+        Next
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Runs act, answering each question (a text ending in "?") with the given button and any other message with OK; returns their texts.</summary>
+    Friend Function Answering(answer As DialogResult, act As Action) As List(Of String)
+        Dim lstTexts As New List(Of String)
+        Dim tmr As New Timer With {.Interval = 50}
+        AddHandler tmr.Tick, Sub()
+                                 For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                     If f.GetType().Name = "MessageBoxForm" AndAlso f.DialogResult = DialogResult.None Then
+                                         Dim strText As String = CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))
+                                         lstTexts.Add(strText)
+                                         f.DialogResult = If(strText.EndsWith("?"), answer, DialogResult.OK)
+                                     End If
+                                 Next
+                             End Sub
+        tmr.Start()
+        Try
+            act()
+        Finally
+            tmr.Dispose()
+        End Try
+        Return lstTexts
+    End Function
 End Module
