@@ -275,7 +275,7 @@ Module modAntabell
         Dim sReturn As String = ""
 
         If Not rowPerson Is Nothing Then
-            If Not IsDBNull(rowPerson("FirstName")) Then sReturn = FormatFirstname(rowPerson("FirstName").ToString)
+            If Not IsDBNull(rowPerson("FirstName")) Then sReturn = modStamtabell.FormatFirstname(rowPerson("FirstName").ToString)
             If Not IsDBNull(rowPerson("LastName")) Then sReturn = Trim(sReturn & " " & rowPerson("LastName").ToString)
         End If
         If Len(sReturn) = 0 Then sReturn = "NN"
@@ -438,32 +438,6 @@ Module modAntabell
 
         WriteHTML(Application.StartupPath & "\ansedlar\" & lngPerson.ToString & ".html", strBuffer)
     End Sub
-
-    ''' <summary>
-    ''' Same rule as in modStamtabell: keeps the word marked with "*", or the whole name when there
-    ''' is no star.
-    ''' </summary>
-    Private Function FormatFirstname(ByVal sName As String) As String
-        Dim intPos As Integer
-        Dim i As Integer
-
-        intPos = InStr(1, sName, "*")
-        If intPos > 0 Then
-            Dim intFirst As Integer
-
-            intFirst = 1
-            For i = intPos To 1 Step -1
-                If Mid(sName, i, 1) = " " Then
-                    intFirst = i + 1
-                    Exit For
-                End If
-            Next i
-
-            FormatFirstname = Mid(sName, intFirst, intPos - intFirst)
-        Else
-            FormatFirstname = sName
-        End If
-    End Function
 
     ''' <summary>
     ''' Creates the folder when missing and replaces any earlier file, as the stamtavla does.

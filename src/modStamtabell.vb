@@ -287,7 +287,7 @@ Module modStamtabell
     ''' Maria" gives "Anna". A name without "*" is returned whole, and a leading "*" gives an empty
     ''' string.
     ''' </summary>
-    Private Function FormatFirstname(ByVal sName As String) As String
+    Friend Function FormatFirstname(ByVal sName As String) As String
         Dim intPos As Integer
         Dim i As Integer
 
