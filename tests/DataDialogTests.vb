@@ -43,11 +43,6 @@ Public Class DataDialogTests
         CloseMainWindow()
     End Sub
 
-    ''' <summary>Calls a form's own private function, as its handler does.</summary>
-    Private Function Run(obj As Object, strName As String, ParamArray args() As Object) As Object
-        Return obj.GetType().GetMethod(strName, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(obj, args)
-    End Function
-
     Private Shared Function AnsweringYes(act As Action) As String
         Return String.Join("|", Answering(DialogResult.Yes, act))
     End Function

@@ -90,10 +90,7 @@ Public Class DatabaseTests
         AddPerson(strFile, 3, "Erik", "Berg", "M", "1880")
         AddPerson(strFile, 4, "Lisa", "Berg", "F", "1882")
         AddFamily(strFile, 5, 1, 2, 4, 3)
-        SetStartPerson(strFile, 1)
-        modXML.WriteXML(Global.Genealogen.My.MyProject.Application.Info.DirectoryPath & "\Settings.xml")
-        Settings.Database = ""
-        Dim frm As frmMain = StartMainWindow()
+        Dim frm As frmMain = StartMainWindow(strFile, 1)
         Try
             Assert.AreEqual("Maja Ek=2,Lisa Berg=4,Erik Berg=3",
                 String.Join(",", frm.lvwFamily.Items.Cast(Of ListViewItem).Select(Function(x) x.Text.Trim & "=" & x.Tag.ToString)))

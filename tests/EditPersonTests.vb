@@ -8,12 +8,9 @@ Public Class EditPersonTests
     Public Sub EditKeepsDatePrefixNoteAndTagsAndRefreshesMainWindow()
         Dim strFile As String = NewDatabase()
         AddPerson(strFile, 1, "Anna", "Berg", "F", "1850-03-05")
-        SetStartPerson(strFile, 1)
         Exec(strFile, "INSERT INTO Tags (TagID, Description) VALUES (1, 'Uppsala')")
         Exec(strFile, "INSERT INTO TagsIndividuals (TagID, IndividualID) VALUES (1, 1)")
-        modXML.WriteXML(Global.Genealogen.My.MyProject.Application.Info.DirectoryPath & "\Settings.xml")
-        Settings.Database = ""
-        Dim frm As frmMain = StartMainWindow()
+        Dim frm As frmMain = StartMainWindow(strFile, 1)
         Try
             ClickItem(frm.tsInput, "Edit")
             Dim frmEdit As frmEditPerson = Global.Genealogen.My.MyProject.Forms.frmEditPerson

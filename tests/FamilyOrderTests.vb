@@ -19,10 +19,7 @@ Public Class FamilyOrderTests
         AddFamily(strFile, 10, 1, 2, 3, 4)
         AddFamily(strFile, 11, 1, 6)
         Exec(strFile, "UPDATE Families SET SortOrder = 2 WHERE FamilyID = 11 AND IndividualID = 1")
-        SetStartPerson(strFile, 1)
-        modXML.WriteXML(Global.Genealogen.My.MyProject.Application.Info.DirectoryPath & "\Settings.xml")
-        Settings.Database = ""
-        frm = StartMainWindow()
+        frm = StartMainWindow(strFile, 1)
     End Sub
 
     <TearDown>

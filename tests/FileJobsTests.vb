@@ -33,11 +33,6 @@ Public Class FileJobsTests
         Return frm
     End Function
 
-    ''' <summary>Calls a form's own private member, as its handler does after a message box or preview.</summary>
-    Private Function Run(obj As Object, strName As String, ParamArray args() As Object) As Object
-        Return obj.GetType().GetMethod(strName, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(obj, args)
-    End Function
-
     <Test>
     Public Sub RecentFilesAndDatabaseAreKeptInSettingsXml()
         Try

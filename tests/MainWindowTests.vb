@@ -4,10 +4,7 @@ Public Class MainWindowTests
     Public Sub StartShowsStartPersonOfLastDatabase()
         Dim strFile As String = NewDatabase()
         AddPerson(strFile, 1, "Anna", "Berg", "F", "1850-03-05")
-        SetStartPerson(strFile, 1)
-        modXML.WriteXML(Global.Genealogen.My.MyProject.Application.Info.DirectoryPath & "\Settings.xml")
-        Settings.Database = ""
-        Dim frm As frmMain = StartMainWindow()
+        Dim frm As frmMain = StartMainWindow(strFile, 1)
         Try
             StringAssert.Contains("Anna Berg", frm.lblProband.Text)
             Assert.AreEqual(strFile, frm.ssMain.Items(0).Text)

@@ -23,10 +23,7 @@ Public Class NewPersonTests
 
     ''' <summary>Starts the main window on the test database, showing its start person (0 = none).</summary>
     Private Sub StartMain(Optional lngStart As Long = 0)
-        If lngStart > 0 Then SetStartPerson(strFile, lngStart)
-        modXML.WriteXML(Global.Genealogen.My.MyProject.Application.Info.DirectoryPath & "\Settings.xml")
-        Settings.Database = ""
-        frm = StartMainWindow()
+        frm = StartMainWindow(strFile, lngStart)
     End Sub
 
     Private ReadOnly Property NewPerson As frmNewPerson

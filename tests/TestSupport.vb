@@ -81,6 +81,22 @@ Friend Module TestSupport
         Return frm
     End Function
 
+    ''' <summary>
+    ''' Starts the main window on strFile, at lngStart (0 = no start person), through Settings.xml as a
+    ''' real start reads the last database.
+    ''' </summary>
+    Friend Function StartMainWindow(strFile As String, lngStart As Long) As frmMain
+        If lngStart > 0 Then SetStartPerson(strFile, lngStart)
+        modXML.WriteXML(Global.Genealogen.My.MyProject.Application.Info.DirectoryPath & "\Settings.xml")
+        Settings.Database = ""
+        Return StartMainWindow()
+    End Function
+
+    ''' <summary>Calls a form's own private method, as its handler does.</summary>
+    Friend Function Run(obj As Object, strName As String, ParamArray args() As Object) As Object
+        Return obj.GetType().GetMethod(strName, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(obj, args)
+    End Function
+
     Friend Sub CloseMainWindow()
         Global.Genealogen.My.MyProject.Forms.frmMain.Close()
         Global.Genealogen.My.MyProject.Forms.frmMain = Nothing

@@ -33,10 +33,7 @@ Public Class TreeTests
         AddFamily(strFile, 22, 301, 400, 401)
         Exec(strFile, "INSERT INTO Notis (IndividualID, SortOrder, Notis) VALUES (201, 1, 'Yrke: snickare'), (202, 1, 'Titel: fröken'), (202, 2, 'Yrke: sömmerska')")
         Exec(strFile, "INSERT INTO Notes (IndividualID, Description) VALUES (101, 'Flyttade till stan.')")
-        SetStartPerson(strFile, 101)
-        modXML.WriteXML(Global.Genealogen.My.MyProject.Application.Info.DirectoryPath & "\Settings.xml")
-        Settings.Database = ""
-        frm = StartMainWindow()
+        frm = StartMainWindow(strFile, 101)
         frm.tabMain.SelectedIndex = 1
         Application.DoEvents()
     End Sub
