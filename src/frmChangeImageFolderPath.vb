@@ -131,20 +131,19 @@ Public Class frmChangeImageFolderPath
                         i = 0
 
                         While datFunc.Read
-                            intStart = InStrRev(datFunc!ImageFile, "\")
+                            ' Mono: dialogs return "/" paths, so the last "\" or "/" ends the folder.
+                            intStart = Math.Max(InStrRev(datFunc!ImageFile, "\"), InStrRev(datFunc!ImageFile, "/"))
 
-                            ' A path without a backslash is skipped, so that row keeps its old
-                            ' value.
+                            ' A path without a folder is skipped, so that row keeps its old value.
                             If intStart > 0 Then
-                                ' The slice starts at the last backslash and keeps it:
-                                ' "C:\old\a.jpg" gives 7 and "\a.jpg", so folder "D:\bild" then
-                                ' yields "D:\bild\a.jpg".
-                                str = Mid(datFunc!ImageFile, intStart)
+                                ' The file name after the last separator goes into the new folder:
+                                ' "C:\old\a.jpg" and folder "D:\bild" yield "D:\bild\a.jpg".
+                                str = Mid(datFunc!ImageFile, intStart + 1)
                                 ' Grows the array by one for each kept row.
                                 ReDim Preserve tBilder(i)
                                 tBilder(i).lngIndividualID = datFunc!IndividualID
                                 tBilder(i).intSortOrder = datFunc!SortOrder
-                                tBilder(i).strImageFile = strPictureFolder & str
+                                tBilder(i).strImageFile = IO.Path.Combine(strPictureFolder, str)
                                 i += 1
                             End If
                         End While

@@ -396,9 +396,8 @@ Partial Public Class frmMain
                     .Filter = "Databas (*.mdb)|*.mdb"
                     .CheckFileExists = True
                     .InitialDirectory = Application.StartupPath
-                    .ShowDialog()
-
-                    If (Len(.FileName) > 0) Then
+                    ' The reused dialog keeps the last FileName, so only OK counts as a choice.
+                    If (.ShowDialog() = DialogResult.OK And Len(.FileName) > 0) Then
                         If (IsCorrectFormat(.FileName)) Then
                             ' Stores the current proband in the database being left, so reopening
                             ' that database starts at the same person. This must run before

@@ -49,7 +49,10 @@ Public Class frmMergeDuplicates
 
     Private Sub btnPerson2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPerson2.Click
 
-        frmSearch.ShowDialog(Me)
+        ' A new instance: the default one may already be open beside the main window (Find).
+        Using frm As New frmSearch
+            frm.ShowDialog(Me)
+        End Using
 
     End Sub
 

@@ -225,7 +225,7 @@ Partial Public Class frmNewPerson
 
                             ' Dates are put into the statement as FormatDateSQL returns them,
                             ' without quoting here.
-                            Dim strWeddingdate As String = FormatDateSQL(txtWeddingDate.Text, False)
+                            Dim strWeddingdate As String = FormatDateSQL(txtWeddingDate.Text & " " & cboWeddingDate.Text, False)
                             ' Empty text fields become SQL NULL. Others are quoted with single
                             ' quotes doubled, e.g. it's becomes 'it''s'.
                             Dim strWeddingPlace As String = IIf(Len(txtWeddingPlace.Text) > 0, "'" & Replace(txtWeddingPlace.Text, "'", "''") & "'", "NULL")
@@ -233,9 +233,9 @@ Partial Public Class frmNewPerson
                             ' The source is stored as the value returned by GetSourceID, wrapped
                             ' in quotes but not escaped.
                             Dim strWeddingSource As String = If(Len(txtWeddingSource.Text) > 0, "'" & GetSourceID(Conn, txtWeddingSource.Text) & "'", "NULL")
-                            Dim strEngagementDate As String = FormatDateSQL(txtEngagementDate.Text, False)
+                            Dim strEngagementDate As String = FormatDateSQL(txtEngagementDate.Text & " " & cboEngagementDate.Text, False)
                             Dim strEngagementPlace As String = IIf(Len(txtEngagementPlace.Text) > 0, "'" & Replace(txtEngagementPlace.Text, "'", "''") & "'", "NULL")
-                            Dim strDivorce As String = FormatDateSQL(txtDivorce.Text, False)
+                            Dim strDivorce As String = FormatDateSQL(txtDivorce.Text & " " & cboDivorceDate.Text, False)
 
                             SQLCmd.CommandText = "INSERT INTO Marriages (FamilyID, MarriageDate, MarriagePlace, MarriageNote, MarriageSource, DivorceDate, EngagementDate, EngagementPlace) VALUES " &
                                                      "(" & lngDefaultFamilyNumber.ToString & ", " & strWeddingdate & ", " & strWeddingPlace & ", " & strWeddingComment & ", " & strWeddingSource & ", " &

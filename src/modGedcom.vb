@@ -588,6 +588,8 @@ Module modGedcom
                                     End If
                                 End If
                         End Select
+                    Case "CHR" ' Dop
+                        If strLevel2 = "DATE" Then recIndividual.ChrDate = strGedcomLine(2)
                     Case "RESI"
                         If recLine.intLevel = 1 Then
                             Dim recResi As RESIDENCE = GetResidenceFromGedcom(strLines, i + 1)

@@ -258,13 +258,25 @@ Public Class DataDialogTests
         AddPerson(strFile, 12, "Carl", "Berg", "M", "1850-04-01")
         AddPerson(strFile, 13, "Kerstin", "Holm", "F")
         AddFamily(strFile, 20, 12, 13)
+        ' Find stays open beside the main window while the duplicate is searched for.
+        ClickItem(frmMainWindow.tsMain, "Find")
         Dim frm As New frmMergeDuplicates
         frm.Show()
         Assert.AreEqual("Johan Berg (1820-)", frm.txtFather1.Text)
         Assert.AreEqual("Maja Ek (1822-)", frm.txtMother1.Text)
-        ' What frmSearch does with the person picked as Person 2.
-        frm.lngDuplicate = 12
-        frm.GetInfo(strConn, 12, 2)
+        Dim tmr As New Timer With {.Interval = 50}
+        AddHandler tmr.Tick, Sub()
+                                 Dim frmFind As frmSearch = Application.OpenForms.OfType(Of frmSearch).FirstOrDefault(Function(x) x.Modal)
+                                 If frmFind Is Nothing Then Return
+                                 tmr.Stop()
+                                 frmFind.txtFirstName.Text = "Carl"
+                                 frmFind.btnSearchPerson.PerformClick()
+                                 DoubleClick(frmFind.lvwPersons, 0)
+                             End Sub
+        tmr.Start()
+        frm.btnPerson2.PerformClick()
+        tmr.Dispose()
+        Assert.AreEqual(12L, frm.lngDuplicate)
         frm.rbBirthDate2.Checked = True
         frm.btnMerge.PerformClick()
         Assert.AreEqual("Karl 1850-04-01", Scalar(strFile, "SELECT FirstName || ' ' || BirthDate FROM Individuals WHERE IndividualID = 3"))
@@ -286,12 +298,13 @@ Public Class DataDialogTests
 
     <Test>
     Public Sub ChangeImageFolderMovesEveryPath()
-        Exec(strFile, "INSERT INTO Images (IndividualID, SortOrder, ImageFile) VALUES (6, 1, 'C:\gamla\a.jpg'), (6, 2, 'C:\gamla\b.jpg'), (7, 1, 'D:\foto\c.png')")
+        ' Windows rows and a row linked here, as the file dialog returns it.
+        Exec(strFile, "INSERT INTO Images (IndividualID, SortOrder, ImageFile) VALUES (6, 1, 'C:\gamla\a.jpg'), (6, 2, 'C:\gamla\b.jpg'), (7, 1, '/tmp/foto/c.png')")
         Dim frm As New frmChangeImageFolderPath
         frm.Show()
-        frm.txtFolder.Text = "E:\bilder"
+        frm.txtFolder.Text = "/tmp/bilder"
         Assert.AreEqual("Bildmapp ändrad i databasen.", AnsweringYes(Sub() frm.btnChangePicturesFolder.PerformClick()))
-        Assert.AreEqual("E:\bilder\a.jpg,E:\bilder\b.jpg,E:\bilder\c.png", Scalar(strFile, "SELECT group_concat(ImageFile) FROM (SELECT * FROM Images ORDER BY ImageFile)"))
+        Assert.AreEqual("/tmp/bilder/a.jpg,/tmp/bilder/b.jpg,/tmp/bilder/c.png", Scalar(strFile, "SELECT group_concat(ImageFile) FROM (SELECT * FROM Images ORDER BY ImageFile)"))
         frm.Close()
     End Sub
 

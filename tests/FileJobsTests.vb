@@ -55,6 +55,22 @@ Public Class FileJobsTests
     End Sub
 
     <Test>
+    Public Sub OpenDatabaseCancelledKeepsTheOpenOne()
+        Dim strOther As String = FamilyDatabase()
+        Dim strFile As String = FamilyDatabase()
+        Dim frm As frmMain = StartMainWindow(strFile, 3)
+        Try
+            ' The dialog still holds the file chosen in it the time before.
+            frm.ofd.FileName = strOther
+            Answering(DialogResult.Cancel, Sub() ClickItem(frm.tsMain, "Open"))
+            Assert.AreEqual(strFile, frm.ssMain.Items(0).Text)
+            Assert.AreEqual(strFile, Settings.Database)
+        Finally
+            CloseMainWindow()
+        End Try
+    End Sub
+
+    <Test>
     Public Sub OwnLineIsWrittenAndItsChildShownBold()
         Dim strFile As String = FamilyDatabase()
         Dim frm As frmMain = StartAt(strFile, 5)

@@ -6,6 +6,7 @@ Public Class GedcomTests
         AddPerson(strFile, 2, "Karin", "Berg", "F", "1825 Cirka")
         AddPerson(strFile, 3, "Olof", "Berg", "M", "1850-10-03 Före")
         AddFamily(strFile, 1, 1, 2, 3)
+        Exec(strFile, "UPDATE Individuals SET BaptismDate = '1850-10-06' WHERE IndividualID = 3")
         Exec(strFile, "INSERT INTO Notes (IndividualID, Description) VALUES (3, ?)", "Första raden" & vbCrLf & vbCrLf & "Tredje raden")
         Return strFile
     End Function
@@ -27,6 +28,7 @@ Public Class GedcomTests
         Assert.AreEqual("1820-05-01", Scalar(strFile, "SELECT BirthDate FROM Individuals WHERE FirstName = 'Nils'"))
         StringAssert.AreEqualIgnoringCase("1825 cirka", Scalar(strFile, "SELECT BirthDate FROM Individuals WHERE FirstName = 'Karin'"))
         StringAssert.AreEqualIgnoringCase("1850-10-03 före", Scalar(strFile, "SELECT BirthDate FROM Individuals WHERE FirstName = 'Olof'"))
+        Assert.AreEqual("1850-10-06", Scalar(strFile, "SELECT BaptismDate FROM Individuals WHERE FirstName = 'Olof'"))
     End Sub
 
     <Test>

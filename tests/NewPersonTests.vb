@@ -91,13 +91,14 @@ Public Class NewPersonTests
         NewPerson.txtFirstName.Text = "Maria"
         NewPerson.txtLastName.Text = "Lind"
         NewPerson.txtWeddingDate.Text = "1875-06-01"
+        NewPerson.cboWeddingDate.Text = "Cirka"
         NewPerson.txtWeddingPlace.Text = "Uppsala"
         NewPerson.txtWeddingText.Text = "Lysning i kyrkan"
         ClickItem(NewPerson.tsMain, "Save")
 
         Dim intFamily As Integer = CInt(Scalar(strFile, "SELECT FamilyID FROM Families WHERE IndividualID = 2"))
         Assert.AreEqual(1, Count("Families WHERE FamilyID = ? AND IndividualID = 1", intFamily))
-        Assert.AreEqual(1, Count("Marriages WHERE FamilyID = ? AND MarriageDate = '1875-06-01' AND MarriagePlace = 'Uppsala'", intFamily))
+        Assert.AreEqual(1, Count("Marriages WHERE FamilyID = ? AND MarriageDate = '1875-06-01 Cirka' AND MarriagePlace = 'Uppsala'", intFamily))
         Assert.AreEqual("Lysning i kyrkan", Scalar(strFile, "SELECT Description FROM MarriageNotes WHERE FamilyID = ?", intFamily))
         Assert.AreEqual("Maria Lind", frm.lvwFamily.Items(0).Text)
     End Sub

@@ -113,7 +113,7 @@ Friend Module TestSupport
         Application.DoEvents()
     End Sub
 
-    ''' <summary>Runs act, answering each question (a text ending in "?") with the given button and any other message with OK; returns their texts.</summary>
+    ''' <summary>Runs act, answering each question (a text ending in "?") and each file dialog with the given button and any other message with OK; returns the messages' texts.</summary>
     Friend Function Answering(answer As DialogResult, act As Action) As List(Of String)
         Dim lstTexts As New List(Of String)
         Dim tmr As New Timer With {.Interval = 50}
@@ -123,6 +123,8 @@ Friend Module TestSupport
                                          Dim strText As String = CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))
                                          lstTexts.Add(strText)
                                          f.DialogResult = If(strText.EndsWith("?"), answer, DialogResult.OK)
+                                     ElseIf f.GetType().Name = "DialogForm" AndAlso f.Visible Then
+                                         f.DialogResult = answer
                                      End If
                                  Next
                              End Sub
