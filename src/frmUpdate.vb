@@ -47,8 +47,8 @@ Public Class frmUpdate
         Thread.Sleep(1000)
         Dim strLocation As String = My.Settings.UpdateServer & "Släktforskaren.exe"
         Dim strSave As String = IO.Path.GetDirectoryName(Application.ExecutablePath) & "\" & "Släktforskaren.exe"
+        Dim MyWebClient As New WebClient()
         Try
-            Dim MyWebClient As New WebClient()
             If Not File.Exists(strSave) Then
                 lblStatus.Text = "Laddar ner ny version..."
                 Application.DoEvents()
@@ -67,11 +67,14 @@ Public Class frmUpdate
                 Application.DoEvents()
                 Thread.Sleep(1000)
             End If
-            MyWebClient.Dispose()
         Catch ex As HttpListenerException
             lblStatus.Text = ex.Message
         Catch ex As Exception
             lblStatus.Text = ex.Message
+        Finally
+            MyWebClient.Dispose()
         End Try
+        ' Without a new version the backup becomes the program again, so it can still be started.
+        If Not File.Exists(strSave) AndAlso File.Exists(Application.ExecutablePath & ".old") Then File.Move(Application.ExecutablePath & ".old", Application.ExecutablePath)
     End Sub
 End Class

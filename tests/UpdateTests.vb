@@ -37,8 +37,13 @@ Public Class UpdateTests
         Try
             Dim ctx As HttpListenerContext = srv.EndGetContext(ar)
             srv.BeginGetContext(AddressOf Serve, Nothing)
-            Dim b As Byte() = Text.Encoding.ASCII.GetBytes(strServed)
-            ctx.Response.OutputStream.Write(b, 0, b.Length)
+            ' The server has only version.txt: any other file, such as the new exe, is not found.
+            If ctx.Request.Url.AbsolutePath.EndsWith("/version.txt") Then
+                Dim b As Byte() = Text.Encoding.ASCII.GetBytes(strServed)
+                ctx.Response.OutputStream.Write(b, 0, b.Length)
+            Else
+                ctx.Response.StatusCode = 404
+            End If
             ctx.Response.Close()
         Catch ex As Exception
             ' The listener was closed.
@@ -101,6 +106,46 @@ Public Class UpdateTests
                                                             End Sub))
         Assert.IsTrue(frm.bolShutdown)
         Assert.IsTrue(frm.IsDisposed, "the main window is closed")
+    End Sub
+
+    ''' <summary>
+    ''' Yes renames the running exe, here the test runner, so this case runs again in a copy of the
+    ''' runner in a temporary folder; there Yes backs up the copy and the download of the new exe
+    ''' fails, as the server lacks it. The program must still be there to start afterwards.
+    ''' </summary>
+    <Test>
+    Public Sub FailedDownloadPutsTheProgramBack()
+        Dim strCopy As String = Environment.GetEnvironmentVariable("GENEALOGEN_RUNNER_COPY")
+        If strCopy Is Nothing Then
+            strCopy = Path.Combine(Path.GetTempPath(), "runner_" & Guid.NewGuid().ToString("N"))
+            FileIO.FileSystem.CopyDirectory(Path.GetDirectoryName(Application.ExecutablePath), strCopy)
+            Try
+                Dim psi As New Diagnostics.ProcessStartInfo("mono", String.Format("""{0}"" ""{1}"" --noresult --inprocess --workers=1 --where ""test == {2}.FailedDownloadPutsTheProgramBack""",
+                    Path.Combine(strCopy, Path.GetFileName(Application.ExecutablePath)), GetType(UpdateTests).Assembly.Location, GetType(UpdateTests).FullName)) With {
+                    .UseShellExecute = False, .RedirectStandardOutput = True, .WorkingDirectory = strCopy}
+                psi.EnvironmentVariables("GENEALOGEN_RUNNER_COPY") = strCopy
+                Using p As Diagnostics.Process = Diagnostics.Process.Start(psi)
+                    Dim strOutput As String = p.StandardOutput.ReadToEnd()
+                    p.WaitForExit()
+                    Assert.AreEqual(0, p.ExitCode, strOutput)
+                    StringAssert.Contains("Passed: 1,", strOutput)
+                End Using
+            Finally
+                Directory.Delete(strCopy, True)
+            End Try
+            Exit Sub
+        End If
+
+        strServed = HigherVersion()
+        Dim strStatus As String = Nothing
+        StartWithUpdate(Sub(frmU)
+                            frmU.btnYes.PerformClick()
+                            strStatus = frmU.lblStatus.Text
+                            frmU.btnNo.PerformClick()
+                        End Sub)
+        StringAssert.Contains("404", strStatus)
+        Assert.IsTrue(File.Exists(Application.ExecutablePath), "the program is back in place")
+        Assert.IsFalse(File.Exists(Application.ExecutablePath & ".old"))
     End Sub
 
     <Test>
