@@ -112,23 +112,25 @@ Public Class frmAntabell
         If oleConn.State <> ConnectionState.Open Then Exit Sub
 
         ' Each distinct note category is the text before the first colon in Notis, so duplicate
-        ' categories appear only once in the list.
-        sSQL = "SELECT DISTINCT(Left(Notis.[Notis], Instr(1,Notis.[Notis], ':')-1)) FROM Notis"
+        ' categories appear only once in the list. A note without a colon has no category.
+        sSQL = "SELECT DISTINCT(Left(Notis.[Notis], Instr(1,Notis.[Notis], ':')-1)) FROM Notis WHERE Instr(1,Notis.[Notis], ':') > 0"
 
         oleCmd = New OleDbCommand
         oleCmd.Connection = oleConn
         oleCmd.CommandText = sSQL
-        dr = oleCmd.ExecuteReader()
-        If Not dr.IsClosed Then
-            If dr.HasRows Then
-                While dr.Read()
-                    cbo.Items.Add(dr(0))
-                End While
+        Try
+            dr = oleCmd.ExecuteReader()
+            If Not dr.IsClosed Then
+                If dr.HasRows Then
+                    While dr.Read()
+                        cbo.Items.Add(dr(0))
+                    End While
+                End If
+                dr.Close()
             End If
-            dr.Close()
-        End If
-
-        oleConn.Close()
+        Finally
+            oleConn.Close()
+        End Try
 
     End Sub
 

@@ -31,7 +31,7 @@ Public Class TreeTests
         AddFamily(strFile, 20, 101, 200, 201, 202)
         AddFamily(strFile, 21, 201, 300, 301)
         AddFamily(strFile, 22, 301, 400, 401)
-        Exec(strFile, "INSERT INTO Notis (IndividualID, SortOrder, Notis) VALUES (201, 1, 'Yrke: snickare'), (202, 1, 'Titel: fröken'), (202, 2, 'Yrke: sömmerska')")
+        Exec(strFile, "INSERT INTO Notis (IndividualID, SortOrder, Notis) VALUES (201, 1, 'Yrke: snickare'), (202, 1, 'Titel: fröken'), (202, 2, 'Yrke: sömmerska'), (201, 2, 'Flyttade till Amerika')")
         Exec(strFile, "INSERT INTO Notes (IndividualID, Description) VALUES (101, 'Flyttade till stan.')")
         frm = StartMainWindow(strFile, 101)
         frm.tabMain.SelectedIndex = 1
@@ -68,17 +68,21 @@ Public Class TreeTests
 
     <Test>
     Public Sub AntabellWritesNumberedTableAnsedlarAndAntavlorUpToChosenGeneration()
+        Dim lstCategories As New List(Of String)
         ClickAndAnswer(Of frmAntabell)(frm.btnAntabell, Sub(dlg)
                                                              dlg.optStradonitz.Checked = True
                                                              dlg.cboMaxGen.Text = "3"
                                                              dlg.chkCreateAnsedlar.Checked = True
                                                              dlg.chkNotis.Checked = True
+                                                             lstCategories.AddRange(dlg.cboNotis.Items.Cast(Of Object).Select(Function(o) o.ToString))
                                                              dlg.cboNotis.Text = "Yrke"
                                                              dlg.chkCreateAntavlor.Checked = True
                                                              dlg.cboAntalGenerationer.Text = "2"
                                                              dlg.cmdOK.PerformClick()
                                                          End Sub)
 
+        ' The note without a colon has no category; the list offers the others.
+        CollectionAssert.AreEquivalent({"Titel", "Yrke"}, lstCategories)
         Dim strTable As String = ReadReport("antabell", 101)
         StringAssert.Contains("<th colspan=""4"">Generation 3</th></tr>" & vbCrLf & "<tr><td>4</td><td><a href=""../ansedlar/104.html"">Johan Ek</a></td><td>1870-04-04</td>", strTable)
         StringAssert.Contains("<tr><td>7</td><td><a href=""../ansedlar/107.html"">Stina Holm</a>", strTable)
