@@ -34,28 +34,31 @@ Module modDatabase
         Dim bolResult As Boolean = False
         Dim conn As New OleDbConnection(strConn)
 
-        conn.Open()
-        If conn.State = ConnectionState.Open Then
-            Dim tabel As New DataTable
-            ' TOP 1 keeps the read small. Fill still builds the columns from the result schema
-            ' when the table has no rows. The brackets allow table names with spaces.
-            Dim SelectStr As String = "SELECT TOP 1 * FROM [" & strTable & "]"
-            Dim objADP As New OleDbDataAdapter(SelectStr, conn)
+        Try
+            conn.Open()
+            If conn.State = ConnectionState.Open Then
+                Dim tabel As New DataTable
+                ' TOP 1 keeps the read small. Fill still builds the columns from the result schema
+                ' when the table has no rows. The brackets allow table names with spaces.
+                Dim SelectStr As String = "SELECT TOP 1 * FROM [" & strTable & "]"
+                Dim objADP As New OleDbDataAdapter(SelectStr, conn)
 
-            objADP.Fill(tabel)
+                objADP.Fill(tabel)
 
-            If tabel.Columns.IndexOf(strColumn) = -1 Then
-                bolResult = False
-            Else
-                bolResult = True
+                If tabel.Columns.IndexOf(strColumn) = -1 Then
+                    bolResult = False
+                Else
+                    bolResult = True
+                End If
+
+                objADP.Dispose()
+                tabel.Dispose()
+
+                conn.Close()
             End If
-
-            objADP.Dispose()
-            tabel.Dispose()
-
-            conn.Close()
-        End If
-        conn.Dispose()
+        Finally
+            conn.Dispose()
+        End Try
 
         Return bolResult
     End Function
@@ -323,7 +326,7 @@ Module modDatabase
                         ' Remove any record in Families if last to leave and last children leaves home
                         If IsLastChildInFamily(conn, CInt(r(0))) And IsSingleParent(conn, CInt(r(0))) Then
                             com.CommandText = "DELETE FROM Families WHERE FamilyID = " & r(0).ToString
-                            com.ExecuteNonQuery()
+                            intAffected += com.ExecuteNonQuery()
                         End If
                     Next
                     data.Dispose()
@@ -699,10 +702,10 @@ Module modDatabase
 
                 conn.Close()
             End If
-            conn.Dispose()
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Exclamation, "IsCorrectFormat")
         End Try
+        conn.Dispose()
 
         Return bolResult
     End Function

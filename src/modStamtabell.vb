@@ -274,6 +274,7 @@ Module modStamtabell
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Exclamation, "CreateStamtabell")
+            sReturn = ""
         End Try
         conn.Dispose()
 

@@ -294,6 +294,7 @@ Module modStamtavla
                 End If
                 datareader.Close()
             End If
+            cmd.Dispose()
 
         End If
 
