@@ -30,6 +30,8 @@ Public Class frmImages
             ' If the file is missing, the previous picture stays visible, while the path and
             ' caption still change.
             If File.Exists(arrImages(intCurrentImage).strImagePath) Then
+                ' The replaced picture is released, so its file is not kept locked.
+                If pb.Image IsNot Nothing Then pb.Image.Dispose()
                 pb.Image = Image.FromFile(arrImages(intCurrentImage).strImagePath)
             End If
             lblFile.Text = arrImages(intCurrentImage).strImagePath
@@ -48,6 +50,7 @@ Public Class frmImages
 
         If UBound(arrImages) >= intCurrentImage Then
             If File.Exists(arrImages(intCurrentImage).strImagePath) Then
+                If pb.Image IsNot Nothing Then pb.Image.Dispose()
                 pb.Image = Image.FromFile(arrImages(intCurrentImage).strImagePath)
             End If
             lblFile.Text = arrImages(intCurrentImage).strImagePath
@@ -132,16 +135,16 @@ Public Class frmImages
                     ' A cancelled dialog leaves FileName empty, so nothing is linked.
                     If Len(.FileName) > 0 Then
                         Dim strImageText As String = InputBox("Skriv en text till bilden (frivilligt):", "Bildtext")
-                        AddImage(frmMain.strConn, frmMain.lngProband, .FileName, strImageText)
-                        MsgBox("Bilden länkad.", MsgBoxStyle.Information)
+                        If AddImage(frmMain.strConn, frmMain.lngProband, .FileName, strImageText) Then MsgBox("Bilden länkad.", MsgBoxStyle.Information)
                     End If
                 End With
                 diaOpen.Dispose()
 
             Case "Save"
                 SaveImageCaption(frmMain.strConn, frmMain.lngProband, lblFile.Text, txtImageCaption.Text)
-                ' The cached caption is updated too, so paging away and back shows the saved text.
-                arrImages(intCurrentImage).strImageCaption = txtImageCaption.Text
+                ' The cached caption of the shown picture, if any, is updated too, so paging away
+                ' and back shows the saved text.
+                If intCurrentImage >= 0 Then arrImages(intCurrentImage).strImageCaption = txtImageCaption.Text
 
             Case "Delete"
                 If MsgBox("Är du säker på att du vill ta bort kopplingen till bilden?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "Bild") = MsgBoxResult.Yes Then
@@ -155,10 +158,10 @@ Public Class frmImages
         End Select
     End Sub
 
-    ' Fügt ein neues Bild hinzu
-    Private Sub AddImage(ByVal strConn As String, ByVal lngPersonnr As Long, ByVal strImagePath As String, ByVal strImageCaption As String)
+    ' Fügt ein neues Bild hinzu; True when the picture was linked
+    Private Function AddImage(ByVal strConn As String, ByVal lngPersonnr As Long, ByVal strImagePath As String, ByVal strImageCaption As String) As Boolean
 
-        If Len(strConn) = 0 Then Exit Sub
+        If Len(strConn) = 0 Then Exit Function
         Dim conn As New OleDbConnection
         conn.ConnectionString = strConn
         Try
@@ -182,13 +185,14 @@ Public Class frmImages
                 ' The list is reloaded only when exactly one row was inserted. Reloading shows the
                 ' first picture again.
                 If result = 1 Then LoadImages(strConn, lngPersonnr)
+                AddImage = (result = 1)
             End If
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Exclamation, "AddImage")
         End Try
         conn.Dispose()
 
-    End Sub
+    End Function
 
     ' Löscht eine Bild-Verbindung
     Private Sub DeleteImage(ByVal strConn As String, ByVal lngPersonnr As Long, ByVal strImagePath As String)
@@ -284,6 +288,7 @@ Public Class frmImages
 
         If String.IsNullOrEmpty(strConn) Then Exit Sub
 
+        If pb.Image IsNot Nothing Then pb.Image.Dispose()
         pb.Image = Nothing
         lblFile.Text = ""
         txtImageCaption.Text = ""

@@ -68,6 +68,9 @@ Public Class DataDialogTests
         Next
         Dim frm As New frmImages
         frm.Show()
+        ' Save before any picture is linked changes nothing.
+        ClickItem(frm.tsImages, "Save")
+        Assert.AreEqual(0L, Scalar(strFile, "SELECT COUNT(*) FROM Images"))
         ' What the Open button does after the file dialog and the caption box.
         Run(frm, "AddImage", strConn, 3L, arrFiles(0), "Karl som ung")
         Run(frm, "AddImage", strConn, 3L, arrFiles(1), "")
