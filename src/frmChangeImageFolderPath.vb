@@ -17,14 +17,14 @@ Public Class frmChangeImageFolderPath
     End Sub
 
     Private Sub btnChangePicturesFolder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnChangePicturesFolder.Click
-        Dim aBilder() As BILDER = Nothing
+        Dim aBilder() As BILDER = {}
 
         btnChangePicturesFolder.Enabled = False
         ' All rows are read and the reader closed before any update runs, each step on its own
-        ' connection.
-        GetPictureFolder(frmMain.strConn, txtFolder.Text, aBilder)
-        ChangePictureFolder(frmMain.strConn, txtFolder.Text, aBilder)
-        MsgBox("Bildmapp ändrad i databasen.", MsgBoxStyle.Information)
+        ' connection; a failed read changes nothing, and success is shown only when both worked.
+        If GetPictureFolder(frmMain.strConn, txtFolder.Text, aBilder) AndAlso ChangePictureFolder(frmMain.strConn, txtFolder.Text, aBilder) Then
+            MsgBox("Bildmapp ändrad i databasen.", MsgBoxStyle.Information)
+        End If
         btnChangePicturesFolder.Enabled = True
         aBilder = Nothing
     End Sub
@@ -51,13 +51,16 @@ Public Class frmChangeImageFolderPath
         btnChangePicturesFolder.Enabled = (Len(txtFolder.Text) > 0)
     End Sub
 
-    Private Sub ChangePictureFolder(ByVal strConn As String, _
+    ''' <summary>
+    ''' Returns True when every row was updated; an error is shown.
+    ''' </summary>
+    Private Function ChangePictureFolder(ByVal strConn As String, _
                                     ByVal strPictureFolder As String, _
-                                    ByRef tBilder() As BILDER)
+                                    ByRef tBilder() As BILDER) As Boolean
         Dim cnFunc As OleDbConnection
         Dim cmdFunc As OleDbCommand
 
-        If Len(strConn) = 0 Then Exit Sub
+        If Len(strConn) = 0 Then Exit Function
 
         cnFunc = New OleDbConnection
         cnFunc.ConnectionString = strConn
@@ -69,8 +72,7 @@ Public Class frmChangeImageFolderPath
 
                 cmdFunc.Connection = cnFunc
 
-                ' If no row was collected tBilder is Nothing, so this loop throws and the Catch
-                ' writes the message to the console.
+                ' If no row was collected tBilder is empty and nothing is updated.
                 For Each B In tBilder
                     cmdFunc.CommandText = "UPDATE [Images] " & _
                                           "SET [ImageFile] = ? " & _
@@ -85,24 +87,25 @@ Public Class frmChangeImageFolderPath
 
                 cmdFunc.Dispose()
                 cnFunc.Close()
+                ChangePictureFolder = True
             End If
         Catch ex As Exception
-            Console.WriteLine(ex.Message)
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "ChangePictureFolder")
         Finally
             ' Also runs after an exception, so a failure part way does not leave the connection
             ' open.
             If cnFunc.State = ConnectionState.Open Then cnFunc.Close()
             cnFunc.Dispose()
         End Try
-    End Sub
+    End Function
 
     ''' <summary>
-    ''' Builds tBilder from every Images row that has a file path; an error is written to the
-    ''' console and keeps what was collected so far.
+    ''' Builds tBilder from every Images row that has a file path and returns True; an error is
+    ''' shown and False returned.
     ''' </summary>
-    Private Sub GetPictureFolder(ByVal strConn As String, _
+    Private Function GetPictureFolder(ByVal strConn As String, _
                                  ByVal strPictureFolder As String, _
-                                 ByRef tBilder() As BILDER)
+                                 ByRef tBilder() As BILDER) As Boolean
         Dim cnFunc As OleDbConnection
         Dim cmdFunc As OleDbCommand
         Dim datFunc As OleDbDataReader
@@ -110,7 +113,7 @@ Public Class frmChangeImageFolderPath
         Dim str As String
         Dim i As Integer
 
-        If Len(strConn) = 0 Then Exit Sub
+        If Len(strConn) = 0 Then Exit Function
         cnFunc = New OleDbConnection
         cnFunc.ConnectionString = strConn
 
@@ -153,12 +156,13 @@ Public Class frmChangeImageFolderPath
 
                 cmdFunc.Dispose()
                 cnFunc.Close()
+                GetPictureFolder = True
             End If
         Catch ex As Exception
-            Console.WriteLine(ex.Message)
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "GetPictureFolder")
         Finally
             If cnFunc.State = ConnectionState.Open Then cnFunc.Close()
             cnFunc.Dispose()
         End Try
-    End Sub
+    End Function
 End Class

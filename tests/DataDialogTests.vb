@@ -312,6 +312,25 @@ Public Class DataDialogTests
     End Sub
 
     <Test>
+    Public Sub ChangeImageFolderThatFailsIsNotReportedDone()
+        Exec(strFile, "INSERT INTO Images (IndividualID, SortOrder, ImageFile) VALUES (6, 1, 'C:\gamla\a.jpg')")
+        Dim frm As New frmChangeImageFolderPath
+        frm.Show()
+        frm.txtFolder.Text = "/tmp/bilder"
+        ' Another program is writing to the database, so the update fails when the wait runs out.
+        Using cn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & strFile), cmd As Mono.Data.Sqlite.SqliteCommand = cn.CreateCommand()
+            cn.Open()
+            cmd.CommandText = "BEGIN IMMEDIATE"
+            cmd.ExecuteNonQuery()
+            Dim lstTexts As List(Of String) = Answering(DialogResult.OK, Sub() frm.btnChangePicturesFolder.PerformClick())
+            Assert.AreEqual(1, lstTexts.Count)
+            Assert.AreNotEqual("Bildmapp ändrad i databasen.", lstTexts(0))
+        End Using
+        Assert.AreEqual("C:\gamla\a.jpg", Scalar(strFile, "SELECT ImageFile FROM Images"))
+        frm.Close()
+    End Sub
+
+    <Test>
     Public Sub DeletePersonRemovesPersonAndLinksAndShowsFather()
         Exec(strFile, "INSERT INTO Soldiers (IndividualID, SortOrder, Regiment) VALUES (3, 1, 'Upplands regemente')")
         Exec(strFile, "INSERT INTO TagsIndividuals (TagID, IndividualID) VALUES (1, 3)")
