@@ -24,9 +24,9 @@ Public Class frmMergeDuplicates
 
     Private Sub btnMerge_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnMerge.Click
 
-        ' Nothing is written unless both the kept record and the duplicate are set; the window
-        ' closes either way.
-        If frmMain.lngProband > 0 AndAlso lngDuplicate > 0 Then
+        ' Nothing is written unless both the kept record and a duplicate other than it are set
+        ' (merging a person into itself would delete it); the window closes either way.
+        If frmMain.lngProband > 0 AndAlso lngDuplicate > 0 AndAlso lngDuplicate <> frmMain.lngProband Then
 
             Dim strFirstname As String = IIf(rbFirstName1.Checked, txtFirstName1.Text, txtFirstName2.Text)
             Dim strLastname As String = IIf(rbLastName1.Checked, txtLastName1.Text, txtLastName2.Text)
@@ -312,6 +312,7 @@ Public Class frmMergeDuplicates
                             Select Case reader("Gender").ToString
                                 Case "M"
                                     lngFather = reader("IndividualID")
+                                    strFatherText = ""
                                     If Not IsDBNull(reader("FirstName")) Then
                                         strFatherText = reader("FirstName").ToString
                                     End If
@@ -339,6 +340,7 @@ Public Class frmMergeDuplicates
                                     strFatherText = strFatherText.Trim
                                 Case "F"
                                     lngMother = reader("IndividualID")
+                                    strMotherText = ""
                                     If Not IsDBNull(reader("FirstName")) Then
                                         strMotherText = reader("FirstName").ToString
                                     End If
@@ -392,8 +394,6 @@ Public Class frmMergeDuplicates
                     command.CommandText = "UPDATE Families SET IndividualID = " & lngPerson1.ToString & " WHERE IndividualID = " & lngPerson2.ToString
                     command.ExecuteNonQuery()
 
-                    DeletePerson(strConn, lngPerson2)
-
                     Dim strTempBirthDate As String = FormatDateSQL(strBirthDate, True)
                     Dim strTempDeathDate As String = FormatDateSQL(strDeathDate, True)
 
@@ -441,6 +441,10 @@ Public Class frmMergeDuplicates
                     End If
                     command.ExecuteNonQuery()
                     command.Dispose()
+
+                    ' The duplicate goes only once the kept record has its values, so a failure
+                    ' above leaves it in place.
+                    DeletePerson(strConn, lngPerson2)
 
                     conn.Close()
 

@@ -288,6 +288,17 @@ Public Class DataDialogTests
     End Sub
 
     <Test>
+    Public Sub MergeDuplicatesWithThePersonItselfKeepsThePerson()
+        Dim frm As New frmMergeDuplicates
+        frm.Show()
+        ' What picking Karl himself in the search does.
+        frm.lngDuplicate = 3
+        frm.GetInfo(strConn, 3, 2)
+        frm.btnMerge.PerformClick()
+        Assert.AreEqual("Karl 1 2", Scalar(strFile, "SELECT FirstName || ' ' || (SELECT FamilyID FROM Children WHERE IndividualID = 3) || ' ' || (SELECT FamilyID FROM Families WHERE IndividualID = 3) FROM Individuals WHERE IndividualID = 3"))
+    End Sub
+
+    <Test>
     Public Sub PersonsWithoutConnectionsListAndOpen()
         Dim frm As New frmSearchPersonsWithoutConnections
         frm.Show()
