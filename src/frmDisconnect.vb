@@ -19,8 +19,8 @@ Public Class frmDisconnect
         If Resultat = MsgBoxResult.Yes Then
             ' The database change must run before the row is removed, because RemoveRelation
             ' counts the parent rows still in lvwRelatives, including the selected one.
-            RemoveRelation(frmMain.strConn, frmMain.lngProband, lvwRelatives.SelectedItems(0))
-            lvwRelatives.SelectedItems(0).Remove()
+            ' The row stays when the change failed.
+            If RemoveRelation(frmMain.strConn, frmMain.lngProband, lvwRelatives.SelectedItems(0)) Then lvwRelatives.SelectedItems(0).Remove()
 
             ' Uppdatera huvudfönstrets uppgifter
             frmMain.GetProband(frmMain.lngProband, True)
@@ -312,14 +312,17 @@ Public Class frmDisconnect
         conn.Dispose()
     End Sub
 
-    Private Sub RemoveRelation(strConn As String, lngProband As Long, ByRef lvwItem As ListViewItem)
+    ''' <summary>
+    ''' Returns True when every statement ran.
+    ''' </summary>
+    Private Function RemoveRelation(strConn As String, lngProband As Long, ByRef lvwItem As ListViewItem) As Boolean
         Dim Marriage As Boolean
 
         Dim conn As OleDbConnection
         Dim comm As OleDbCommand
 
         If Len(strConn) = 0 Then
-            Exit Sub
+            Exit Function
         End If
 
         conn = New OleDbConnection()
@@ -481,11 +484,12 @@ Public Class frmDisconnect
 
                 comm.Dispose()
                 conn.Close()
+                RemoveRelation = True
             End If
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Exclamation, "RemoveRelation")
         End Try
 
         conn.Dispose()
-    End Sub
+    End Function
 End Class

@@ -102,7 +102,7 @@ Public Class frmSearchPersonsWithoutConnections
                     cn.Close()
                 End If
             Catch ex As Exception
-
+                MsgBox(ex.Message, MsgBoxStyle.Exclamation, "SearchPersonsWithoutConnections")
             End Try
             cn.Dispose()
         End If
