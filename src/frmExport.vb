@@ -17,9 +17,9 @@ Public Class frmExport
     Private Sub frmExport_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Me.Text = "Exportera till Gedcom"
-        ' The output path is the database path with ".mdb" replaced by ".ged". For example,
-        ' C:\Släkt\data.mdb gives C:\Släkt\data.ged. The match is case-sensitive.
-        lblOutputFile.Text = My.Settings.Database.Replace(".mdb", ".ged")
+        ' The output path is the database path with its extension, in any case, changed to ".ged".
+        ' For example, C:\Släkt\data.MDB gives C:\Släkt\data.ged.
+        lblOutputFile.Text = System.IO.Path.ChangeExtension(My.Settings.Database, ".ged")
         lblStatus.Text = "Klicka på knappen för att skapa en Gedcom-fil."
 
     End Sub

@@ -74,6 +74,10 @@ Public Class frmImport
                     If File.Exists(strFile) Then
                         If MsgBox(strFile & " finns redan. Vill du skriva över databasen?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, "btnStart_Click") = MsgBoxResult.Yes Then
                             File.Delete(strFile)
+                        Else
+                            ' No keeps the existing database; nothing is imported.
+                            Cursor = Cursors.Default : btnStart.Enabled = True
+                            Exit Sub
                         End If
                     End If
                     CreateDatabase(strFile, 5, True)
@@ -612,7 +616,7 @@ Public Class frmImport
                         cmdCom.Parameters.AddWithValue("@Occupation", rwNote("Yrke").ToString)
                         cmdCom.ExecuteNonQuery()
                         cmdCom.Parameters.Clear()
-                        cmdCom.CommandText = "DELETE FROM Notis WHERE " & strColumn & " LIKE 'Yrke%' AND IndividualID = " & rwNote("IndividualID")
+                        cmdCom.CommandText = "DELETE FROM Notis WHERE " & strColumn & " LIKE 'Yrke:%' AND IndividualID = " & rwNote("IndividualID")
                         cmdCom.ExecuteNonQuery()
                     Next
                     'Org stuff.
@@ -656,7 +660,7 @@ Public Class frmImport
                         cmdCom.Parameters.AddWithValue("@Title", rwNote("Titel").ToString)
                         cmdCom.ExecuteNonQuery()
                         cmdCom.Parameters.Clear()
-                        cmdCom.CommandText = "DELETE FROM Notis WHERE " & strColumn & " LIKE 'Titel%' AND IndividualID = " & rwNote("IndividualID")
+                        cmdCom.CommandText = "DELETE FROM Notis WHERE " & strColumn & " LIKE 'Titel:%' AND IndividualID = " & rwNote("IndividualID")
                         cmdCom.ExecuteNonQuery()
                     Next
                     'Org stuff.
@@ -709,7 +713,7 @@ Public Class frmImport
                 If cnn.State = ConnectionState.Open Then
                     Dim cmdCom As New OleDbCommand
                     cmdCom.Connection = cnn
-                    cmdCom.CommandText = "SELECT Personnr, Switch (ISNULL(Adress) = true And ISNULL(Församling) = true, '', ISNULL(adress) = true AND LEN(församling) > 0, församling, LEN(adress) > 0 AND ISNULL(församling) = true, adress, LEN(adress) > 0 AND LEN(församling) > 0, adress + ', ' & församling, True, '') AS Födelseplats, SWITCH (ISNULL(dödadress) = true AND ISNULL(dödförsamling) = true, '', ISNULL(dödadress) = true AND LEN(dödförsamling) > 0, dödförsamling, LEN(dödadress) > 0 AND ISNULL(dödförsamling) = true, dödadress, LEN(dödadress) > 0 AND LEN(dödförsamling) > 0, dödadress & ', ' + dödförsamling, True, '') AS Dödsplats FROM Personer ORDER BY Personnr"
+                    cmdCom.CommandText = "SELECT Personnr, Switch (ISNULL(Adress) = true And ISNULL(Församling) = true, '', LEN(adress & '') = 0 AND LEN(församling) > 0, församling, LEN(adress) > 0 AND LEN(församling & '') = 0, adress, LEN(adress) > 0 AND LEN(församling) > 0, adress + ', ' & församling, True, '') AS Födelseplats, SWITCH (ISNULL(dödadress) = true AND ISNULL(dödförsamling) = true, '', LEN(dödadress & '') = 0 AND LEN(dödförsamling) > 0, dödförsamling, LEN(dödadress) > 0 AND LEN(dödförsamling & '') = 0, dödadress, LEN(dödadress) > 0 AND LEN(dödförsamling) > 0, dödadress & ', ' + dödförsamling, True, '') AS Dödsplats FROM Personer ORDER BY Personnr"
                     Application.DoEvents()
                     Dim adpTemp As New OleDb.OleDbDataAdapter(cmdCom)
                     adpTemp.Fill(tblTemp)

@@ -50,7 +50,7 @@ Module modImport
                     cat.Tables(strTable).Name = "Hemman"
                     strColumn = GetColumnEndingWith(strConn, "Hemman", "Personnr")
                     If Len(strColumn) > 0 Then
-                        cat.Tables("Hemman").Columns("Ordning").Name = "SortOrder"
+                        If ColumnExist(strConn, "Hemman", "Ordning") Then cat.Tables("Hemman").Columns("Ordning").Name = "SortOrder"
                         cat.Tables("Hemman").Columns(strColumn).Name = "IndividualID"
                     End If
                 End If
