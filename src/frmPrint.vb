@@ -59,9 +59,11 @@ Public Class frmPrint
         End If
         ' Send it to the web browser, then print it
         wb.DocumentText = strHTML
-        ' DocumentText loads asynchronously. Processing pending messages gives the browser a
-        ' chance to load the page before the preview opens.
-        Application.DoEvents()
+        ' DocumentText loads asynchronously. Pending messages are processed until the browser has
+        ' loaded the page, so the preview opens on it. A browser without an engine stays uninitialized.
+        Do
+            Application.DoEvents()
+        Loop While wb.ReadyState > WebBrowserReadyState.Uninitialized And wb.ReadyState < WebBrowserReadyState.Complete
         Me.Cursor = Cursors.Default
         ' Show print preview dialog
         wb.ShowPrintPreviewDialog()
@@ -358,7 +360,7 @@ Public Class frmPrint
 
                 strHTML &= "<body>"
 
-                Dim TABLE() As TABLE = Nothing
+                Dim TABLE(0) As TABLE
                 Dim lngNr As Long = 0
                 Dim counter As Integer = 0
 
@@ -374,7 +376,7 @@ Public Class frmPrint
                         ' Add data to the array
                         lngNr = CLng(rs!IndividualID)
                         ' The proband is table 1 at index 0. If the person is not found, no title
-                        ' is written and lngNr stays 0.
+                        ' is written, lngNr stays 0 and table 1 stays empty.
                         ReDim TABLE(0)
 
                         ' Add title
@@ -513,7 +515,7 @@ Public Class frmPrint
                                         ' number is counter + 1.
                                         marriage &= ", <strong>tabell " & (CDbl(counter.ToString) + 1).ToString & "</strong><br>" & vbCrLf
                                     ElseIf bChildHaveChildren And ch > 0 Then
-                                        marriage &= ", <strong>tabell " & (ch + 1).ToString & "</strong><br>" & vbCrLf
+                                        marriage &= ", <strong>tabell " & ch.ToString & "</strong><br>" & vbCrLf
                                     Else
                                         marriage &= "<br>" & vbCrLf
                                     End If
@@ -522,7 +524,8 @@ Public Class frmPrint
                         Else
                             ' Children to individuals without knowing the other parent
                             Dim lst As List(Of Long) = GetChildrenWithOnlyOneKnownParent(conn, lngNr)
-                            If lst.Count > 0 Then
+                            ' The list holds the children of all such families, so it is written once.
+                            If lst.Count > 0 And Not marriage.Contains("Barn med okänd partner:") Then
 
                                 marriage &= "Barn med okänd partner:<br>" & vbCrLf
 
@@ -547,7 +550,7 @@ Public Class frmPrint
                                     If ch2 And ch = 0 Then
                                         marriage &= ", <strong>tabell " & (CDbl(counter.ToString) + 1).ToString & "</strong><br>" & vbCrLf
                                     ElseIf ch2 And ch > 0 Then
-                                        marriage &= ", <strong>tabell " & (ch + 1).ToString & "</strong><br>" & vbCrLf
+                                        marriage &= ", <strong>tabell " & ch.ToString & "</strong><br>" & vbCrLf
                                     Else
                                         marriage &= "<br>" & vbCrLf
                                     End If
@@ -962,7 +965,7 @@ Public Class frmPrint
             Dim oCmd As New OleDbCommand
             oCmd.Connection = conn
             oCmd.CommandText = "SELECT IndividualID FROM Children WHERE FamilyID IN " & _
-                               "(SELECT FamilyID FROM Families WHERE IndividualID = " & lngPersonnr.ToString & " GROUP BY FamilyID HAVING COUNT(FamilyID) = 1)"
+                               "(SELECT FamilyID FROM Families WHERE FamilyID IN (SELECT FamilyID FROM Families WHERE IndividualID = " & lngPersonnr.ToString & ") GROUP BY FamilyID HAVING COUNT(FamilyID) = 1)"
             Dim rs As OleDbDataReader = oCmd.ExecuteReader
             If Not rs.IsClosed Then
                 If rs.HasRows Then
