@@ -147,9 +147,10 @@ Public Class frmPlaces
 #Region "Methods"
 
     Private Sub CheckFields()
-        ' Clearing the field also enables OK. Saving then sets the place to an empty string
-        ' everywhere, and it drops out of the place list.
-        btnOK.Enabled = txtEditplace.Tag <> txtEditplace.Text
+        ' OK needs a chosen place: Tag holds it, and is empty while none is chosen. Clearing the
+        ' field also enables OK. Saving then sets the place to an empty string everywhere, and it
+        ' drops out of the place list.
+        btnOK.Enabled = Len(txtEditplace.Tag) > 0 AndAlso txtEditplace.Tag <> txtEditplace.Text
     End Sub
 
     ''' <summary>
@@ -352,8 +353,8 @@ Public Class frmPlaces
         'Töm listview
         lvw.Items.Clear()
 
-        ' Errors are not reported. The list keeps the rows read so far, and the count below still
-        ' runs, showing 0 when nothing was read.
+        ' Errors are shown. The list keeps the rows read so far, and the count below still runs,
+        ' showing 0 when nothing was read.
         If Len(strConn) > 0 Then
 
             cn = New OleDbConnection
@@ -395,6 +396,7 @@ Public Class frmPlaces
                         .Close()
                     End If
                 Catch ex As Exception
+                    MsgBox(ex.Message, MsgBoxStyle.Exclamation, "ListPlaces")
                 End Try
             End With
             'Släpp connection
@@ -431,7 +433,7 @@ Public Class frmPlaces
                         'Skapa commandobjektet
                         cmd = New OleDbCommand
                         ' Each UPDATE runs on its own, without a transaction. An error stops the
-                        ' remaining ones and is not reported, so the columns already renamed stay
+                        ' remaining ones and is shown, and the columns already renamed stay
                         ' changed.
                         cmd.Connection = cn
                         'Ny och gammal plats
@@ -462,6 +464,7 @@ Public Class frmPlaces
                         .Close()
                     End If
                 Catch ex As Exception
+                    MsgBox(ex.Message, MsgBoxStyle.Exclamation, "SavePlace")
                 End Try
             End With
             'Släpp connection

@@ -100,21 +100,27 @@ Public Class frmSoldier
                 If bolNewState Then Exit Select
                 bolNewState = True
                 ClearFields()
+                ' The new record goes after the last one, whichever record is shown.
+                If arrSoldat IsNot Nothing Then intCurrentSoldier = UBound(arrSoldat)
                 intCurrentSoldier += 1
                 ' Resizes the array so its upper bound is the new index. The new slot stays empty
                 ' until the person is reloaded.
                 ReDim Preserve arrSoldat(intCurrentSoldier)
                 If UBound(arrSoldat) > 0 Then btnPrevious.Enabled = True
+                btnNext.Enabled = False
             Case "Save"
                 ' A pending new record, or a person with no loaded record, is inserted. Anything
-                ' else updates the row at the current index + 1.
+                ' else updates the row at the current index + 1. When no row was saved the form
+                ' stays open with the typed data.
                 If bolNewState Or intCurrentSoldier = -1 Then
                     If AddSoldier(frmMain.strConn, frmMain.lngProband, txtRegemente.Text, txtKompani.Text, txtRote.Text, txtRoteNr.Text, txtTitel.Text, txtAntagning.Text, txtAvsked.Text) = 1 Then
                         ' The new state is left only when exactly one row was inserted.
                         bolNewState = False
+                    Else
+                        Exit Select
                     End If
                 Else
-                    UpdateSoldier(frmMain.strConn, frmMain.lngProband, txtRegemente.Text, txtKompani.Text, txtRote.Text, txtRoteNr.Text, txtTitel.Text, txtAntagning.Text, txtAvsked.Text)
+                    If UpdateSoldier(frmMain.strConn, frmMain.lngProband, txtRegemente.Text, txtKompani.Text, txtRote.Text, txtRoteNr.Text, txtTitel.Text, txtAntagning.Text, txtAvsked.Text) <> 1 Then Exit Select
                 End If
                 ' Close before Dispose: under Mono a modal dialog disposed before Close leaves its owner disabled.
                 Me.Close()
@@ -347,6 +353,11 @@ Public Class frmSoldier
                     Dim oleDBR As OleDb.OleDbDataReader
                     oleDBR = comm.ExecuteReader
                     If Not oleDBR.IsClosed Then
+                        ' A reload starts afresh: no values or pending new record are kept from
+                        ' before, and with no rows no record is shown and the next Save inserts.
+                        Erase arrSoldat
+                        intCurrentSoldier = -1
+                        bolNewState = False
                         If oleDBR.HasRows Then
                             ' The main form's toolbar icon shows whether this person has any
                             ' service records.
@@ -394,6 +405,7 @@ Public Class frmSoldier
                             btnNext.Enabled = (UBound(arrSoldat) > 0)
                         Else
                             frmMain.tsInput.Items("Soldier").Image = frmMain.ils16.Images("Soldier")
+                            btnNext.Enabled = False
                         End If
                         oleDBR.Close()
                     End If

@@ -11,7 +11,8 @@ Public Class frmSources
                            MsgBoxStyle.Question Or MsgBoxStyle.YesNo, _
                            "Radera källa")
             Case MsgBoxResult.Yes
-                DeleteSource(frmMain.strConn, lvwSources.SelectedItems(0).Tag)
+                ' A failed delete is shown there, and the source stays listed.
+                If Not DeleteSource(frmMain.strConn, lvwSources.SelectedItems(0).Tag) Then Exit Sub
                 lvwSources.Items.Remove(lvwSources.SelectedItems(0))
                 ' Clearing the text fires TextChanged, which leaves Save disabled now that nothing
                 ' is selected.
@@ -156,7 +157,7 @@ Public Class frmSources
                            (txtSource.Text <> lvwSources.SelectedItems(0).Text))
     End Sub
 
-    Private Sub DeleteSource(strConn As String, strSourceID As String)
+    Private Function DeleteSource(strConn As String, strSourceID As String) As Boolean
         If Len(strConn) > 0 Then
             Dim conn As OleDbConnection = New OleDbConnection()
             conn.ConnectionString = strConn
@@ -168,6 +169,7 @@ Public Class frmSources
                     cmd.CommandText = "DELETE FROM Sources WHERE ID = ?"
                     cmd.Parameters.AddWithValue("@ID", CLng(strSourceID))
                     cmd.ExecuteNonQuery()
+                    DeleteSource = True
                     cmd.Dispose()
                     conn.Close()
                 End If
@@ -177,7 +179,7 @@ Public Class frmSources
             conn.Dispose()
         End If
 
-    End Sub
+    End Function
 
     Private Sub ListIndividuals(strConn As String, strSourceID As String, ByRef lvw As ListView)
         ' Cleared first so a failed or empty query leaves no rows from the previously selected
@@ -343,17 +345,18 @@ Public Class frmSources
                     Dim cmd As OleDbCommand = New OleDbCommand
                     cmd.Connection = conn
                     ' A title already used by another source turns the save into a merge instead
-                    ' of a rename.
-                    If SourceExist(conn, strSourceTitle) Then
+                    ' of a rename. Titles match regardless of case, so a title that only changes
+                    ' the case of the source's own title is a rename.
+                    If SourceExist(conn, strSourceTitle) AndAlso GetSourceID(conn, strSourceTitle) <> strID Then
 
                         'Radera nuvalande källa och skriv över ID:n
                         Dim strSourceID As Integer = GetSourceID(conn, strSourceTitle)
                         ' OleDb binds ? markers by position, so NewID must be added before OldID
                         ' to match SET before WHERE in all three UPDATE statements.
-                        cmd.Parameters.AddWithValue("@NewID", CLng(strID))
-                        ' References to the source found under the typed title are moved to the
-                        ' selected source's ID, then that source row is deleted.
-                        cmd.Parameters.AddWithValue("@OldID", strSourceID)
+                        cmd.Parameters.AddWithValue("@NewID", strSourceID)
+                        ' References to the selected source are moved to the source found under the
+                        ' typed title, then the selected source row is deleted.
+                        cmd.Parameters.AddWithValue("@OldID", CLng(strID))
 
                         cmd.CommandText = "UPDATE Individuals SET BirthSource = ? WHERE BirthSource = ?"
                         cmd.ExecuteNonQuery()
@@ -367,7 +370,7 @@ Public Class frmSources
                         ' The DELETE has a single marker; without clearing, NewID would be bound
                         ' to it.
                         cmd.Parameters.Clear()
-                        cmd.Parameters.AddWithValue("@OldID", strSourceID)
+                        cmd.Parameters.AddWithValue("@OldID", CLng(strID))
                         cmd.CommandText = "DELETE FROM Sources WHERE ID = ?"
                         cmd.ExecuteNonQuery()
 

@@ -126,6 +126,37 @@ Public Class DataDialogTests
     End Sub
 
     <Test>
+    Public Sub SoldierNewWhileEarlierRecordShownGoesLast()
+        Exec(strFile, "INSERT INTO Soldiers (IndividualID, SortOrder, Regiment) VALUES (3, 1, 'Upplands regemente'), (3, 2, 'Västmanlands regemente')")
+        Dim frm As New frmSoldier
+        frm.Show()
+        ClickItem(frm.tsSoldier, "New")
+        Assert.IsFalse(frm.btnNext.Enabled)
+        ' Delete on the pending new record deletes no saved one.
+        AnsweringYes(Sub() ClickItem(frm.tsSoldier, "Delete"))
+        Assert.AreEqual(2L, Scalar(strFile, "SELECT COUNT(*) FROM Soldiers"))
+        frm.btnPrevious.PerformClick()
+        Assert.AreEqual("Västmanlands regemente", frm.txtRegemente.Text)
+        frm.Close()
+    End Sub
+
+    <Test>
+    Public Sub SoldierReloadAfterDeleteShowsOnlyTheRowsLeft()
+        Exec(strFile, "INSERT INTO Soldiers (IndividualID, SortOrder, Regiment, Title) VALUES (3, 1, 'Upplands regemente', 'Korpral'), (3, 2, 'Västmanlands regemente', NULL)")
+        Dim frm As New frmSoldier
+        frm.Show()
+        AnsweringYes(Sub() ClickItem(frm.tsSoldier, "Delete"))
+        Assert.AreEqual("Västmanlands regemente", frm.txtRegemente.Text)
+        Assert.AreEqual("", frm.txtTitel.Text)
+        ' With the only record deleted, what is typed next is saved as a new record.
+        AnsweringYes(Sub() ClickItem(frm.tsSoldier, "Delete"))
+        frm.txtRegemente.Text = "Kalmar regemente"
+        ClickItem(frm.tsSoldier, "Save")
+        Assert.AreEqual("1 Kalmar regemente", Scalar(strFile, "SELECT group_concat(SortOrder || ' ' || Regiment) FROM Soldiers"))
+        frm.Close()
+    End Sub
+
+    <Test>
     Public Sub TagsCreateListRenameAndDeleteUnused()
         For Each strTag In {"Släkt", "Gård"}
             Dim frmNew As New frmNewTag
@@ -176,16 +207,28 @@ Public Class DataDialogTests
         frm.btnSave.PerformClick()
         Assert.AreEqual("Husförhörslängd", Scalar(strFile, "SELECT Title FROM Sources WHERE ID = 1"))
         Assert.IsFalse(frm.btnSave.Enabled)
-        ' A title that another source has merges the two.
+        ' A title that another source has merges the selected source into that one.
         frm.lvwSources.Items(2).Selected = True
         frm.txtSource.Text = "Husförhörslängd"
         frm.btnSave.PerformClick()
-        Assert.AreEqual("2,3", Scalar(strFile, "SELECT group_concat(ID) FROM Sources"))
-        Assert.AreEqual(2L, Scalar(strFile, "SELECT COUNT(*) FROM Individuals WHERE BirthSource = 2"))
+        Assert.AreEqual("Bouppteckning,Husförhörslängd", Texts(frm.lvwSources))
+        Assert.AreEqual("1 Husförhörslängd,3 Bouppteckning", Scalar(strFile, "SELECT group_concat(ID || ' ' || Title) FROM (SELECT * FROM Sources ORDER BY ID)"))
+        Assert.AreEqual(1L, Scalar(strFile, "SELECT COUNT(*) FROM Individuals WHERE DeathSource = 1"))
         frm.lvwSources.Items(0).Selected = True
         Assert.IsTrue(frm.btnDelete.Enabled)
         AnsweringYes(Sub() frm.btnDelete.PerformClick())
-        Assert.AreEqual("Kyrkbok", Scalar(strFile, "SELECT group_concat(Title) FROM Sources"))
+        Assert.AreEqual("Husförhörslängd", Scalar(strFile, "SELECT group_concat(Title) FROM Sources"))
+        frm.Close()
+    End Sub
+
+    <Test>
+    Public Sub SourcesRenameChangingOnlyCaseKeepsSource()
+        Dim frm As New frmSources
+        frm.Show()
+        frm.lvwSources.Items(2).Selected = True
+        frm.txtSource.Text = "KYRKBOK"
+        frm.btnSave.PerformClick()
+        Assert.AreEqual("KYRKBOK", Scalar(strFile, "SELECT Title FROM Sources WHERE ID = 2"))
         frm.Close()
     End Sub
 
@@ -204,6 +247,21 @@ Public Class DataDialogTests
         DoubleClick(frm.lvwIndividuals, 0)
         Assert.AreEqual(1L, frmMainWindow.lngProband)
         StringAssert.Contains("Johan Berg", frmMainWindow.lblProband.Text)
+    End Sub
+
+    <Test>
+    Public Sub PlacesOKNeedsAChosenPlaceAndReportsAFailedRename()
+        Exec(strFile, "UPDATE Individuals SET DeathPlace = '' WHERE IndividualID = 3")
+        Dim frm As New frmPlaces
+        frm.Show()
+        frm.txtEditplace.Text = "Enköping"
+        Assert.IsFalse(frm.btnOK.Enabled)
+        frm.btnOK.PerformClick()
+        Assert.AreEqual(0L, Scalar(strFile, "SELECT COUNT(*) FROM Individuals WHERE DeathPlace = 'Enköping'"))
+        ' A rename on a database that cannot be reached says so.
+        Dim strGone As String = Path.Combine(Path.GetTempPath(), "gen_" & Guid.NewGuid().ToString("N") & ".mdb")
+        Assert.AreEqual(1, Answering(DialogResult.OK, Sub() Run(frm, "SavePlace", ConnStr(strGone), "Uppsala", "Upsala")).Count)
+        frm.Close()
     End Sub
 
     <Test>
