@@ -20,9 +20,10 @@ Public Class frmEditTag
 
         'Om exakt en tagg är markerad, hämta information om den
         If frmTags.lvwTags.SelectedItems.Count = 1 Then
-            ' Tag keeps the original text so TextChanged can tell whether anything was edited.
-            txtTag.Text = frmTags.lvwTags.SelectedItems(0).Text
+            ' Tag keeps the original text so TextChanged can tell whether anything was edited. It
+            ' is set before Text so TextChanged sees them equal and OK stays disabled.
             txtTag.Tag = frmTags.lvwTags.SelectedItems(0).Text
+            txtTag.Text = frmTags.lvwTags.SelectedItems(0).Text
         End If
 
     End Sub

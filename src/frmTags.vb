@@ -69,8 +69,9 @@ Public Class frmTags
                 If lvwTags.SelectedItems.Count = 1 Then
                     If Not IsTagUsed(frmMain.strConn, lvwTags.SelectedItems(0).Tag) Then
                         If MsgBox("Är du säker på att du vill radera taggen " & lvwTags.SelectedItems(0).Text & "?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, "Radera tagg") = MsgBoxResult.Yes Then
-                            DeleteTag(frmMain.strConn, lvwTags.SelectedItems(0).Tag.ToString)
-                            lvwTags.Items.Remove(lvwTags.SelectedItems(0))
+                            If DeleteTag(frmMain.strConn, lvwTags.SelectedItems(0).Tag.ToString) Then
+                                lvwTags.Items.Remove(lvwTags.SelectedItems(0))
+                            End If
                         End If
                     Else
                         MsgBox("Taggen går inte att ta bort eftersom den används.", MsgBoxStyle.Information, "Radera tagg")
@@ -82,7 +83,7 @@ Public Class frmTags
                 Me.Dispose()
         End Select
     End Sub
-    Private Sub DeleteTag(ByVal strConn As String, ByVal strTagID As String)
+    Private Function DeleteTag(ByVal strConn As String, ByVal strTagID As String) As Boolean
         If Not String.IsNullOrEmpty(strConn) Then
             Dim objConn As New Data.OleDb.OleDbConnection
             objConn.ConnectionString = strConn
@@ -94,6 +95,7 @@ Public Class frmTags
                     objCmd.CommandText = "DELETE FROM Tags WHERE TagID = ?"
                     objCmd.Parameters.AddWithValue("@TagID", strTagID)
                     objCmd.ExecuteNonQuery()
+                    DeleteTag = True
                     objCmd.Dispose()
                     objConn.Close()
                 End If
@@ -102,7 +104,7 @@ Public Class frmTags
             End Try
             objConn.Dispose()
         End If
-    End Sub
+    End Function
     Private Function IsTagUsed(ByVal strConn As String, ByVal strTagID As String) As Boolean
         IsTagUsed = True
         If Not String.IsNullOrEmpty(strConn) Then

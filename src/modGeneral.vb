@@ -402,8 +402,10 @@ Module modGeneral
                 bmp = My.Resources.Woman16.ToBitmap
         End Select
 
-        ' Names other than the five listed leave bmp as Nothing.
-        Return Convert.ToBase64String(CType(New ImageConverter().ConvertTo(bmp, GetType(Byte())), Byte()))
+        ' Names other than the five listed leave bmp as Nothing. The bitmap is released once
+        ' converted.
+        GetImageString = Convert.ToBase64String(CType(New ImageConverter().ConvertTo(bmp, GetType(Byte())), Byte()))
+        bmp.Dispose()
     End Function
 
     Public Function GetInlineStyle() As String
