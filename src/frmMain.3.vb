@@ -45,6 +45,9 @@ Partial Public Class frmMain
                         dtr.Read()
                         If Not IsDBNull(dtr("ImageFile")) Then
                             Dim img As Image = Image.FromFile(dtr("ImageFile").ToString)
+                            ' The image shown before is released, so its file is not kept open.
+                            If picTemp.Image IsNot Nothing Then picTemp.Image.Dispose()
+                            picTemp.Image = img
                             picTemp.Visible = True
                         End If
                     Else

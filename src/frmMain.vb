@@ -546,8 +546,11 @@ Partial Public Class frmMain
             cmsFamily.Show(MousePosition)
             ' Cloning is offered only for rows shown with the Son or Daughter image key.
             cmsFamily.Items("Clone").Enabled = (lvwFamily.SelectedItems(0).ImageKey = "Son" Or lvwFamily.SelectedItems(0).ImageKey = "Daughter")
+            ' The placeholder row for an unknown parent is no person to edit.
+            cmsFamily.Items("Edit").Enabled = (lvwFamily.SelectedItems(0).Text <> My.Settings.UnknownParent)
         ElseIf e.Button = MouseButtons.Left Then
-            If My.Settings.NavigateDoubleClick = False AndAlso lvwFamily.SelectedItems.Count = 1 Then
+            ' The placeholder row is skipped here too, as in lvwFamily_DoubleClick.
+            If My.Settings.NavigateDoubleClick = False AndAlso lvwFamily.SelectedItems.Count = 1 AndAlso lvwFamily.SelectedItems(0).Text <> My.Settings.UnknownParent Then
                 GetProband(CType(lvwFamily.SelectedItems(0).Tag, Long), True)
             End If
         End If
