@@ -61,7 +61,8 @@ Module modMRU
 
                     Next
                 Else
-                    My.Settings.MRU.Add(strFile)
+                    ' The newest file goes first, as when the list is full.
+                    My.Settings.MRU.Insert(0, strFile)
                 End If
             End If
         End If

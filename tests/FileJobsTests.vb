@@ -48,7 +48,8 @@ Public Class FileJobsTests
             modMRU.GetMRU()
             Assert.AreEqual("e.mdb", Settings.Database)
             Dim frm As frmMain = Global.Genealogen.My.MyProject.Forms.frmMain
-            Assert.AreEqual({"e.mdb", "a.mdb", "b.mdb", "c.mdb"}, {frm.mnuMRU1.Text, frm.mnuMRU2.Text, frm.mnuMRU3.Text, frm.mnuMRU4.Text})
+            ' Newest first; the oldest, a.mdb, has gone.
+            Assert.AreEqual({"e.mdb", "d.mdb", "c.mdb", "b.mdb"}, {frm.mnuMRU1.Text, frm.mnuMRU2.Text, frm.mnuMRU3.Text, frm.mnuMRU4.Text})
         Finally
             Global.Genealogen.My.MyProject.Forms.frmMain = Nothing
         End Try
