@@ -482,13 +482,13 @@ Partial Public Class frmNewPerson
                                             & " år mellan förälder och barn."
                                     End If
 
-                                ElseIf Not String.IsNullOrEmpty(strProbandDeathDate) AndAlso Not String.IsNullOrEmpty(strBirthDateNewPerson) AndAlso
+                                End If
+                                If Not String.IsNullOrEmpty(strProbandDeathDate) AndAlso Not String.IsNullOrEmpty(strBirthDateNewPerson) AndAlso
                                     IsDate(strProbandDeathDate) AndAlso IsDate(strBirthDateNewPerson) Then
 
-                                    ' The death check runs only when the birth comparison could
-                                    ' not be made. A birth in the same month as the death gives 0
-                                    ' and passes; a birth in the next month gives 1 and is
-                                    ' reported.
+                                    ' The death check runs also after the birth comparison. A
+                                    ' birth in the same month as the death gives 0 and passes; a
+                                    ' birth in the next month gives 1 and is reported.
                                     If DateDiff(DateInterval.Month, CDate(strProbandDeathDate), CDate(strBirthDateNewPerson)) > 0 Then
                                         YearCheck = "Barnets födelsedatum är efter förälderns dödsdatum."
                                     End If
@@ -507,7 +507,8 @@ Partial Public Class frmNewPerson
                                         YearCheck = "Det skiljer mindre än " & 16 & " år mellan förälder och barn."
                                     End If
 
-                                ElseIf Not String.IsNullOrEmpty(strProbandBirthDate) AndAlso Not String.IsNullOrEmpty(strDeathDateNewPerson) AndAlso
+                                End If
+                                If Not String.IsNullOrEmpty(strProbandBirthDate) AndAlso Not String.IsNullOrEmpty(strDeathDateNewPerson) AndAlso
                                     IsDate(strProbandBirthDate) AndAlso IsDate(strDeathDateNewPerson) Then
 
                                     'Check that proband is born before death of orginator

@@ -225,6 +225,19 @@ Public Class NewPersonTests
     End Sub
 
     <Test>
+    Public Sub SaveAsksWhenChildIsBornAfterParentsDeath()
+        AddPerson(strFile, 1, "Erik", "Berg", "M", "1850-01-01")
+        Exec(strFile, "UPDATE Individuals SET DeathDate = '1880-01-01' WHERE IndividualID = 1")
+        StartMain(1)
+        Dim lstTexts = SaveAnsweringNo("Son", "Nils", "Berg", "1890-01-01")
+        StringAssert.StartsWith("Barnets födelsedatum är efter förälderns dödsdatum", lstTexts.Single())
+        ' The new father died before the proband was born.
+        lstTexts = SaveAnsweringNo("Father", "Karl", "Berg", "1800-01-01", "1840-01-01")
+        StringAssert.StartsWith("Barnets födelsedatum är efter förälderns dödsdatum", lstTexts.Single())
+        Assert.AreEqual(1, Count("Individuals"))
+    End Sub
+
+    <Test>
     Public Sub SaveRefusesSpouseOfSameSex()
         AddPerson(strFile, 1, "Erik", "Berg", "M", "1850-01-01")
         StartMain(1)
