@@ -33,9 +33,9 @@ Public Class frmSettings
 
     Private Sub btnFont_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFont.Click
         Dim cdlg As New FontDialog
-        cdlg.Font = My.Settings.Font
-        ' The dialog starts from the saved font, not the label's unsaved pick; on Cancel the label
-        ' shows the saved font again.
+        cdlg.Font = lblFont.Font
+        ' The dialog starts from the label's font, so on Cancel the label keeps it, as the colour
+        ' buttons keep theirs.
         cdlg.ShowDialog()
         lblFont.Font = cdlg.Font
         ' For example "Arial 9".

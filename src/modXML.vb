@@ -61,16 +61,19 @@ Module modXML
 
             xmlDoc = New XmlTextReader(sFile)
 
-            Do While (xmlDoc.Read())
-                If xmlDoc.NodeType = XmlNodeType.Element Then
-                    If xmlDoc.Name = sIdentifier Then
-                        sReturn = xmlDoc.ReadInnerXml.ToString
-                        Exit Do
+            ' Finally closes the file also when a malformed file makes Read throw.
+            Try
+                Do While (xmlDoc.Read())
+                    If xmlDoc.NodeType = XmlNodeType.Element Then
+                        If xmlDoc.Name = sIdentifier Then
+                            sReturn = xmlDoc.ReadInnerXml.ToString
+                            Exit Do
+                        End If
                     End If
-                End If
-            Loop
-
-            xmlDoc.Close()
+                Loop
+            Finally
+                xmlDoc.Close()
+            End Try
 
         End If
 
