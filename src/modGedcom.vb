@@ -179,7 +179,7 @@ Module modGedcom
                                 fsObj.WriteLine("1 BIRT")
                                 If IsDBNull(oRdr("BirthDate")) = False Then fsObj.WriteLine("2 DATE " & ConvertDate(oRdr("BirthDate").ToString))
                                 If IsDBNull(oRdr("BirthPlace")) = False Then fsObj.WriteLine("2 PLAC " & oRdr("BirthPlace").ToString)
-                                If IsDBNull(oRdr("BirthComment")) = False Then fsObj.WriteLine("2 NOTE " & oRdr("BirthComment").ToString)
+                                If IsDBNull(oRdr("BirthComment")) = False Then fsObj.WriteLine("2 NOTE " & oRdr("BirthComment").ToString.Replace(vbCrLf, vbCrLf & "3 CONT "))
                                 If IsDBNull(oRdr("s1.Title")) = False Then fsObj.WriteLine("2 SOUR " & oRdr("s1.Title").ToString)
                             End If
 
@@ -206,7 +206,7 @@ Module modGedcom
                                 If IsDBNull(oRdr("DeathDate")) = False Then fsObj.WriteLine("2 DATE " & ConvertDate(oRdr("DeathDate").ToString))
                                 If IsDBNull(oRdr("DeathPlace")) = False Then fsObj.WriteLine("2 PLAC " & oRdr("DeathPlace").ToString)
                                 If IsDBNull(oRdr("DeathCause")) = False Then fsObj.WriteLine("2 CAUS " & oRdr("DeathCause").ToString)
-                                If IsDBNull(oRdr("DeathComment")) = False Then fsObj.WriteLine("2 NOTE " & oRdr("DeathComment").ToString)
+                                If IsDBNull(oRdr("DeathComment")) = False Then fsObj.WriteLine("2 NOTE " & oRdr("DeathComment").ToString.Replace(vbCrLf, vbCrLf & "3 CONT "))
                                 If IsDBNull(oRdr("s2.Title")) = False Then fsObj.WriteLine("2 SOUR " & oRdr("s2.Title").ToString)
                             End If
 
@@ -301,7 +301,8 @@ Module modGedcom
             Return Split(strDate, " ")(1) & " cirka"
         Else
             Dim dtm As Date
-            Date.TryParse(strDate.Replace("January", "Jan").
+            ' A date the culture cannot read is kept as written.
+            If Not Date.TryParse(strDate.Replace("January", "Jan").
                           Replace("February", "Feb").
                           Replace("March", "Mar").Replace("Mars", "Mar").
                           Replace("April", "Apr").
@@ -311,7 +312,7 @@ Module modGedcom
                           Replace("Augusti", "Aug").Replace("August", "Aug").
                           Replace("September", "Sep").Replace("Sept", "Sep").
                           Replace("Oktober", "Okt").Replace("October", "Okt").
-                          Replace("November", "Nov").Replace("December", "Dec"), dtm)
+                          Replace("November", "Nov").Replace("December", "Dec"), dtm) Then Return strDate
             Select Case strDate.Split(New Char() {" "c}).Length
                 Case 3
                     Return dtm.ToString("yyyy-MM-dd")
@@ -350,7 +351,7 @@ Module modGedcom
             End If
 
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "GetChildren")
         End Try
 
         Return arrLines
@@ -383,7 +384,7 @@ Module modGedcom
             End If
 
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "GetFamilies")
         End Try
 
         Return arrLines
@@ -430,6 +431,8 @@ Module modGedcom
                 Case 2
                     strLevel2 = recLine.strTag
                 Case 3
+                    ' A level-3 line (a NOTE's CONT/CONC, read by GetNote, or a TIME or MAP) is no level-2 value.
+                    strLevel2 = ""
 
                 Case 4
 
@@ -534,6 +537,8 @@ Module modGedcom
                 Case 2
                     strLevel2 = recLine.strTag
                 Case 3
+                    ' A level-3 line (a NOTE's CONT/CONC, read by GetNote, or a TIME or MAP) is no level-2 value.
+                    strLevel2 = ""
 
                 Case 4
 
@@ -558,6 +563,11 @@ Module modGedcom
             If bolIndividual = True And intCount > 1 Then
                 Select Case strLevel1.ToUpper
                     Case "NAME"
+                        If recLine.intLevel = 1 AndAlso strGedcomLine IsNot Nothing Then ' The NAME line "Given /Surname/"; GIVN and SURN lines below win
+                            Dim arrName As String() = strGedcomLine(2).Split(New Char() {"/"c})
+                            recIndividual.NameGivn = arrName(0).Trim
+                            If arrName.Length > 1 Then recIndividual.NameSurn = arrName(1).Trim
+                        End If
                         Select Case strLevel2.ToUpper
                             Case "SURN"
                                 recIndividual.NameSurn = strGedcomLine(2)
@@ -626,13 +636,13 @@ Module modGedcom
                         End If
                     Case "OCCU"
                         If IsNothing(strGedcomLine) = False Then
-                            If UBound(strGedcomLine) > 1 Then
+                            If UBound(strGedcomLine) > 1 AndAlso recLine.intLevel = 1 Then ' not its DATE or PLAC
                                 recIndividual.Occu = strGedcomLine(2)
                             End If
                         End If
                     Case "TITL"
                         If IsNothing(strGedcomLine) = False Then
-                            If UBound(strGedcomLine) > 1 Then
+                            If UBound(strGedcomLine) > 1 AndAlso recLine.intLevel = 1 Then ' not its DATE or PLAC
                                 recIndividual.Titl = strGedcomLine(2)
                             End If
                         End If
@@ -683,11 +693,11 @@ Module modGedcom
                             If IsDBNull(oRdr("MarriageNote")) = False Then
                                 intPosition = intPosition + 1
                                 ReDim Preserve arrLines(intPosition)
-                                arrLines(intPosition) = "2 NOTE " & oRdr("MarriageNote")
+                                arrLines(intPosition) = "2 NOTE " & oRdr("MarriageNote").ToString.Replace(vbCrLf, vbCrLf & "3 CONT ")
                             ElseIf IsDBNull(oRdr("Description")) = False Then
                                 intPosition = intPosition + 1
                                 ReDim Preserve arrLines(intPosition)
-                                arrLines(intPosition) = "2 NOTE " & oRdr("Description")
+                                arrLines(intPosition) = "2 NOTE " & oRdr("Description").ToString.Replace(vbCrLf, vbCrLf & "3 CONT ")
                             End If
                             If IsDBNull(oRdr("MarriageSource")) = False Then
                                 intPosition = intPosition + 1
@@ -734,7 +744,7 @@ Module modGedcom
             End If
 
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "GetMarriage")
         End Try
 
         Return arrLines
@@ -756,7 +766,7 @@ Module modGedcom
 
             If UBound(arrElements) > 0 Then
                 If arrElements(1).ToUpper = "NOTE" Then
-                    strNote = strNote & arrLines(i).Replace("1 NOTE ", "").Replace("2 NOTE ", "")
+                    If UBound(arrElements) > 1 Then strNote = strNote & arrLines(i).Replace("1 NOTE ", "").Replace("2 NOTE ", "")
                 ElseIf arrElements(1).ToUpper = "CONC" Then
                     strNote = strNote & arrLines(i).Replace("2 CONC ", "").Replace("3 CONC ", "")
                 ElseIf arrElements(1).ToUpper = "CONT" Then
@@ -1043,7 +1053,7 @@ Module modGedcom
             End If
 
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "GetSpouses")
         End Try
 
         Return arrLines
@@ -1238,7 +1248,7 @@ Module modGedcom
                             Next
                         End If
 
-                        If Len(fam.MarrDate) > 0 Or Len(fam.MarrPlac) > 0 Then
+                        If Len(fam.MarrDate) > 0 Or Len(fam.MarrPlac) > 0 Or Len(fam.MarrNote) > 0 Or Len(fam.DivDate) > 0 Or Len(fam.EngaDate) > 0 Or Len(fam.EngaPlac) > 0 Then
                             Dim strMarriageDate As String = ""
                             Dim strMarriagePlace As String = ""
                             Dim strMarriageNote As String = ""
@@ -1467,7 +1477,7 @@ Module modGedcom
                                         If Not residence.ResiDate Is Nothing Then
                                             If Len(residence.ResiDate) > 0 Then
 
-                                                Dim strResiDate As String = FormatDate(residence.ResiDate)
+                                                Dim strResiDate As String = residence.ResiDate ' FormatDate ran in GetResidenceFromGedcom
 
                                                 cmd.Parameters.Clear()
                                                 cmd.CommandText = "INSERT INTO [Residences] (IndividualID, Residence, ResidenceDate) VALUES (@ID, @ResiPlac, @ResiDate)"
