@@ -2,7 +2,7 @@
 Partial Class frmMain
     Inherits System.Windows.Forms.Form
 
-    ' Dispose and components are declared in frmMain.4.vb.
+    ' Dispose and components are declared in frmMain.FamilyList.vb.
 
     Public Sub New()
         InitializeComponent()
