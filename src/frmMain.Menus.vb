@@ -120,7 +120,7 @@ Partial Public Class frmMain
             ' Clears the browser so no page from the previous database remains.
             wb.DocumentText = ""
         Else
-            MsgBox("Databasen har fel format. Prova att klicka på Arkiv och Importera... för att konvertera databasen.", 64)
+            MsgBox("Databasen har fel format. Prova att klicka på Arkiv och Importera... för att konvertera databasen.", MsgBoxStyle.Information)
         End If
     End Sub
 
@@ -141,7 +141,7 @@ Partial Public Class frmMain
 
             wb.DocumentText = ""
         Else
-            MsgBox("Databasen har fel format. Prova att klicka på Arkiv och Importera... för att konvertera databasen.", 64)
+            MsgBox("Databasen har fel format. Prova att klicka på Arkiv och Importera... för att konvertera databasen.", MsgBoxStyle.Information)
         End If
     End Sub
 
@@ -162,7 +162,7 @@ Partial Public Class frmMain
 
             wb.DocumentText = ""
         Else
-            MsgBox("Databasen har fel format. Prova att klicka på Arkiv och Importera... för att konvertera databasen.", 64)
+            MsgBox("Databasen har fel format. Prova att klicka på Arkiv och Importera... för att konvertera databasen.", MsgBoxStyle.Information)
         End If
     End Sub
 
@@ -183,7 +183,7 @@ Partial Public Class frmMain
 
             wb.DocumentText = ""
         Else
-            MsgBox("Databasen har fel format. Prova att klicka på Arkiv och Importera... för att konvertera databasen.", 64)
+            MsgBox("Databasen har fel format. Prova att klicka på Arkiv och Importera... för att konvertera databasen.", MsgBoxStyle.Information)
         End If
     End Sub
 
@@ -420,7 +420,7 @@ Partial Public Class frmMain
                                 End If
                             End If
                         Else
-                            MsgBox("Databasen har fel format. Prova att klicka på Arkiv och Importera... för att konvertera databasen.", 64)
+                            MsgBox("Databasen har fel format. Prova att klicka på Arkiv och Importera... för att konvertera databasen.", MsgBoxStyle.Information)
                         End If
                     End If
                 End With
@@ -565,7 +565,7 @@ Partial Public Class frmMain
             cmd.ExecuteNonQuery()
             cmd.Dispose()
         Catch ex As Exception
-            MsgBox(ex.Message, 48, "ChangeSortOrderFamilies")
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "ChangeSortOrderFamilies")
         End Try
     End Sub
 
@@ -677,7 +677,7 @@ Partial Public Class frmMain
                 End If
                 conn.Dispose()
             Catch ex As Exception
-                MsgBox(ex.Message, 48, "MoveFamilyRow")
+                MsgBox(ex.Message, MsgBoxStyle.Exclamation, "MoveFamilyRow")
             End Try
 
             ' A family's first row is its spouse; a child is found by its id.
@@ -788,7 +788,7 @@ Partial Public Class frmMain
                     conn.Close()
                 End If
             Catch ex As Exception
-                MsgBox(ex.Message, 48, "GetChild")
+                MsgBox(ex.Message, MsgBoxStyle.Exclamation, "GetChild")
             End Try
             conn.Dispose()
         End If
