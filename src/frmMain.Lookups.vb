@@ -191,11 +191,11 @@ Partial Public Class frmMain
                 ' helpers below share this one connection and leave closing it to this method.
                 If cnTemp.State = ConnectionState.Open Then
                     ' Gå från barnet till att hitta föräldrarna
-                    GetParentsInfo(cnTemp, CLng(lngPersonnr), lblFar, lblMor, lngFar, lngMor)
+                    GetParentsInfo(cnTemp, lngPersonnr, lblFar, lblMor, lngFar, lngMor)
                     ' Gå från far till att hitta föräldrarna
-                    GetParentsInfo(cnTemp, CLng(lngFar), lblFarfar, lblFarmor, lngFarfar, lngFarmor)
+                    GetParentsInfo(cnTemp, lngFar, lblFarfar, lblFarmor, lngFarfar, lngFarmor)
                     ' Gå från mor till att hitta föräldrarna
-                    GetParentsInfo(cnTemp, CLng(lngMor), lblMorfar, lblMormor, lngMorfar, lngMormor)
+                    GetParentsInfo(cnTemp, lngMor, lblMorfar, lblMormor, lngMorfar, lngMormor)
                     GetInfo(cnTemp, lngPersonnr, Förnamn, Efternamn, BirthDate, BirthPlace, DeathDate, DeathPlace, bolHasText)
                     If bolHasText Then
                         tsInput.Items("Edit").Image = ils16.Images.Item("NotepadLight")
@@ -240,7 +240,7 @@ Partial Public Class frmMain
                     ' filled while the panel is shown.
                     pnlSiblings.Visible = (HasSiblings(cnTemp, lngProband) AndAlso My.Settings.ShowSiblings)
                     If pnlSiblings.Visible Then EnumSiblings(cnTemp, cboSiblings, lngProband)
-                    ListFamilies(cnTemp, CLng(lngPersonnr), lvwFamily)
+                    ListFamilies(cnTemp, lngPersonnr, lvwFamily)
                     cnTemp.Close()
                 End If
             Catch ex As Exception
