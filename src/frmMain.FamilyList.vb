@@ -324,9 +324,9 @@ Partial Public Class frmMain
             pic.Height = wb.Height
             ' With VB's "/" the division is floating point, so a 3:2 image gives 1.5 rather than
             ' 1.
-            Dim aspect As Double = CDbl(pic.Image.Width / pic.Image.Height)
+            Dim aspect As Double = pic.Image.Width / pic.Image.Height
 
-            If CDbl(pic.Width / pic.Height) > aspect Then
+            If pic.Width / pic.Height > aspect Then
                 ' Picture is wider than it should be. Limit its width.
                 pic.Width = CInt(aspect * pic.Height)
             Else
