@@ -93,8 +93,8 @@ Partial Public Class frmMain
     End Function
 
     Private Sub ListChildren(ByRef conn As OleDbConnection, ByRef lvw As ListView, ByRef lvwGroup As ListViewGroup, intFamiljenr As Integer)
-        ' State > 0 means any state other than Closed.
-        If conn.State > 0 Then
+        ' Any state other than Closed.
+        If conn.State > ConnectionState.Closed Then
             Dim cmd As New OleDbCommand
             cmd.Connection = conn
             ' Icon maps gender to the image keys "Son" and "Daughter". Any other gender gives
