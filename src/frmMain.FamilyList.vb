@@ -371,12 +371,12 @@ Partial Public Class frmMain
                 Dim lngMakePartnerNr As Long = GetSpouseByFamilyNumber(strConn, lngProband, lviCateg.Tag)
                 Dim intTmpChildCounter As Integer = 0
 
-                For Each family As ListViewItem In lviCateg.Items
+                For Each lvi As ListViewItem In lviCateg.Items
                     ' If no spouse is found (0 or less), the family's items are skipped entirely,
                     ' so no Children rows are written for that family.
                     If lngMakePartnerNr > 0 Then
                         'Se till att vi inte konverterar partnern till ett barn
-                        If Not lngMakePartnerNr.ToString = family.Tag.ToString Then
+                        If Not lngMakePartnerNr.ToString = lvi.Tag.ToString Then
                             'Bygg upp barnlistan
                             intTmpChildCounter += 1
                             Dim dt2 As New DataTable
@@ -387,7 +387,7 @@ Partial Public Class frmMain
                             Dim dr2 As DataRow = dt2.NewRow
                             dr2("FamilyID") = lviCateg.Tag
                             dr2("SortOrder") = intTmpChildCounter
-                            dr2("IndividualID") = family.Tag
+                            dr2("IndividualID") = lvi.Tag
                             dt2.Rows.Add(dr2)
                             tblChild.Add(dt2)
                         End If
@@ -464,10 +464,10 @@ Partial Public Class frmMain
                 Dim lngMakePartnerNr As Long = GetSpouseByFamilyNumber(strConn, lngProband, lviCateg.Tag)
                 Dim intTmpChildCounter As Integer = 0
 
-                For Each family As ListViewItem In lviCateg.Items
+                For Each lvi As ListViewItem In lviCateg.Items
                     If lngMakePartnerNr > 0 Then
                         'Se till att vi inte konverterar partnern till ett barn
-                        If Not lngMakePartnerNr.ToString = family.Tag.ToString Then
+                        If Not lngMakePartnerNr.ToString = lvi.Tag.ToString Then
                             'Bygg upp barnlistan
                             intTmpChildCounter += 1
                             Dim dt2 As New DataTable
@@ -478,7 +478,7 @@ Partial Public Class frmMain
                             Dim dr2 As DataRow = dt2.NewRow
                             dr2("FamilyID") = lviCateg.Tag
                             dr2("SortOrder") = intTmpChildCounter
-                            dr2("IndividualID") = family.Tag
+                            dr2("IndividualID") = lvi.Tag
                             dt2.Rows.Add(dr2)
                             tblChild.Add(dt2)
                         End If
