@@ -29,15 +29,15 @@ Module modXML
 
                     If xmlDoc.NodeType = XmlNodeType.Element Then
                         If xmlDoc.Name = "Author" Then
-                            My.Settings.Author = xmlDoc.ReadInnerXml.ToString
+                            My.Settings.Author = xmlDoc.ReadInnerXml
                         ElseIf xmlDoc.Name = "Database" Then
-                            My.Settings.Database = xmlDoc.ReadInnerXml.ToString
+                            My.Settings.Database = xmlDoc.ReadInnerXml
                         ElseIf xmlDoc.Name = "Intro" Then
-                            My.Settings.Intro = xmlDoc.ReadInnerXml.ToString
+                            My.Settings.Intro = xmlDoc.ReadInnerXml
                         ElseIf xmlDoc.Name.StartsWith("MRU") Then
-                            My.Settings.MRU.Add(xmlDoc.ReadInnerXml.ToString)
+                            My.Settings.MRU.Add(xmlDoc.ReadInnerXml)
                         ElseIf xmlDoc.Name = "UnknownParent" Then
-                            My.Settings.UnknownParent = xmlDoc.ReadInnerXml.ToString
+                            My.Settings.UnknownParent = xmlDoc.ReadInnerXml
                         End If
                     End If
 
@@ -66,7 +66,7 @@ Module modXML
                 Do While (xmlDoc.Read())
                     If xmlDoc.NodeType = XmlNodeType.Element Then
                         If xmlDoc.Name = sIdentifier Then
-                            sReturn = xmlDoc.ReadInnerXml.ToString
+                            sReturn = xmlDoc.ReadInnerXml
                             Exit Do
                         End If
                     End If
