@@ -3,8 +3,8 @@ Partial Public Class frmNewPerson
     Inherits System.Windows.Forms.Form
 
     Private Function FindDuplicates(ByVal strConn As String, strFirstName As String, strLastName As String, strBirthDate As String, strBirthPlace As String) As String
-        Dim tmpstr As String = ""
-        Dim tmpstr1 As String = ""
+        Dim strResult As String = ""
+        Dim strHit As String = ""
         If Not String.IsNullOrEmpty(strConn) Then
             Dim conn As New OleDbConnection
             conn.ConnectionString = strConn
@@ -16,12 +16,12 @@ Partial Public Class frmNewPerson
                     ' With fewer than three of the four fields filled in, none of the branches
                     ' below applies. This never-true query then returns no rows, so the result is
                     ' an empty string.
-                    Dim s As String = "SELECT * FROM Individuals WHERE 1 = 2" 'OleDbParameters are used to decrease the risk of SQL injection
+                    Dim strSQL As String = "SELECT * FROM Individuals WHERE 1 = 2" 'OleDbParameters are used to decrease the risk of SQL injection
                     ' The branches are tried in order and only the first match is used, so with
                     ' all four fields filled only first name, last name and birth date are
                     ' compared. Len of Nothing is 0, so a null argument counts as empty.
                     If Len(strFirstName) > 0 And Len(strLastName) > 0 And Len(strBirthDate) > 0 Then
-                        s = "SELECT * FROM Individuals WHERE [FirstName] LIKE @FirstName AND [LastName] = @LastName AND [BirthDate] = @BirthDate" 'OleDbParameters are used to decrease the risk of SQL injection
+                        strSQL = "SELECT * FROM Individuals WHERE [FirstName] LIKE @FirstName AND [LastName] = @LastName AND [BirthDate] = @BirthDate" 'OleDbParameters are used to decrease the risk of SQL injection
                         ' OleDb binds parameters by position, not by name, so the Add calls must
                         ' follow the order of the placeholders in the query text; the @names are
                         ' only labels. The "%" on both sides makes the first name a
@@ -30,51 +30,51 @@ Partial Public Class frmNewPerson
                         comm.Parameters.Add(New OleDbParameter("LastName", strLastName))
                         comm.Parameters.Add(New OleDbParameter("BirthDate", strBirthDate))
                     ElseIf Len(strFirstName) > 0 And Len(strLastName) > 0 And Len(strBirthPlace) > 0 Then
-                        s = "SELECT * FROM Individuals WHERE [FirstName] LIKE @FirstName AND [LastName] = @LastName AND [BirthPlace] = @BirthPlace"
+                        strSQL = "SELECT * FROM Individuals WHERE [FirstName] LIKE @FirstName AND [LastName] = @LastName AND [BirthPlace] = @BirthPlace"
                         comm.Parameters.Add(New OleDbParameter("FirstName", "%" & strFirstName & "%"))
                         comm.Parameters.Add(New OleDbParameter("LastName", strLastName))
                         comm.Parameters.Add(New OleDbParameter("BirthPlace", strBirthPlace))
                     ElseIf Len(strFirstName) > 0 And Len(strBirthDate) > 0 And Len(strBirthPlace) > 0 Then
-                        s = "SELECT * FROM Individuals WHERE [FirstName] LIKE @FirstName AND [BirthDate] = @BirthDate AND [BirthPlace] = @BirthPlace"
+                        strSQL = "SELECT * FROM Individuals WHERE [FirstName] LIKE @FirstName AND [BirthDate] = @BirthDate AND [BirthPlace] = @BirthPlace"
                         comm.Parameters.Add(New OleDbParameter("FirstName", "%" & strFirstName & "%"))
                         comm.Parameters.Add(New OleDbParameter("BirthDate", strBirthDate))
                         comm.Parameters.Add(New OleDbParameter("BirthPlace", strBirthPlace))
                     ElseIf Len(strLastName) > 0 And Len(strBirthDate) > 0 And Len(strBirthPlace) > 0 Then
-                        s = "SELECT * FROM Individuals WHERE [LastName] = @LastName AND [BirthDate] = @BirthDate AND [BirthPlace] = @BirthPlace"
+                        strSQL = "SELECT * FROM Individuals WHERE [LastName] = @LastName AND [BirthDate] = @BirthDate AND [BirthPlace] = @BirthPlace"
                         comm.Parameters.Add(New OleDbParameter("LastName", strLastName))
                         comm.Parameters.Add(New OleDbParameter("BirthDate", strBirthDate))
                         comm.Parameters.Add(New OleDbParameter("BirthPlace", strBirthPlace))
                     End If
-                    comm.CommandText = s
+                    comm.CommandText = strSQL
                     Dim R As OleDbDataReader
                     R = comm.ExecuteReader
                     If Not R.IsClosed Then
                         If R.HasRows Then
                             ' Each hit is listed as its ID followed by its non-null name, birth
                             ' and death fields, with a blank line between hits.
-                            tmpstr = "Det finns personer med liknande uppgifter:" & vbCrLf & vbCrLf
+                            strResult = "Det finns personer med liknande uppgifter:" & vbCrLf & vbCrLf
                             While R.Read
-                                tmpstr1 = R.Item("IndividualID").ToString & " "
+                                strHit = R.Item("IndividualID").ToString & " "
                                 If Not IsDBNull(R.Item("FirstName")) Then
-                                    tmpstr1 &= R.Item("FirstName").ToString & " "
+                                    strHit &= R.Item("FirstName").ToString & " "
                                 End If
                                 If Not IsDBNull(R.Item("LastName")) Then
-                                    tmpstr1 &= R.Item("LastName").ToString & " "
+                                    strHit &= R.Item("LastName").ToString & " "
                                 End If
                                 If Not IsDBNull(R.Item("BirthDate")) Then
-                                    tmpstr1 &= R.Item("BirthDate").ToString & " "
+                                    strHit &= R.Item("BirthDate").ToString & " "
                                 End If
                                 If Not IsDBNull(R.Item("BirthPlace")) Then
-                                    tmpstr1 &= R.Item("BirthPlace").ToString & " "
+                                    strHit &= R.Item("BirthPlace").ToString & " "
                                 End If
                                 If Not IsDBNull(R.Item("DeathDate")) Then
-                                    tmpstr1 &= R.Item("DeathDate").ToString & " "
+                                    strHit &= R.Item("DeathDate").ToString & " "
                                 End If
                                 If Not IsDBNull(R.Item("DeathPlace")) Then
-                                    tmpstr1 &= R.Item("DeathPlace").ToString & " "
+                                    strHit &= R.Item("DeathPlace").ToString & " "
                                 End If
-                                tmpstr1 &= vbCrLf & vbCrLf
-                                tmpstr &= tmpstr1
+                                strHit &= vbCrLf & vbCrLf
+                                strResult &= strHit
                             End While
                         End If
                         R.Close()
@@ -89,7 +89,7 @@ Partial Public Class frmNewPerson
             End Try
             conn.Dispose()
         End If
-        Return tmpstr
+        Return strResult
     End Function
     ''' <summary>
     ''' Runs on the caller's connection, which it neither opens nor closes. It has no Try, so query
@@ -97,30 +97,30 @@ Partial Public Class frmNewPerson
     ''' in Families.
     ''' </summary>
     Private Function GetFamilyNumberSingleParent(ByRef conn As OleDbConnection, ByVal lngProband As Int64) As Int32
-        Dim tmpint As Int32 = 0
+        Dim intResult As Int32 = 0
         If conn.State = ConnectionState.Open Then
             Dim comm As New OleDbCommand
             comm.Connection = conn
             comm.CommandText = "SELECT FamilyID FROM Families WHERE IndividualID = " & lngProband.ToString & " AND FamilyID IN(SELECT FamilyID FROM Families GROUP BY FamilyID HAVING COUNT(FamilyID) = 1)"
-            Dim R1 As OleDbDataReader
-            R1 = comm.ExecuteReader
-            If Not R1.IsClosed Then
-                If R1.HasRows Then
+            Dim R As OleDbDataReader
+            R = comm.ExecuteReader
+            If Not R.IsClosed Then
+                If R.HasRows Then
                     ' Only the first matching family is read; 0 means none was found or the
                     ' connection was not open.
-                    R1.Read()
-                    If Not IsDBNull(R1(0)) Then
-                        tmpint = R1(0)
+                    R.Read()
+                    If Not IsDBNull(R(0)) Then
+                        intResult = R(0)
                     End If
                 End If
-                R1.Close()
+                R.Close()
             End If
             comm.Dispose()
         End If
-        Return tmpint
+        Return intResult
     End Function
     Private Function GetFamilyOrderNumber(ByVal strConn As String, ByVal intFamilyNumber As Int32, ByVal lngSpouse As Int64) As Int32
-        Dim tmpInt32 As Int32 = 0
+        Dim intResult As Int32 = 0
         ' Len returns an Integer here, which converts to True for any non-zero length.
         If Len(strConn) Then
             Dim conn As New OleDbConnection
@@ -139,7 +139,7 @@ Partial Public Class frmNewPerson
                         If R.HasRows Then
                             R.Read()
                             If Not IsDBNull(R.Item(0)) Then
-                                tmpInt32 = R(0)
+                                intResult = R(0)
                             End If
                         End If
                         R.Close()
@@ -152,12 +152,12 @@ Partial Public Class frmNewPerson
             End Try
             conn.Dispose()
         End If
-        Return tmpInt32
+        Return intResult
     End Function
     Private Function GetFreeChildOrderNumber(ByVal strConn As String, ByVal intFamilyNumber As Int32) As Int32
-        Dim tmpint32 As Int32 = 0
+        Dim intResult As Int32 = 0
         If Len(strConn) > 0 Then
-            Dim tmpint As Int32 = 0
+            Dim intOrder As Int32 = 0
             Dim conn As New OleDbConnection
             conn.ConnectionString = strConn
             Try
@@ -173,16 +173,16 @@ Partial Public Class frmNewPerson
                     If Not R.IsClosed Then
                         If R.HasRows Then
                             While R.Read
-                                tmpint += 1
+                                intOrder += 1
                                 ' Walks the orders upward and stops at the first number missing
                                 ' from the sequence: 1, 2, 4 stops with 3 because 3 < 4.
-                                If tmpint < R(0) Then
-                                    tmpint32 = tmpint
+                                If intOrder < R(0) Then
+                                    intResult = intOrder
                                     Exit While
                                 End If
                             End While
                         Else
-                            tmpint32 = 1
+                            intResult = 1
                         End If
                         R.Close()
                     End If
@@ -195,18 +195,18 @@ Partial Public Class frmNewPerson
             conn.Dispose()
             ' With no gap found the sequence is full, so the number after the last one is used: 1,
             ' 2, 3 gives 4. A table with no rows has already given 1.
-            If tmpint32 = 0 And tmpint > 0 Then
-                tmpint32 = tmpint + 1
+            If intResult = 0 And intOrder > 0 Then
+                intResult = intOrder + 1
             End If
         End If
-        Return tmpint32
+        Return intResult
     End Function
     ''' <summary>
     ''' Uses the caller's connection and leaves it open; a connection that is not open gives 1.
     ''' </summary>
     Private Function GetFreeFamiljeOrdning(ByVal conn As OleDbConnection, ByVal lngPersonnr As Int64) As Int32
-        Dim tmpInt32 As Int32 = 1
-        Dim tmpint As Int32 = 0
+        Dim intResult As Int32 = 1
+        Dim intNextOrder As Int32 = 0
         Try
             If conn.State = ConnectionState.Open Then
                 Dim comm As New OleDbCommand
@@ -222,10 +222,10 @@ Partial Public Class frmNewPerson
                                 ' highest order plus one: 1, 2, 5 gives 6. Gaps are not reused
                                 ' here, unlike the child and person numbers. With no rows the
                                 ' result stays 1.
-                                tmpint = R(0) + 1
+                                intNextOrder = R(0) + 1
                             End If
                         End While
-                        tmpInt32 = tmpint
+                        intResult = intNextOrder
                     End If
                     R.Close()
                 End If
@@ -234,12 +234,12 @@ Partial Public Class frmNewPerson
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Exclamation, "GetFreeFamiljeOrdning")
         End Try
-        Return tmpInt32
+        Return intResult
     End Function
     Private Function GetFreePersonnr(ByVal strConn As String) As Int64
-        Dim tmp_long As Int64 = 0
+        Dim lngResult As Int64 = 0
         If Len(strConn) Then
-            Dim lngtmp As Int64 = 0
+            Dim lngPersonnr As Int64 = 0
             Dim conn As New OleDbConnection
             conn.ConnectionString = strConn
             Try
@@ -253,16 +253,16 @@ Partial Public Class frmNewPerson
                     If Not R.IsClosed Then
                         If R.HasRows Then
                             While R.Read
-                                lngtmp += 1
+                                lngPersonnr += 1
                                 ' This is the same gap search as for child orders: IDs 1, 2, 3, 5
                                 ' give 4, and an empty table gives 1.
-                                If lngtmp < R(0) Then
-                                    tmp_long = lngtmp
+                                If lngPersonnr < R(0) Then
+                                    lngResult = lngPersonnr
                                     Exit While
                                 End If
                             End While
                         Else
-                            tmp_long = 1
+                            lngResult = 1
                         End If
                         R.Close()
                     End If
@@ -275,11 +275,11 @@ Partial Public Class frmNewPerson
             conn.Dispose()
             ' After a full run without a gap, such as 1, 2, 3, the next ID, 4, is used. The number
             ' was only free when the query ran; nothing here reserves it.
-            If tmp_long = 0 And lngtmp > 0 Then
-                tmp_long = lngtmp + 1
+            If lngResult = 0 And lngPersonnr > 0 Then
+                lngResult = lngPersonnr + 1
             End If
         End If
-        Return tmp_long
+        Return lngResult
     End Function
     Private Sub GetInfo(ByVal strConn As String, ByVal lngPersonnr As Int64, ByRef txtFirstName As TextBox, ByRef txtLastName As TextBox, ByRef optMale As RadioButton, _
                        ByRef optFemale As RadioButton, ByRef txtBirthDate As TextBox, ByRef txtBaptismDate As TextBox, ByRef txtBirthPlace As TextBox, ByRef txtBirthComment As TextBox, ByRef txtBirthSource As TextBox)
@@ -345,7 +345,7 @@ Partial Public Class frmNewPerson
         End If
     End Sub
     Private Function GetLastNameByParent(ByVal strConn As String, ByVal lngProband As Int64, ByVal lngSpouse As Int64, ByVal strSex As String) As String
-        Dim tmpstr As String = ""
+        Dim strResult As String = ""
         If Len(strConn) > 0 Then
             Dim conn As New OleDbConnection
             conn.ConnectionString = strConn
@@ -368,30 +368,30 @@ Partial Public Class frmNewPerson
                     If Not R.IsClosed Then
                         If R.HasRows Then
                             R.Read()
-                            Dim d1 As Date
-                            Dim tmpstr1 As String = ""
+                            Dim dtmBirthDate As Date
+                            Dim strBirthDate As String = ""
                             If Not IsDBNull(R("BirthDate")) Then
                                 ' A value of 3 to 5 characters is taken as a bare year and padded
                                 ' to the first of January, so "yyyy" becomes "yyyy-01-01" and can
                                 ' be parsed and compared with the cutoff.
                                 If Len(R("BirthDate")) > 2 AndAlso Len(R("BirthDate")) < 6 Then
-                                    tmpstr1 = R("BirthDate").ToString & "-01-01"
+                                    strBirthDate = R("BirthDate").ToString & "-01-01"
                                 Else
-                                    tmpstr1 = R("BirthDate").ToString
+                                    strBirthDate = R("BirthDate").ToString
                                 End If
                             End If
-                            ' On failure TryParse leaves d1 at Date.MinValue, which is never later
+                            ' On failure TryParse leaves dtmBirthDate at Date.MinValue, which is never later
                             ' than the cutoff. Parsing follows the current culture.
-                            Date.TryParse(tmpstr1, d1)
+                            Date.TryParse(strBirthDate, dtmBirthDate)
                             If Not IsDBNull(R("LastName")) Then
-                                ' d1 is already a Date, so IsDate(d1) is always True, and the date
+                                ' dtmBirthDate is already a Date, so IsDate(dtmBirthDate) is always True, and the date
                                 ' test comes down to a non-null birth date parsed later than the
                                 ' cutoff. A name not ending in "son" is kept whatever the date. A
                                 ' name ending in "son" is kept only for a parent born after the
                                 ' cutoff: "Lind" is always returned, "Karlsson" only after the
                                 ' cutoff. EndsWith is case-sensitive.
-                                If (Not IsDBNull(R("BirthDate")) AndAlso IsDate(d1) AndAlso d1 > My.Settings.Patronymikon) Or Not (R("LastName").ToString.EndsWith("son")) Then
-                                    tmpstr = R("LastName").ToString
+                                If (Not IsDBNull(R("BirthDate")) AndAlso IsDate(dtmBirthDate) AndAlso dtmBirthDate > My.Settings.Patronymikon) Or Not (R("LastName").ToString.EndsWith("son")) Then
+                                    strResult = R("LastName").ToString
                                 End If
                             End If
                         End If
@@ -405,10 +405,10 @@ Partial Public Class frmNewPerson
             End Try
             conn.Dispose()
         End If
-        Return tmpstr
+        Return strResult
     End Function
     Private Function GetLastNameOfChild(ByVal strConn As String, ByVal lngProband As Int64) As String
-        Dim tmpstr As String = ""
+        Dim strResult As String = ""
         If Len(strConn) > 0 Then
             Dim conn As New OleDbConnection
             conn.ConnectionString = strConn
@@ -428,7 +428,7 @@ Partial Public Class frmNewPerson
                             ' ending in "son" get no exception. A birth date IsDate rejects, or
                             ' one not after the cutoff, gives an empty string.
                             If Not IsDBNull(R("BirthDate")) AndAlso IsDate(R("BirthDate")) AndAlso CDate(R("BirthDate")) > My.Settings.Patronymikon AndAlso Not IsDBNull(R("LastName")) Then
-                                tmpstr = R("LastName").ToString
+                                strResult = R("LastName").ToString
                             End If
                         End If
                         R.Close()
@@ -441,10 +441,10 @@ Partial Public Class frmNewPerson
             End Try
             conn.Dispose()
         End If
-        Return tmpstr
+        Return strResult
     End Function
     Private Function GetLatestMaleSpouse(ByVal strConn As String, ByVal lngProband As Int64) As Int64
-        Dim tmpInt64 As Int64 = 0
+        Dim lngResult As Int64 = 0
         If Len(strConn) > 0 Then
             Dim conn As New OleDbConnection
             conn.ConnectionString = strConn
@@ -460,11 +460,11 @@ Partial Public Class frmNewPerson
                     If Not R.IsClosed Then
                         If R.HasRows Then
                             R.Read()
-                            tmpInt64 = lngProband
+                            lngResult = lngProband
                         End If
                         R.Close()
                     End If
-                    If tmpInt64 = 0 Then
+                    If lngResult = 0 Then
                         ' Looks only at the proband's families with the highest SortOrder and
                         ' returns the first male member found, or 0 if there is none.
                         comm.CommandText = "SELECT IndividualID FROM Individuals WHERE IndividualID IN (SELECT IndividualID FROM Families WHERE FamilyID IN (SELECT FamilyID FROM [Families] WHERE IndividualID = " & lngProband & " AND SortOrder = (SELECT MAX(SortOrder) FROM Families WHERE IndividualID = " & lngProband.ToString & "))) AND Gender = 'M'"
@@ -473,7 +473,7 @@ Partial Public Class frmNewPerson
                             If R.HasRows Then
                                 R.Read()
                                 If Not IsDBNull(R(0)) Then
-                                    tmpInt64 = R(0)
+                                    lngResult = R(0)
                                 End If
                             End If
                             R.Close()
@@ -487,10 +487,10 @@ Partial Public Class frmNewPerson
             End Try
             conn.Dispose()
         End If
-        Return tmpInt64
+        Return lngResult
     End Function
     Private Function GetParent(ByVal strConn As String, ByVal lngProband As Int64) As Int64
-        Dim tmplng As Int64 = 0
+        Dim lngResult As Int64 = 0
         If Len(strConn) > 0 Then
             Dim conn As New OleDbConnection
             conn.ConnectionString = strConn
@@ -509,7 +509,7 @@ Partial Public Class frmNewPerson
                         If R.HasRows Then
                             R.Read()
                             If Not IsDBNull(R.Item("IndividualID")) Then
-                                tmplng = R.Item("IndividualID")
+                                lngResult = R.Item("IndividualID")
                             End If
                         End If
                         R.Close()
@@ -522,10 +522,10 @@ Partial Public Class frmNewPerson
             End Try
             conn.Dispose()
         End If
-        Return tmplng
+        Return lngResult
     End Function
     Private Function GetParentFamilyNumber(ByVal strConn As String, ByVal lngProband As Int64) As Int32
-        Dim tmplng As Int32
+        Dim intResult As Int32
         If Len(strConn) > 0 Then
             Dim conn As New OleDbConnection
             conn.ConnectionString = strConn
@@ -534,7 +534,7 @@ Partial Public Class frmNewPerson
                 If conn.State = ConnectionState.Open Then
                     Dim comm As New OleDbCommand
                     comm.Connection = conn
-                    ' Only the first family is read. tmplng starts at 0, which is returned when
+                    ' Only the first family is read. intResult starts at 0, which is returned when
                     ' the proband is not a child in any family.
                     comm.CommandText = "SELECT FamilyID FROM Children WHERE IndividualID = " & lngProband.ToString
                     Dim R As OleDbDataReader
@@ -543,7 +543,7 @@ Partial Public Class frmNewPerson
                         If R.HasRows Then
                             R.Read()
                             If Not IsDBNull(R(0)) Then
-                                tmplng = R(0)
+                                intResult = R(0)
                             End If
                         End If
                         R.Close()
@@ -556,10 +556,10 @@ Partial Public Class frmNewPerson
             End Try
             conn.Dispose()
         End If
-        Return tmplng
+        Return intResult
     End Function
     Private Function GetParents(ByVal strConn As String, ByVal lngProband As Int64) As String
-        Dim tmpstr As String = ""
+        Dim strResult As String = ""
         If Len(strConn) > 0 Then
             Dim conn As New OleDbConnection
             conn.ConnectionString = strConn
@@ -574,26 +574,26 @@ Partial Public Class frmNewPerson
                     R = comm.ExecuteReader
                     If Not R.IsClosed Then
                         If R.HasRows Then
-                            Dim tmpstr1 As String = ""
-                            Dim tmpint As Int32
+                            Dim strNames As String = ""
+                            Dim intCount As Int32
                             While R.Read
                                 If Not IsDBNull(R("FirstName")) Then
-                                    tmpstr1 &= R("FirstName").ToString & " "
+                                    strNames &= R("FirstName").ToString & " "
                                 End If
                                 If Not IsDBNull(R("LastName")) Then
-                                    tmpstr1 &= R("LastName").ToString
+                                    strNames &= R("LastName").ToString
                                 End If
                                 ' Trim drops the trailing space left when the last name is null,
                                 ' and each name then ends with a line break.
-                                tmpstr1 = tmpstr1.Trim & vbCrLf
-                                tmpint += 1
+                                strNames = strNames.Trim & vbCrLf
+                                intCount += 1
                             End While
                             ' Only one or two parents produce a message; no rows or more than two
                             ' give an empty string.
-                            If tmpint = 1 Then
-                                tmpstr = "Det finns redan en förälder:" & vbCrLf & tmpstr1
-                            ElseIf tmpint = 2 Then
-                                tmpstr = "Det finns redan två föräldrar:" & vbCrLf & tmpstr1
+                            If intCount = 1 Then
+                                strResult = "Det finns redan en förälder:" & vbCrLf & strNames
+                            ElseIf intCount = 2 Then
+                                strResult = "Det finns redan två föräldrar:" & vbCrLf & strNames
                             End If
                         End If
                         R.Close()
@@ -606,6 +606,6 @@ Partial Public Class frmNewPerson
             End Try
             conn.Dispose()
         End If
-        Return tmpstr
+        Return strResult
     End Function
 End Class
