@@ -489,7 +489,7 @@ Partial Public Class frmNewPerson
         End If
         Return lngResult
     End Function
-    Private Function GetParent(ByVal strConn As String, ByVal lngProband As Int64) As Int64
+    Private Function GetParent(ByVal strConn As String, ByVal lngPersonnr As Int64) As Int64
         Dim lngResult As Int64 = 0
         If Len(strConn) > 0 Then
             Dim conn As New OleDbConnection
@@ -499,10 +499,10 @@ Partial Public Class frmNewPerson
                 If conn.State = ConnectionState.Open Then
                     Dim comm As New OleDbCommand
                     comm.Connection = conn
-                    ' The = subquery expects at most one Children row for the proband; more than
+                    ' The = subquery expects at most one Children row for the person; more than
                     ' one makes the query fail, which shows a message box and returns 0. Without
                     ' ORDER BY, the query does not fix which parent is returned.
-                    comm.CommandText = "SELECT IndividualID FROM Individuals WHERE IndividualID IN(SELECT IndividualID FROM Families WHERE FamilyID = (SELECT FamilyID FROM Children WHERE IndividualID = " & lngProband.ToString & "))"
+                    comm.CommandText = "SELECT IndividualID FROM Individuals WHERE IndividualID IN(SELECT IndividualID FROM Families WHERE FamilyID = (SELECT FamilyID FROM Children WHERE IndividualID = " & lngPersonnr.ToString & "))"
                     Dim R As OleDbDataReader
                     R = comm.ExecuteReader
                     If Not R.IsClosed Then
@@ -524,7 +524,7 @@ Partial Public Class frmNewPerson
         End If
         Return lngResult
     End Function
-    Private Function GetParentFamilyNumber(ByVal strConn As String, ByVal lngProband As Int64) As Int32
+    Private Function GetParentFamilyNumber(ByVal strConn As String, ByVal lngPersonnr As Int64) As Int32
         Dim intResult As Int32
         If Len(strConn) > 0 Then
             Dim conn As New OleDbConnection
@@ -535,8 +535,8 @@ Partial Public Class frmNewPerson
                     Dim comm As New OleDbCommand
                     comm.Connection = conn
                     ' Only the first family is read. intResult starts at 0, which is returned when
-                    ' the proband is not a child in any family.
-                    comm.CommandText = "SELECT FamilyID FROM Children WHERE IndividualID = " & lngProband.ToString
+                    ' the person is not a child in any family.
+                    comm.CommandText = "SELECT FamilyID FROM Children WHERE IndividualID = " & lngPersonnr.ToString
                     Dim R As OleDbDataReader
                     R = comm.ExecuteReader
                     If Not R.IsClosed Then
@@ -558,7 +558,7 @@ Partial Public Class frmNewPerson
         End If
         Return intResult
     End Function
-    Private Function GetParents(ByVal strConn As String, ByVal lngProband As Int64) As String
+    Private Function GetParents(ByVal strConn As String, ByVal lngPersonnr As Int64) As String
         Dim strResult As String = ""
         If Len(strConn) > 0 Then
             Dim conn As New OleDbConnection
@@ -569,7 +569,7 @@ Partial Public Class frmNewPerson
                     Dim comm As New OleDbCommand
                     comm.Connection = conn
                     ' The same single-row rule for the Children subquery applies here.
-                    comm.CommandText = "SELECT FirstName, LastName FROM Individuals WHERE IndividualID IN (SELECT IndividualID FROM Families WHERE FamilyID = (SELECT FamilyID FROM Children WHERE IndividualID = " & lngProband.ToString & "))"
+                    comm.CommandText = "SELECT FirstName, LastName FROM Individuals WHERE IndividualID IN (SELECT IndividualID FROM Families WHERE FamilyID = (SELECT FamilyID FROM Children WHERE IndividualID = " & lngPersonnr.ToString & "))"
                     Dim R As OleDbDataReader
                     R = comm.ExecuteReader
                     If Not R.IsClosed Then
