@@ -21,7 +21,7 @@ Partial Public Class frmNewPerson
         Dim SQLCmd As OleDbCommand                      ' Skapa kommandoobjektet
 
         Dim lngFamiljenr As Integer
-        Dim lngFamily As Integer
+        Dim lngSortOrder As Integer
 
         Conn.ConnectionString = strConn                 ' Skapa anslutningen till databasen
 
@@ -66,10 +66,10 @@ Partial Public Class frmNewPerson
                                     ' The father takes the sort order GetFamilyOrderNumber reports
                                     ' for the mother in this family. A zero there, or no parent
                                     ' family, adds nothing.
-                                    lngFamily = GetFamilyOrderNumber(strConn, lngFamiljenr, frmMain.lngMor)
-                                    If lngFamily > 0 Then
+                                    lngSortOrder = GetFamilyOrderNumber(strConn, lngFamiljenr, frmMain.lngMor)
+                                    If lngSortOrder > 0 Then
                                         SQLCmd.CommandText = "INSERT INTO Families (IndividualID, SortOrder, FamilyID) VALUES " &
-                                                        "(" & lngPersonnr.ToString & ", " & lngFamily.ToString & ", " & lngFamiljenr & ")"
+                                                        "(" & lngPersonnr.ToString & ", " & lngSortOrder.ToString & ", " & lngFamiljenr & ")"
                                         ' A failed insert is only reported; the lineage step below
                                         ' still runs.
                                         Try
@@ -86,14 +86,14 @@ Partial Public Class frmNewPerson
                             ' nothing is written.
                             lngFamiljenr = GetFreeFamiljenr(strConn)
                             If lngFamiljenr > 0 Then
-                                lngFamily = 1
+                                lngSortOrder = 1
                                 SQLCmd.CommandText = "INSERT INTO Families (IndividualID, SortOrder, FamilyID) VALUES " &
-                                                     "(" & lngPersonnr.ToString & ", " & lngFamily.ToString & ", " & lngFamiljenr.ToString & ")"
+                                                     "(" & lngPersonnr.ToString & ", " & lngSortOrder.ToString & ", " & lngFamiljenr.ToString & ")"
                                 Try
                                     SQLCmd.ExecuteNonQuery()
-                                    lngFamily = 1
+                                    lngSortOrder = 1
                                     SQLCmd.CommandText = "INSERT INTO Children (FamilyID, SortOrder, IndividualID) VALUES " &
-                                                         "(" & lngFamiljenr.ToString & ", " & lngFamily.ToString & ", " & lngProband.ToString & ")"
+                                                         "(" & lngFamiljenr.ToString & ", " & lngSortOrder.ToString & ", " & lngProband.ToString & ")"
                                     ' The child row is only tried after the Families row
                                     ' succeeded. If it fails, the family keeps the new parent
                                     ' without the child.
@@ -131,10 +131,10 @@ Partial Public Class frmNewPerson
                             Else
                                 ' Lägg till modern i en befintlig familj
                                 If lngFamiljenr > 0 Then
-                                    lngFamily = GetFamilyOrderNumber(strConn, lngFamiljenr, frmMain.lngFar)
-                                    If lngFamily > 0 Then
+                                    lngSortOrder = GetFamilyOrderNumber(strConn, lngFamiljenr, frmMain.lngFar)
+                                    If lngSortOrder > 0 Then
                                         SQLCmd.CommandText = "INSERT INTO Families (IndividualID, SortOrder, FamilyID) VALUES " &
-                                                             "(" & lngPersonnr.ToString & ", " & lngFamily.ToString & ", " & lngFamiljenr & ")"
+                                                             "(" & lngPersonnr.ToString & ", " & lngSortOrder.ToString & ", " & lngFamiljenr & ")"
                                         Try
                                             SQLCmd.ExecuteNonQuery()
                                         Catch ex As Exception
@@ -146,14 +146,14 @@ Partial Public Class frmNewPerson
                         ElseIf frmMain.lngMor = 0 And frmMain.lngFar = 0 Then
                             lngFamiljenr = GetFreeFamiljenr(strConn)
                             If lngFamiljenr > 0 Then
-                                lngFamily = 1
+                                lngSortOrder = 1
                                 SQLCmd.CommandText = "INSERT INTO Families (IndividualID, SortOrder, FamilyID) VALUES " &
-                                                     "(" & lngPersonnr.ToString & ", " & lngFamily.ToString & ", " & lngFamiljenr & ")"
+                                                     "(" & lngPersonnr.ToString & ", " & lngSortOrder.ToString & ", " & lngFamiljenr & ")"
                                 Try
                                     SQLCmd.ExecuteNonQuery()
-                                    lngFamily = 1
+                                    lngSortOrder = 1
                                     SQLCmd.CommandText = "INSERT INTO Children (FamilyID, SortOrder, IndividualID) VALUES " &
-                                                         "(" & lngFamiljenr & ", " & lngFamily.ToString & ", " & lngProband.ToString & ")"
+                                                         "(" & lngFamiljenr & ", " & lngSortOrder.ToString & ", " & lngProband.ToString & ")"
                                     Try
                                         SQLCmd.ExecuteNonQuery()
                                     Catch ex As Exception
@@ -171,17 +171,16 @@ Partial Public Class frmNewPerson
                     Case RELATIONS.Gemål
                         Dim lngDefaultFamilyNumber As Integer
                         Dim bolChildren As Boolean
-                        ' Despite its name this holds a family number, the proband's single-parent
-                        ' family, or 0 when there is none.
-                        Dim lngFamiliesCount As Integer = GetFamilyNumberSingleParent(Conn, lngProband)
+                        ' The proband's single-parent family, or 0 when there is none.
+                        Dim lngSingleParentFamily As Integer = GetFamilyNumberSingleParent(Conn, lngProband)
 
-                        If lngFamiliesCount > 0 Then
+                        If lngSingleParentFamily > 0 Then
                             ' Yes makes the new spouse the second parent of that existing family
                             ' and its children. No leaves lngDefaultFamilyNumber at 0, so a
                             ' separate new family is built below.
                             If MsgBox("Vill du även koppla barnen till det nya gemålet?", MsgBoxStyle.Question + MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                                 bolChildren = True
-                                lngDefaultFamilyNumber = lngFamiliesCount
+                                lngDefaultFamilyNumber = lngSingleParentFamily
                             End If
                         Else
                             bolChildren = False
@@ -196,23 +195,23 @@ Partial Public Class frmNewPerson
                         ' already written.
                         If lngDefaultFamilyNumber = 0 Then
                             lngDefaultFamilyNumber = GetFreeFamiljenr(strConn)              ' Skapa ett nytt familjenummer.
-                            lngFamily = GetFreeFamiljeOrdning(Conn, lngProband)             ' Sortordning för den aktuella personen.
-                            SQLCmd.CommandText = "INSERT INTO Families (IndividualID, SortOrder, FamilyID) VALUES (" & lngProband & ", " & lngFamily & ", " & lngDefaultFamilyNumber & ")"
+                            lngSortOrder = GetFreeFamiljeOrdning(Conn, lngProband)          ' Sortordning för den aktuella personen.
+                            SQLCmd.CommandText = "INSERT INTO Families (IndividualID, SortOrder, FamilyID) VALUES (" & lngProband & ", " & lngSortOrder & ", " & lngDefaultFamilyNumber & ")"
                             SQLCmd.ExecuteNonQuery()
                             bolFamilyCreated = True
                         End If
 
-                        lngFamily = GetFreeFamiljeOrdning(Conn, lngProband)             ' Sortordning för den nya personen (maka/make).
+                        lngSortOrder = GetFreeFamiljeOrdning(Conn, lngProband)          ' Sortordning för den nya personen (maka/make).
                         ' The spouse joins the chosen family.
-                        SQLCmd.CommandText = "INSERT INTO Families (IndividualID, SortOrder, FamilyID) VALUES (" & lngPersonnr & ", " & lngFamily & ", " & lngDefaultFamilyNumber & ")"
+                        SQLCmd.CommandText = "INSERT INTO Families (IndividualID, SortOrder, FamilyID) VALUES (" & lngPersonnr & ", " & lngSortOrder & ", " & lngDefaultFamilyNumber & ")"
                         SQLCmd.ExecuteNonQuery()
 
                         ' Needed when the family number came from GetFreeFamiljenr in the first
                         ' step, because the proband is not yet in that family. With bolChildren
                         ' the proband is already a parent there.
                         If Not bolChildren And Not bolFamilyCreated Then       ' Skapa den nya familjen med den befintliga makan/maken
-                            lngFamily = GetFreeFamiljeOrdning(Conn, lngProband)         ' Sortordning för den aktuella personen.
-                            SQLCmd.CommandText = "INSERT INTO Families (IndividualID, SortOrder, FamilyID) VALUES (" & lngProband & ", " & lngFamily & ", " & lngDefaultFamilyNumber & ")"
+                            lngSortOrder = GetFreeFamiljeOrdning(Conn, lngProband)      ' Sortordning för den aktuella personen.
+                            SQLCmd.CommandText = "INSERT INTO Families (IndividualID, SortOrder, FamilyID) VALUES (" & lngProband & ", " & lngSortOrder & ", " & lngDefaultFamilyNumber & ")"
                             SQLCmd.ExecuteNonQuery()
                         End If
 
@@ -256,10 +255,10 @@ Partial Public Class frmNewPerson
                         If frmMain.lngFarmor > 0 And frmMain.lngFarfar = 0 Then
                             lngFamiljenr = GetParentFamilyNumber(strConn, frmMain.lngFar)
                             If lngFamiljenr > 0 Then
-                                lngFamily = GetFamilyOrderNumber(strConn, lngFamiljenr, frmMain.lngFarmor)
-                                If lngFamily > 0 Then
+                                lngSortOrder = GetFamilyOrderNumber(strConn, lngFamiljenr, frmMain.lngFarmor)
+                                If lngSortOrder > 0 Then
                                     SQLCmd.CommandText = "INSERT INTO Families (IndividualID, SortOrder, FamilyID) VALUES " &
-                                                    "(" & lngPersonnr.ToString & ", " & lngFamily.ToString & ", " & lngFamiljenr & ")"
+                                                    "(" & lngPersonnr.ToString & ", " & lngSortOrder.ToString & ", " & lngFamiljenr & ")"
                                     Try
                                         SQLCmd.ExecuteNonQuery()
                                     Catch ex As Exception
@@ -270,16 +269,16 @@ Partial Public Class frmNewPerson
                         ElseIf frmMain.lngFarmor = 0 And frmMain.lngFarfar = 0 Then
                             lngFamiljenr = GetFreeFamiljenr(strConn)
                             If lngFamiljenr > 0 Then
-                                lngFamily = 1
+                                lngSortOrder = 1
                                 SQLCmd.CommandText = "INSERT INTO Families (IndividualID, SortOrder, FamilyID) VALUES " &
-                                                     "(" & lngPersonnr.ToString & ", " & lngFamily.ToString & ", " & lngFamiljenr & ")"
+                                                     "(" & lngPersonnr.ToString & ", " & lngSortOrder.ToString & ", " & lngFamiljenr & ")"
                                 Try
                                     SQLCmd.ExecuteNonQuery()
-                                    lngFamily = 1
+                                    lngSortOrder = 1
                                     ' In a new family the father, not the proband, becomes the
                                     ' first child.
                                     SQLCmd.CommandText = "INSERT INTO Children (FamilyID, SortOrder, IndividualID) VALUES " &
-                                                         "(" & lngFamiljenr.ToString & ", " & lngFamily.ToString & ", " & frmMain.lngFar.ToString & ")"
+                                                         "(" & lngFamiljenr.ToString & ", " & lngSortOrder.ToString & ", " & frmMain.lngFar.ToString & ")"
                                     Try
                                         SQLCmd.ExecuteNonQuery()
                                     Catch ex As Exception
@@ -297,10 +296,10 @@ Partial Public Class frmNewPerson
                         If frmMain.lngFarfar > 0 And frmMain.lngFarmor = 0 Then
                             lngFamiljenr = GetParentFamilyNumber(strConn, frmMain.lngFar)
                             If lngFamiljenr > 0 Then
-                                lngFamily = GetFamilyOrderNumber(strConn, lngFamiljenr, frmMain.lngFarfar)
-                                If lngFamily > 0 Then
+                                lngSortOrder = GetFamilyOrderNumber(strConn, lngFamiljenr, frmMain.lngFarfar)
+                                If lngSortOrder > 0 Then
                                     SQLCmd.CommandText = "INSERT INTO Families (IndividualID, SortOrder, FamilyID) VALUES " &
-                                                    "(" & lngPersonnr.ToString & ", " & lngFamily.ToString & ", " & lngFamiljenr & ")"
+                                                    "(" & lngPersonnr.ToString & ", " & lngSortOrder.ToString & ", " & lngFamiljenr & ")"
                                     Try
                                         SQLCmd.ExecuteNonQuery()
                                     Catch ex As Exception
@@ -311,14 +310,14 @@ Partial Public Class frmNewPerson
                         ElseIf frmMain.lngFarfar = 0 And frmMain.lngFarmor = 0 Then
                             lngFamiljenr = GetFreeFamiljenr(strConn)
                             If lngFamiljenr > 0 Then
-                                lngFamily = 1
+                                lngSortOrder = 1
                                 SQLCmd.CommandText = "INSERT INTO Families (IndividualID, SortOrder, FamilyID) VALUES " &
-                                                     "(" & lngPersonnr.ToString & ", " & lngFamily.ToString & ", " & lngFamiljenr & ")"
+                                                     "(" & lngPersonnr.ToString & ", " & lngSortOrder.ToString & ", " & lngFamiljenr & ")"
                                 Try
                                     SQLCmd.ExecuteNonQuery()
-                                    lngFamily = 1
+                                    lngSortOrder = 1
                                     SQLCmd.CommandText = "INSERT INTO Children (FamilyID, SortOrder, IndividualID) VALUES " &
-                                                         "(" & lngFamiljenr.ToString & ", " & lngFamily.ToString & ", " & frmMain.lngFar.ToString & ")"
+                                                         "(" & lngFamiljenr.ToString & ", " & lngSortOrder.ToString & ", " & frmMain.lngFar.ToString & ")"
                                     Try
                                         SQLCmd.ExecuteNonQuery()
                                     Catch ex As Exception
@@ -335,10 +334,10 @@ Partial Public Class frmNewPerson
                         If frmMain.lngMormor > 0 And frmMain.lngMorfar = 0 Then
                             lngFamiljenr = GetParentFamilyNumber(strConn, frmMain.lngMor)
                             If lngFamiljenr > 0 Then
-                                lngFamily = GetFamilyOrderNumber(strConn, lngFamiljenr, frmMain.lngMormor)
-                                If lngFamily > 0 Then
+                                lngSortOrder = GetFamilyOrderNumber(strConn, lngFamiljenr, frmMain.lngMormor)
+                                If lngSortOrder > 0 Then
                                     SQLCmd.CommandText = "INSERT INTO Families (IndividualID, SortOrder, FamilyID) VALUES " &
-                                                    "(" & lngPersonnr.ToString & ", " & lngFamily.ToString & ", " & lngFamiljenr & ")"
+                                                    "(" & lngPersonnr.ToString & ", " & lngSortOrder.ToString & ", " & lngFamiljenr & ")"
                                     Try
                                         SQLCmd.ExecuteNonQuery()
                                     Catch ex As Exception
@@ -349,15 +348,15 @@ Partial Public Class frmNewPerson
                         ElseIf frmMain.lngMormor = 0 And frmMain.lngMorfar = 0 Then
                             lngFamiljenr = GetFreeFamiljenr(strConn)
                             If lngFamiljenr > 0 Then
-                                lngFamily = 1
+                                lngSortOrder = 1
                                 SQLCmd.CommandText = "INSERT INTO Families (IndividualID, SortOrder, FamilyID) VALUES " &
-                                                     "(" & lngPersonnr.ToString & ", " & lngFamily.ToString & ", " & lngFamiljenr & ")"
+                                                     "(" & lngPersonnr.ToString & ", " & lngSortOrder.ToString & ", " & lngFamiljenr & ")"
                                 Try
                                     SQLCmd.ExecuteNonQuery()
-                                    lngFamily = 1
+                                    lngSortOrder = 1
                                     ' In a new family the mother becomes the first child.
                                     SQLCmd.CommandText = "INSERT INTO Children (FamilyID, SortOrder, IndividualID) VALUES " &
-                                                         "(" & lngFamiljenr.ToString & ", " & lngFamily.ToString & ", " & frmMain.lngMor.ToString & ")"
+                                                         "(" & lngFamiljenr.ToString & ", " & lngSortOrder.ToString & ", " & frmMain.lngMor.ToString & ")"
                                     Try
                                         SQLCmd.ExecuteNonQuery()
                                     Catch ex As Exception
@@ -373,10 +372,10 @@ Partial Public Class frmNewPerson
                         If frmMain.lngMorfar > 0 And frmMain.lngMormor = 0 Then
                             lngFamiljenr = GetParentFamilyNumber(strConn, frmMain.lngMor)
                             If lngFamiljenr > 0 Then
-                                lngFamily = GetFamilyOrderNumber(strConn, lngFamiljenr, frmMain.lngMorfar)
-                                If lngFamily > 0 Then
+                                lngSortOrder = GetFamilyOrderNumber(strConn, lngFamiljenr, frmMain.lngMorfar)
+                                If lngSortOrder > 0 Then
                                     SQLCmd.CommandText = "INSERT INTO Families (IndividualID, SortOrder, FamilyID) VALUES " &
-                                                    "(" & lngPersonnr.ToString & ", " & lngFamily.ToString & ", " & lngFamiljenr.ToString & ")"
+                                                    "(" & lngPersonnr.ToString & ", " & lngSortOrder.ToString & ", " & lngFamiljenr.ToString & ")"
                                     Try
                                         SQLCmd.ExecuteNonQuery()
                                     Catch ex As Exception
@@ -387,14 +386,14 @@ Partial Public Class frmNewPerson
                         ElseIf frmMain.lngMorfar = 0 And frmMain.lngMormor = 0 Then
                             lngFamiljenr = GetFreeFamiljenr(strConn)
                             If lngFamiljenr > 0 Then
-                                lngFamily = 1
+                                lngSortOrder = 1
                                 SQLCmd.CommandText = "INSERT INTO Families (IndividualID, SortOrder, FamilyID) VALUES " &
-                                                     "(" & lngPersonnr.ToString & ", " & lngFamily.ToString & ", " & lngFamiljenr.ToString & ")"
+                                                     "(" & lngPersonnr.ToString & ", " & lngSortOrder.ToString & ", " & lngFamiljenr.ToString & ")"
                                 Try
                                     SQLCmd.ExecuteNonQuery()
-                                    lngFamily = 1
+                                    lngSortOrder = 1
                                     SQLCmd.CommandText = "INSERT INTO Children (FamilyID, SortOrder, IndividualID) VALUES " &
-                                                         "(" & lngFamiljenr.ToString & ", " & lngFamily.ToString & ", " & frmMain.lngMor.ToString & ")"
+                                                         "(" & lngFamiljenr.ToString & ", " & lngSortOrder.ToString & ", " & frmMain.lngMor.ToString & ")"
                                     Try
                                         SQLCmd.ExecuteNonQuery()
                                     Catch ex As Exception
@@ -416,8 +415,8 @@ Partial Public Class frmNewPerson
                             If lngFamiljenr > 0 Then
                                 ' The child gets the next free child sort order in that family, so
                                 ' existing siblings keep their order.
-                                lngFamily = GetFreeChildOrderNumber(frmMain.strConn, lngFamiljenr)
-                                SQLCmd.CommandText = "INSERT INTO Children (FamilyID, SortOrder, IndividualID) VALUES (" & lngFamiljenr.ToString & ", " & lngFamily.ToString & ", " & lngPersonnr.ToString & ")"
+                                lngSortOrder = GetFreeChildOrderNumber(frmMain.strConn, lngFamiljenr)
+                                SQLCmd.CommandText = "INSERT INTO Children (FamilyID, SortOrder, IndividualID) VALUES (" & lngFamiljenr.ToString & ", " & lngSortOrder.ToString & ", " & lngPersonnr.ToString & ")"
                                 SQLCmd.ExecuteNonQuery()
                             End If
 
@@ -430,9 +429,9 @@ Partial Public Class frmNewPerson
                             ' one entry and the one selected row has Tag 0.
                             If lvwParents.Items.Count > 1 AndAlso lvwParents.SelectedItems.Count = 1 AndAlso lvwParents.SelectedItems(0).Tag = 0 Then
 
-                                Dim lngFamiliesCount As Integer = GetFamilyNumberSingleParent(Conn, lngProband)
-                                If lngFamiliesCount > 0 Then
-                                    lngFamiljenr = lngFamiliesCount
+                                Dim lngSingleParentFamily As Integer = GetFamilyNumberSingleParent(Conn, lngProband)
+                                If lngSingleParentFamily > 0 Then
+                                    lngFamiljenr = lngSingleParentFamily
                                     bolAddToParents = True
                                 End If
 
@@ -460,15 +459,15 @@ Partial Public Class frmNewPerson
                                 ' can be listed under it.
                                 If Not bolAddToParents Then
 
-                                    lngFamily = GetFreeFamiljeOrdning(Conn, lngProband)           ' Sortordning för personen i familjen.
+                                    lngSortOrder = GetFreeFamiljeOrdning(Conn, lngProband)        ' Sortordning för personen i familjen.
                                     SQLCmd.CommandText = "INSERT INTO Families (IndividualID, SortOrder, FamilyID) VALUES " &
-                                                            "(" & lngProband.ToString & ", " & lngFamily.ToString & ", " & lngFamiljenr.ToString & ")"
+                                                            "(" & lngProband.ToString & ", " & lngSortOrder.ToString & ", " & lngFamiljenr.ToString & ")"
                                     SQLCmd.ExecuteNonQuery()
 
                                 End If
-                                lngFamily = GetFreeChildOrderNumber(frmMain.strConn, lngFamiljenr)
+                                lngSortOrder = GetFreeChildOrderNumber(frmMain.strConn, lngFamiljenr)
                                 SQLCmd.CommandText = "INSERT INTO Children (FamilyID, SortOrder, IndividualID) VALUES " &
-                                                            "(" & lngFamiljenr.ToString & ", " & lngFamily.ToString & ", " & lngPersonnr.ToString & ")"
+                                                            "(" & lngFamiljenr.ToString & ", " & lngSortOrder.ToString & ", " & lngPersonnr.ToString & ")"
                                 SQLCmd.ExecuteNonQuery()
 
                             End If
