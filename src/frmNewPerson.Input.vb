@@ -126,8 +126,8 @@ Partial Public Class frmNewPerson
                                 ' offered as the second, and GetParent supplies the existing one
                                 ' as the partner.
                                 If InStr(strParents, "en förälder") > 0 Then
-                                    Dim strParent As String = strParents & vbCrLf & "Vill du även koppla ihop " & GetName(frmMain.strConn, frmMain.lngProband) & " som förälder till " & Me.lvwSearch.SelectedItems(0).Text & "?"
-                                    If MsgBox(strParent, vbYesNo + vbInformation) = MsgBoxResult.Yes Then
+                                    Dim strQuestion As String = strParents & vbCrLf & "Vill du även koppla ihop " & GetName(frmMain.strConn, frmMain.lngProband) & " som förälder till " & Me.lvwSearch.SelectedItems(0).Text & "?"
+                                    If MsgBox(strQuestion, vbYesNo + vbInformation) = MsgBoxResult.Yes Then
                                         AddRelation(frmMain.strConn, frmMain.lngProband, Me.lvwSearch.SelectedItems(0).Tag, Relation, GetParent(frmMain.strConn, Me.lvwSearch.SelectedItems(0).Tag))
                                     End If
                                 ElseIf InStr(strParents, "två föräldrar") <> 0 Then
@@ -349,17 +349,16 @@ Partial Public Class frmNewPerson
 
                     Try
                         ' Get the next free value
-                        Dim lpersonnr As Long = GetFreePersonnr(strConn)
                         ' Set as soon as an ID is picked, so the ID is returned even when a later
                         ' step in this method fails; 0 comes back only if strConn is empty or the
                         ' failure happens before this point.
-                        lngPersonnr = lpersonnr
+                        lngPersonnr = GetFreePersonnr(strConn)
                         ' An ID of 1 is taken as the start of the tree: it becomes the stored
                         ' proband and start-up person, and below it gets no relation, since there
                         ' is nobody to relate it to.
-                        If lpersonnr = 1 Then
-                            My.Settings.Proband = lpersonnr
-                            SetStartUp(strConn, lpersonnr)
+                        If lngPersonnr = 1 Then
+                            My.Settings.Proband = lngPersonnr
+                            SetStartUp(strConn, lngPersonnr)
                         End If
                         ' Insert person
                         comCurrent.CommandText = "INSERT INTO Individuals (IndividualID, " &
@@ -384,7 +383,7 @@ Partial Public Class frmNewPerson
                             "@DeathComment, " &
                             "@DeathSource)"
                         ' Populate the parameters
-                        comCurrent.Parameters.Add("@IndividualID", OleDb.OleDbType.Double, Len(lpersonnr.ToString), "IndividualID")
+                        comCurrent.Parameters.Add("@IndividualID", OleDb.OleDbType.Double, Len(lngPersonnr.ToString), "IndividualID")
                         comCurrent.Parameters.Add("@FirstName", OleDb.OleDbType.LongVarWChar, Len(strFirstName), "FirstName")
                         comCurrent.Parameters.Add("@LastName", OleDb.OleDbType.LongVarWChar, Len(strLastName), "LastName")
                         comCurrent.Parameters.Add("@Gender", OleDb.OleDbType.LongVarWChar, Len(strGender), "Gender")
@@ -400,7 +399,7 @@ Partial Public Class frmNewPerson
                         comCurrent.Parameters.Add("@DeathComment", OleDb.OleDbType.LongVarWChar, Len(strDeathComment), "DeathComment")
                         comCurrent.Parameters.Add("@DeathSource", OleDb.OleDbType.Integer, Len(strDeathSource), "DeathSource")
                         ' Populate parameters with values
-                        comCurrent.Parameters("@IndividualID").Value = lpersonnr
+                        comCurrent.Parameters("@IndividualID").Value = lngPersonnr
                         ' Len is taken before Trim, so whitespace-only input is stored as an empty
                         ' string rather than NULL. For example, "  " becomes "".
                         If Len(strFirstName) > 0 Then
@@ -484,15 +483,15 @@ Partial Public Class frmNewPerson
                             comCurrent.ExecuteNonQuery()
                             ' Only IDs above 1 are linked to the proband; ID 1 is loaded into the
                             ' main form as the proband instead.
-                            If lpersonnr > 1 Then
+                            If lngPersonnr > 1 Then
                                 AddRelation(strConn,
                                             lngProband,
-                                            lpersonnr,
+                                            lngPersonnr,
                                             Relation,
                                             lngSpouse)
                             Else
                                 ' Load proband to mainform
-                                frmMain.GetProband(lpersonnr, True)
+                                frmMain.GetProband(lngPersonnr, True)
                             End If
                             ' The command object is reused for the Notes insert. Without clearing,
                             ' the fifteen person parameters would still be bound by position ahead
@@ -506,10 +505,10 @@ Partial Public Class frmNewPerson
                                     "(IndividualID, Description) " &
                                     "VALUES (@IndividualID, @Description)"
                                 ' Populate the parameters
-                                comCurrent.Parameters.Add("@IndividualID", OleDb.OleDbType.Double, Len(lpersonnr), "IndividualID")
+                                comCurrent.Parameters.Add("@IndividualID", OleDb.OleDbType.Double, Len(lngPersonnr), "IndividualID")
                                 comCurrent.Parameters.Add("@Description", OleDb.OleDbType.LongVarWChar, Len(strDescription), "Description")
                                 ' Populate parameters with values
-                                comCurrent.Parameters("@IndividualID").Value = lpersonnr
+                                comCurrent.Parameters("@IndividualID").Value = lngPersonnr
                                 comCurrent.Parameters("@Description").Value = strDescription
                                 comCurrent.ExecuteNonQuery()
                             End If
@@ -518,7 +517,7 @@ Partial Public Class frmNewPerson
                         End Try
 
                         ' Update tags
-                        UpdateTags(objConn, lpersonnr.ToString, Me.lvwTags)
+                        UpdateTags(objConn, lngPersonnr.ToString, Me.lvwTags)
                     Catch ex As Exception
                         MsgBox(ex.Message, vbExclamation, "AddPerson")
                     End Try
