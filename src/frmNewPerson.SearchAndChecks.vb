@@ -202,7 +202,7 @@ Partial Public Class frmNewPerson
                 cmd.CommandText = "SELECT FirstName, LastName FROM Individuals WHERE IndividualID = " & lngProband.ToString
 
                 Dim dtrRead As OleDbDataReader = cmd.ExecuteReader()
-                Dim strFirstName As String = ""
+                Dim strProbandName As String = ""
                 Dim strSpouse As String = ""
 
                 If Not dtrRead.IsClosed Then
@@ -213,15 +213,15 @@ Partial Public Class frmNewPerson
                         dtrRead.Read()
 
                         If Not IsDBNull(dtrRead.Item("FirstName")) Then
-                            strFirstName = dtrRead.Item("FirstName").ToString & " "
+                            strProbandName = dtrRead.Item("FirstName").ToString & " "
                         End If
                         If Not IsDBNull(dtrRead.Item("LastName")) Then
-                            strFirstName = strFirstName & dtrRead.Item("LastName").ToString
+                            strProbandName = strProbandName & dtrRead.Item("LastName").ToString
                         End If
                         ' Trim drops the trailing space left when LastName is null. If the proband
                         ' is not found, the name stays empty and "Okänd" is not applied.
-                        strFirstName = strFirstName.Trim
-                        If strFirstName = "" Then strFirstName = "Okänd"
+                        strProbandName = strProbandName.Trim
+                        If strProbandName = "" Then strProbandName = "Okänd"
 
                     End If
 
@@ -264,7 +264,7 @@ Partial Public Class frmNewPerson
                             If strSpouse = "" Then strSpouse = "Okänd"
 
                             'Lägg till namnet i listan
-                            lvw.Items.Add(strFirstName & " och " & strSpouse).Tag = dtrRead.Item("IndividualID")
+                            lvw.Items.Add(strProbandName & " och " & strSpouse).Tag = dtrRead.Item("IndividualID")
 
                         Loop
 
@@ -281,7 +281,7 @@ Partial Public Class frmNewPerson
                 conn.Close()
 
                 'Lägg till posten "Okänd"
-                lvw.Items.Add(strFirstName & " och okänd").Tag = 0
+                lvw.Items.Add(strProbandName & " och okänd").Tag = 0
 
             End If
 
