@@ -478,7 +478,7 @@ Partial Public Class frmNewPerson
                                     ' ignores days. For example, 1900-05-31 to 1916-05-01 gives
                                     ' 192 and passes, although it is under 16 full years.
                                     If DateDiff(DateInterval.Month, CDate(strProbandBirthDate), CDate(strBirthDateNewPerson)) < 192 Then
-                                        YearCheck = "Det skiljer mindre än " & CInt(16).ToString _
+                                        YearCheck = "Det skiljer mindre än " & 16 _
                                             & " år mellan förälder och barn."
                                     End If
 
