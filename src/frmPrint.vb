@@ -411,19 +411,19 @@ Public Class frmPrint
                     If Not rs.IsClosed Then
                         If rs.HasRows Then
 
-                            Dim counter2 As Integer = 0
+                            Dim intSpouseCount As Integer = 0
 
                             Do While rs.Read
                                 ' One FAMILY is added per Families row of this person, in
                                 ' SortOrder.
-                                ReDim Preserve TABLE(i).Spouse(counter2)
-                                TABLE(i).Spouse(counter2).FamNr = CInt(rs!FamilyID)
+                                ReDim Preserve TABLE(i).Spouse(intSpouseCount)
+                                TABLE(i).Spouse(intSpouseCount).FamNr = CInt(rs!FamilyID)
                                 ' This is 0 when the family has no other member. Such entries go
                                 ' to the branch for children with an unknown partner.
-                                TABLE(i).Spouse(counter2).SpouseNr = GetSpouse(conn, CInt(rs!FamilyID), lngNr)
-                                ' counter2 is advanced here, so the child loop below uses counter2
+                                TABLE(i).Spouse(intSpouseCount).SpouseNr = GetSpouse(conn, CInt(rs!FamilyID), lngNr)
+                                ' intSpouseCount is advanced here, so the child loop below uses intSpouseCount
                                 ' - 1 for the spouse just added.
-                                counter2 += 1
+                                intSpouseCount += 1
 
                                 ' Get list of children for each spouse
                                 Dim oCmd2 As New OleDbCommand
@@ -432,12 +432,12 @@ Public Class frmPrint
                                 Dim rs2 As OleDbDataReader = oCmd2.ExecuteReader
                                 If Not rs2.IsClosed Then
                                     If rs2.HasRows Then
-                                        Dim counter3 As Integer = 0
+                                        Dim intChildCount As Integer = 0
 
                                         Do While rs2.Read
-                                            ReDim Preserve TABLE(i).Spouse(counter2 - 1).Child(counter3)
-                                            TABLE(i).Spouse(counter2 - 1).Child(counter3) = CLng(rs2!IndividualID)
-                                            counter3 += 1
+                                            ReDim Preserve TABLE(i).Spouse(intSpouseCount - 1).Child(intChildCount)
+                                            TABLE(i).Spouse(intSpouseCount - 1).Child(intChildCount) = CLng(rs2!IndividualID)
+                                            intChildCount += 1
                                         Loop
                                     End If
                                     rs2.Close()
@@ -533,11 +533,11 @@ Public Class frmPrint
 
                                     ' Watch if the child already have been listed
                                     Dim ch As Long = DescendantExist(TABLE, lng)
-                                    Dim ch2 As Boolean = IsMarried(conn, lng)
+                                    Dim bChildHaveChildren As Boolean = IsMarried(conn, lng)
                                     If ch = 0 Then
 
                                         ' Save the table numbers for children married successively
-                                        If ch2 Then
+                                        If bChildHaveChildren Then
                                             counter += 1
                                             ReDim Preserve TABLE(counter)
                                             TABLE(counter).Nr = lng
@@ -547,9 +547,9 @@ Public Class frmPrint
 
                                     ' Add child
                                     marriage &= "&nbsp;&nbsp;&nbsp;&nbsp;" & GetPersonData(conn, lng, True, path)
-                                    If ch2 And ch = 0 Then
+                                    If bChildHaveChildren And ch = 0 Then
                                         marriage &= ", <strong>tabell " & (CDbl(counter.ToString) + 1).ToString & "</strong><br>" & vbCrLf
-                                    ElseIf ch2 And ch > 0 Then
+                                    ElseIf bChildHaveChildren And ch > 0 Then
                                         marriage &= ", <strong>tabell " & ch.ToString & "</strong><br>" & vbCrLf
                                     Else
                                         marriage &= "<br>" & vbCrLf
