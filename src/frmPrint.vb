@@ -513,7 +513,7 @@ Public Class frmPrint
                                     If bChildHaveChildren And ch = 0 Then
                                         ' The child was just queued at index counter, so its table
                                         ' number is counter + 1.
-                                        marriage &= ", <strong>tabell " & (CDbl(counter.ToString) + 1).ToString & "</strong><br>" & vbCrLf
+                                        marriage &= ", <strong>tabell " & (counter + 1).ToString & "</strong><br>" & vbCrLf
                                     ElseIf bChildHaveChildren And ch > 0 Then
                                         marriage &= ", <strong>tabell " & ch.ToString & "</strong><br>" & vbCrLf
                                     Else
@@ -548,7 +548,7 @@ Public Class frmPrint
                                     ' Add child
                                     marriage &= "&nbsp;&nbsp;&nbsp;&nbsp;" & GetPersonData(conn, lng, True, path)
                                     If bChildHaveChildren And ch = 0 Then
-                                        marriage &= ", <strong>tabell " & (CDbl(counter.ToString) + 1).ToString & "</strong><br>" & vbCrLf
+                                        marriage &= ", <strong>tabell " & (counter + 1).ToString & "</strong><br>" & vbCrLf
                                     ElseIf bChildHaveChildren And ch > 0 Then
                                         marriage &= ", <strong>tabell " & ch.ToString & "</strong><br>" & vbCrLf
                                     Else
