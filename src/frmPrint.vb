@@ -225,8 +225,8 @@ Public Class frmPrint
                 ' Add a title
                 strHTML &= "<h1>" & strTitle & "</h1>"
 
-                ' Keep track of the generations
-                Dim lstGenerations As New List(Of Long)
+                ' Keep track of the Kekulé numbers
+                Dim lstKekulesRelations As New List(Of Long)
 
                 ' Add intro
                 If Not String.IsNullOrEmpty(My.Settings.Intro) Then
@@ -245,7 +245,7 @@ Public Class frmPrint
 
                 ' Get the profile
                 strHTML &= GetAnsedel(conn, lngProband, 1, 0, strTitle)
-                lstGenerations.Add(1)
+                lstKekulesRelations.Add(1)
 
                 ' Get ancestors recursive
                 Dim lngKekulesRelation As Long = 1
@@ -275,7 +275,7 @@ Public Class frmPrint
                                 lngSpouse = CLng(rows2(0)("AncestorID"))
                             End If
                             strHTML &= GetAnsedel(conn, CLng(row("AncestorID")), CLng(row("KekulesRelation")), lngSpouse)
-                        ElseIf row("KekulesRelation") Mod 2 = 1 And Not lstGenerations.Contains(CLng(row("KekulesRelation") - 1)) Then
+                        ElseIf row("KekulesRelation") Mod 2 = 1 And Not lstKekulesRelations.Contains(CLng(row("KekulesRelation") - 1)) Then
                             ' Woman
                             Dim rows2() As DataRow = dt.Select("KekulesRelation = " & (CLng(row("KekulesRelation")) - 1).ToString)
                             If rows2.Length = 1 Then
@@ -285,7 +285,7 @@ Public Class frmPrint
                         End If
                         ' Holds every Kekulé number handled so far, including the proband's 1, for
                         ' the mother check above.
-                        lstGenerations.Add(CLng(row("KekulesRelation")))
+                        lstKekulesRelations.Add(CLng(row("KekulesRelation")))
                     Next
 
                     ' Avoid a blank page on then end
@@ -296,7 +296,7 @@ Public Class frmPrint
 
                 End If
 
-                lstGenerations.Clear()
+                lstKekulesRelations.Clear()
 
                 ' Finish the body
                 strHTML &= "</body>"
