@@ -844,30 +844,30 @@ Public Class frmPrint
                     End If
 
                     ' Get birth data
-                    Dim strWork As String = ""
+                    Dim strBirthDate As String = ""
                     ' An empty result means there is no date to show. The place alone then gives
                     ' "Född i" and the place.
-                    GetDateHTML(rs, "BirthDate", strWork)
-                    If Not String.IsNullOrEmpty(strWork) Then
+                    GetDateHTML(rs, "BirthDate", strBirthDate)
+                    If Not String.IsNullOrEmpty(strBirthDate) Then
                         If Not IsDBNull(rs!BirthPlace) Then
-                            strBirth = "Född " & strWork & " i " & rs!BirthPlace.ToString
+                            strBirth = "Född " & strBirthDate & " i " & rs!BirthPlace.ToString
                         Else
-                            strBirth = "Född " & strWork
+                            strBirth = "Född " & strBirthDate
                         End If
-                    ElseIf String.IsNullOrEmpty(strWork) And Not IsDBNull(rs!BirthPlace) Then
+                    ElseIf String.IsNullOrEmpty(strBirthDate) And Not IsDBNull(rs!BirthPlace) Then
                         strBirth = "Född i " & rs!BirthPlace.ToString
                     End If
 
                     ' Get death data
-                    Dim strWork2 As String = ""
-                    GetDateHTML(rs, "DeathDate", strWork2)
-                    If Not String.IsNullOrEmpty(strWork2) Then
+                    Dim strDeathDate As String = ""
+                    GetDateHTML(rs, "DeathDate", strDeathDate)
+                    If Not String.IsNullOrEmpty(strDeathDate) Then
                         If Not IsDBNull(rs!DeathPlace) Then
-                            strDeath = "Avled " & strWork2 & " i " & rs!DeathPlace.ToString
+                            strDeath = "Avled " & strDeathDate & " i " & rs!DeathPlace.ToString
                         Else
-                            strDeath = "Avled " & strWork2
+                            strDeath = "Avled " & strDeathDate
                         End If
-                    ElseIf String.IsNullOrEmpty(strWork2) And Not IsDBNull(rs!DeathPlace) Then
+                    ElseIf String.IsNullOrEmpty(strDeathDate) And Not IsDBNull(rs!DeathPlace) Then
                         strDeath = "Avled i " & rs!DeathPlace.ToString
                     End If
 
