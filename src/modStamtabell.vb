@@ -212,7 +212,7 @@ Module modStamtabell
                                             ' the first married child queued gets index 1 and
                                             ' links to "#t2", which matches the anchor written
                                             ' when that table's turn comes.
-                                            sData = sData & ", <a href=" & Chr(34) & "#t" & (CDbl(iMaxTable.ToString) + 1) & Chr(34) & ">tabell " & (CDbl(iMaxTable.ToString) + 1) & "</a>" & "<br>" & vbCrLf
+                                            sData = sData & ", <a href=" & Chr(34) & "#t" & (iMaxTable + 1) & Chr(34) & ">tabell " & (iMaxTable + 1) & "</a>" & "<br>" & vbCrLf
                                         Else
                                             sData = sData & "<br>" & vbCrLf
                                         End If
