@@ -438,9 +438,6 @@ Module modStamtabell
     ''' is set. Each part appears only when present, and values are written as their ToString text.
     ''' </summary>
     Private Function GetPersonData(ByRef conn As OleDbConnection, ByVal lngPersonnr As Long, Optional ByVal bChild As Boolean = False) As String
-        Dim bxReturn As Boolean = True
-        Dim sReturn As String
-
         Dim cmd As OleDbCommand
 
         cmd = New OleDbCommand
@@ -524,11 +521,9 @@ Module modStamtabell
             datareader.Close()
         End If
 
-        sReturn = strReturn
-
         cmd.Dispose()
 
-        Return sReturn
+        Return strReturn
     End Function
 
     ''' <summary>
