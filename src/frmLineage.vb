@@ -40,7 +40,7 @@ Public Class frmLineage
         Dim cnn As OleDbConnection
         Dim cmd As OleDbCommand
         Dim funnen As DataTable
-        Dim återställ As DataRow
+        Dim row As DataRow
         Dim generation As Integer
         Dim father, mother As Long
         Dim intParentGeneration As Integer
@@ -69,11 +69,11 @@ Public Class frmLineage
                 funnen.Columns.Add("Personnr")
                 funnen.Columns.Add("Generation")
 
-                återställ = funnen.NewRow
-                återställ.Item("Personnr") = lngPersonnr
-                återställ.Item("Generation") = 1
+                row = funnen.NewRow
+                row.Item("Personnr") = lngPersonnr
+                row.Item("Generation") = 1
                 ' The proband is generation 1 and is saved with the ancestors.
-                funnen.Rows.Add(återställ)
+                funnen.Rows.Add(row)
 
                 generation = 1
                 father = 0
@@ -97,17 +97,17 @@ Public Class frmLineage
                         GetParents(cnn, x("Personnr"), x("Generation"), father, mother, intParentGeneration, excludeParents)
 
                         If (father > 0) Then
-                            återställ = funnen.NewRow
-                            återställ.Item("Personnr") = father
-                            återställ.Item("Generation") = intParentGeneration
-                            funnen.Rows.Add(återställ)
+                            row = funnen.NewRow
+                            row.Item("Personnr") = father
+                            row.Item("Generation") = intParentGeneration
+                            funnen.Rows.Add(row)
                         End If
 
                         If (mother > 0) Then
-                            återställ = funnen.NewRow
-                            återställ.Item("Personnr") = mother
-                            återställ.Item("Generation") = intParentGeneration
-                            funnen.Rows.Add(återställ)
+                            row = funnen.NewRow
+                            row.Item("Personnr") = mother
+                            row.Item("Generation") = intParentGeneration
+                            funnen.Rows.Add(row)
                         End If
 
                     Next
