@@ -44,10 +44,10 @@ Public Class frmLineage
         Dim generation As Integer
         Dim father, mother As Long
         Dim intParentGeneration As Integer
-        Dim parents As String
+        Dim strFilter As String
         Dim results() As DataRow
         Dim x As DataRow
-        Dim excludeParents As Integer
+        Dim intFamiljenr As Integer
         Dim newTable As DataTable
 
         If (Len(strConn) = 0) Then Exit Sub
@@ -85,16 +85,16 @@ Public Class frmLineage
 
                     ' The columns were added without a type, so they hold strings and the filter
                     ' must quote the number.
-                    parents = "Generation = '" + CStr(generation) + "'"
+                    strFilter = "Generation = '" + CStr(generation) + "'"
                     lblGeneration.Text = "Generation: " & generation.ToString
 
-                    results = funnen.Select(parents)
+                    results = funnen.Select(strFilter)
                     For Each x In results
 
                         System.Windows.Forms.Application.DoEvents()
 
-                        excludeParents = 0
-                        GetParents(cnn, x("Personnr"), x("Generation"), father, mother, intParentGeneration, excludeParents)
+                        intFamiljenr = 0
+                        GetParents(cnn, x("Personnr"), x("Generation"), father, mother, intParentGeneration, intFamiljenr)
 
                         If (father > 0) Then
                             row = funnen.NewRow
