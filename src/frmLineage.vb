@@ -42,7 +42,7 @@ Public Class frmLineage
         Dim funnen As DataTable
         Dim row As DataRow
         Dim generation As Integer
-        Dim father, mother As Long
+        Dim parent1, parent2 As Long
         Dim intParentGeneration As Integer
         Dim strFilter As String
         Dim results() As DataRow
@@ -76,8 +76,8 @@ Public Class frmLineage
                 funnen.Rows.Add(row)
 
                 generation = 1
-                father = 0
-                mother = 0
+                parent1 = 0
+                parent2 = 0
 
                 ' The first pass is forced because results is still Nothing; after that the loop
                 ' stops once a generation yields no rows.
@@ -94,18 +94,18 @@ Public Class frmLineage
                         System.Windows.Forms.Application.DoEvents()
 
                         intFamiljenr = 0
-                        GetParents(cnn, x("Personnr"), x("Generation"), father, mother, intParentGeneration, intFamiljenr)
+                        GetParents(cnn, x("Personnr"), x("Generation"), parent1, parent2, intParentGeneration, intFamiljenr)
 
-                        If (father > 0) Then
+                        If (parent1 > 0) Then
                             row = funnen.NewRow
-                            row.Item("Personnr") = father
+                            row.Item("Personnr") = parent1
                             row.Item("Generation") = intParentGeneration
                             funnen.Rows.Add(row)
                         End If
 
-                        If (mother > 0) Then
+                        If (parent2 > 0) Then
                             row = funnen.NewRow
-                            row.Item("Personnr") = mother
+                            row.Item("Personnr") = parent2
                             row.Item("Generation") = intParentGeneration
                             funnen.Rows.Add(row)
                         End If
