@@ -1122,7 +1122,7 @@ Module modGedcom
     Private Sub ParseGedcom(strGedcomFile As String)
         Dim intLine As Integer
         Dim strLevel As String
-        Dim bolAccepted As Boolean
+        Dim bolAncestry As Boolean
         Dim bolHead, bolSubm, bolIndi, bolFam, bolObje, bolSour As Boolean
         Dim strGedcom() As String = File.ReadAllLines(strGedcomFile)
 
@@ -1183,25 +1183,25 @@ Module modGedcom
 
             If bolHead = True Then
                 If strLine.ToUpper.StartsWith("1 SOUR") = True Then
-                    bolAccepted = strLine.Split(New Char() {" "c})(2).Contains("Ancestry.com")
+                    bolAncestry = strLine.Split(New Char() {" "c})(2).Contains("Ancestry.com")
                 End If
             ElseIf bolIndi = True Then
                 If strLevel = "0" Then
-                    Dim strIndividual As INDI = GetIndividual(strLine, strGedcom, intLine, bolAccepted)
-                    Individuals.Add(strIndividual)
-                    frmImport.lblStatus.Text = "Läser person " & strIndividual.ID
+                    Dim recIndividual As INDI = GetIndividual(strLine, strGedcom, intLine, bolAncestry)
+                    Individuals.Add(recIndividual)
+                    frmImport.lblStatus.Text = "Läser person " & recIndividual.ID
                 End If
             ElseIf bolFam = True Then
                 If strLevel = "0" Then
-                    Dim strFamily As FAM = GetFamily(strLine, strGedcom, intLine)
-                    Families.Add(strFamily)
-                    frmImport.lblStatus.Text = "Läser familj " & strFamily.FamID
+                    Dim recFamily As FAM = GetFamily(strLine, strGedcom, intLine)
+                    Families.Add(recFamily)
+                    frmImport.lblStatus.Text = "Läser familj " & recFamily.FamID
                 End If
             ElseIf bolSour = True Then
                 If strLevel = "0" Then
-                    Dim strSource As SOURCE = GetSource(strLine, strGedcom, intLine)
-                    Sources.Add(strSource)
-                    frmImport.lblStatus.Text = "Läser källa " & strSource.ID
+                    Dim recSource As SOURCE = GetSource(strLine, strGedcom, intLine)
+                    Sources.Add(recSource)
+                    frmImport.lblStatus.Text = "Läser källa " & recSource.ID
                 End If
             ElseIf bolSubm = True Then
             End If
