@@ -1105,16 +1105,16 @@ Module modGedcom
 
 #Region "Import GEDCOM"
     Public Sub ImportGedcom(strGedcomFile As String, strDatabase As String)
-        Dim strFilename As String
+        Dim strConn As String
 
         Individuals.Clear()
         Families.Clear()
         Sources.Clear()
         ParseGedcom(strGedcomFile)
-        strFilename = "Provider= Microsoft.Jet.OLEDB.4.0;Data source=" & strDatabase & ";"
-        SaveSourcesToDatabase(strFilename, Sources)
-        SaveIndividualsToDatabase(strFilename, Individuals)
-        SaveFamiliesToDatabase(strFilename, Families)
+        strConn = "Provider= Microsoft.Jet.OLEDB.4.0;Data source=" & strDatabase & ";"
+        SaveSourcesToDatabase(strConn, Sources)
+        SaveIndividualsToDatabase(strConn, Individuals)
+        SaveFamiliesToDatabase(strConn, Families)
         frmImport.lblStatus.Text = "Klar"
 
     End Sub
