@@ -419,10 +419,10 @@ Module modGedcom
                 End If
             End If
 
-            Dim arrGedcomLineAndLevelAndTag As (strGedcomLine As String(), intLevel As String, strTag As String) = GetSplittedGedcomLineAndLevelAndTag(strLine)
+            Dim arrGedcomLineAndLevelAndTag As (strGedcomLine As String(), strLevel As String, strTag As String) = GetSplittedGedcomLineAndLevelAndTag(strLine)
             Dim strGedcomLine As String() = arrGedcomLineAndLevelAndTag.strGedcomLine
 
-            recLine.intLevel = arrGedcomLineAndLevelAndTag.intLevel
+            recLine.intLevel = arrGedcomLineAndLevelAndTag.strLevel
             recLine.strTag = arrGedcomLineAndLevelAndTag.strTag
 
             Select Case recLine.intLevel
@@ -525,10 +525,10 @@ Module modGedcom
                 End If
             End If
 
-            Dim arrGedcomLineAndLevelAndTag As (strGedcomLine As String(), intLevel As String, strTag As String) = GetSplittedGedcomLineAndLevelAndTag(strLine)
+            Dim arrGedcomLineAndLevelAndTag As (strGedcomLine As String(), strLevel As String, strTag As String) = GetSplittedGedcomLineAndLevelAndTag(strLine)
             Dim strGedcomLine As String() = arrGedcomLineAndLevelAndTag.strGedcomLine
 
-            recLine.intLevel = arrGedcomLineAndLevelAndTag.intLevel
+            recLine.intLevel = arrGedcomLineAndLevelAndTag.strLevel
             recLine.strTag = arrGedcomLineAndLevelAndTag.strTag
 
             Select Case recLine.intLevel
@@ -881,10 +881,10 @@ Module modGedcom
                 End If
             End If
 
-            Dim arrGedcomLineAndLevelAndTag As (strGedcomLine As String(), intLevel As String, strTag As String) = GetSplittedGedcomLineAndLevelAndTag(strLine)
+            Dim arrGedcomLineAndLevelAndTag As (strGedcomLine As String(), strLevel As String, strTag As String) = GetSplittedGedcomLineAndLevelAndTag(strLine)
             Dim strGedcomLine As String() = arrGedcomLineAndLevelAndTag.strGedcomLine
 
-            recLine.intLevel = arrGedcomLineAndLevelAndTag.intLevel
+            recLine.intLevel = arrGedcomLineAndLevelAndTag.strLevel
             recLine.strTag = arrGedcomLineAndLevelAndTag.strTag
 
             Select Case recLine.intLevel
@@ -1001,10 +1001,10 @@ Module modGedcom
 
     End Function
 
-    Private Function GetSplittedGedcomLineAndLevelAndTag(strLine As String) As (strGedcomLine As String(), intLevel As String, strTag As String)
+    Private Function GetSplittedGedcomLineAndLevelAndTag(strLine As String) As (strGedcomLine As String(), strLevel As String, strTag As String)
 
         Dim arrElements As String() = strLine.Split(New Char() {" "c}, 3)
-        Dim intLevel As String = arrElements(0)
+        Dim strLevel As String = arrElements(0)
         Dim strTag As String = ""
         Dim strGedcomLine As String() = Nothing
 
@@ -1023,7 +1023,7 @@ Module modGedcom
             End If
         End If
 
-        Return (strGedcomLine, intLevel, strTag)
+        Return (strGedcomLine, strLevel, strTag)
 
     End Function
 
