@@ -138,11 +138,11 @@ Module modGedcom
         Try
             conn.Open()
             If conn.State = ConnectionState.Open Then
-                Dim cmd2 As New OleDb.OleDbCommand()
-                cmd2.Connection = conn
+                Dim cmd As New OleDb.OleDbCommand()
+                cmd.Connection = conn
 
-                cmd2.CommandText = "SELECT * FROM (((Individuals p LEFT JOIN Notes l ON p.IndividualID = l.IndividualID) LEFT JOIN Children b ON p.IndividualID = b.IndividualID) LEFT JOIN Sources s1 ON p.BirthSource = s1.ID) LEFT JOIN Sources s2 ON p.DeathSource = s2.ID ORDER BY p.IndividualID"
-                Dim oRdr As OleDb.OleDbDataReader = cmd2.ExecuteReader
+                cmd.CommandText = "SELECT * FROM (((Individuals p LEFT JOIN Notes l ON p.IndividualID = l.IndividualID) LEFT JOIN Children b ON p.IndividualID = b.IndividualID) LEFT JOIN Sources s1 ON p.BirthSource = s1.ID) LEFT JOIN Sources s2 ON p.DeathSource = s2.ID ORDER BY p.IndividualID"
+                Dim oRdr As OleDb.OleDbDataReader = cmd.ExecuteReader
                 If oRdr.IsClosed = False Then
                     If oRdr.HasRows = True Then
                         Do While oRdr.Read
@@ -243,8 +243,8 @@ Module modGedcom
                     oRdr.Close()
                 End If
 
-                cmd2.CommandText = "SELECT DISTINCT(FamilyID) FROM [Families]"
-                oRdr = cmd2.ExecuteReader
+                cmd.CommandText = "SELECT DISTINCT(FamilyID) FROM [Families]"
+                oRdr = cmd.ExecuteReader
                 If oRdr.IsClosed = False Then
                     Do While oRdr.Read
                         fsObj.WriteLine("0 @F" & oRdr(0) & "@ FAM")
@@ -272,7 +272,7 @@ Module modGedcom
                     oRdr.Close()
                 End If
 
-                cmd2.Dispose()
+                cmd.Dispose()
                 conn.Close()
             End If
         Catch ex As Exception
@@ -331,12 +331,12 @@ Module modGedcom
 
         Try
             If conn.State = ConnectionState.Open Then
-                Dim cmd2 As New OleDb.OleDbCommand()
-                cmd2.Connection = conn
+                Dim cmd As New OleDb.OleDbCommand()
+                cmd.Connection = conn
 
-                cmd2.CommandText = "SELECT '1 CHIL @I' & IndividualID & '@' FROM [Children] WHERE FamilyID = " & intFamiljenr.ToString & " ORDER BY SortOrder"
+                cmd.CommandText = "SELECT '1 CHIL @I' & IndividualID & '@' FROM [Children] WHERE FamilyID = " & intFamiljenr.ToString & " ORDER BY SortOrder"
 
-                Dim oRdr As OleDb.OleDbDataReader = cmd2.ExecuteReader
+                Dim oRdr As OleDb.OleDbDataReader = cmd.ExecuteReader
                 If oRdr.IsClosed = False Then
                     Dim intPosition As Integer = 0
                     Do While oRdr.Read
@@ -347,7 +347,7 @@ Module modGedcom
                     oRdr.Close()
                 End If
 
-                cmd2.Dispose()
+                cmd.Dispose()
             End If
 
         Catch ex As Exception
@@ -364,12 +364,12 @@ Module modGedcom
 
         Try
             If conn.State = ConnectionState.Open Then
-                Dim cmd2 As New OleDb.OleDbCommand()
-                cmd2.Connection = conn
+                Dim cmd As New OleDb.OleDbCommand()
+                cmd.Connection = conn
 
-                cmd2.CommandText = "SELECT * FROM Families WHERE IndividualID = " & lngPersonnr & " ORDER BY SortOrder"
+                cmd.CommandText = "SELECT * FROM Families WHERE IndividualID = " & lngPersonnr & " ORDER BY SortOrder"
 
-                Dim oRdr As OleDb.OleDbDataReader = cmd2.ExecuteReader
+                Dim oRdr As OleDb.OleDbDataReader = cmd.ExecuteReader
                 If oRdr.IsClosed = False Then
                     Dim intPosition As Integer = 0
                     Do While oRdr.Read
@@ -380,7 +380,7 @@ Module modGedcom
                     oRdr.Close()
                 End If
 
-                cmd2.Dispose()
+                cmd.Dispose()
             End If
 
         Catch ex As Exception
@@ -665,12 +665,12 @@ Module modGedcom
 
         Try
             If conn.State = ConnectionState.Open Then
-                Dim cmd2 As New OleDb.OleDbCommand()
-                cmd2.Connection = conn
+                Dim cmd As New OleDb.OleDbCommand()
+                cmd.Connection = conn
 
-                cmd2.CommandText = "SELECT * FROM [Marriages] v LEFT JOIN MarriageNotes vt ON v.FamilyID = vt.FamilyID WHERE v.FamilyID = " & intFamiljenr
+                cmd.CommandText = "SELECT * FROM [Marriages] v LEFT JOIN MarriageNotes vt ON v.FamilyID = vt.FamilyID WHERE v.FamilyID = " & intFamiljenr
 
-                Dim oRdr As OleDb.OleDbDataReader = cmd2.ExecuteReader
+                Dim oRdr As OleDb.OleDbDataReader = cmd.ExecuteReader
                 If oRdr.IsClosed = False Then
                     If oRdr.HasRows Then
                         Dim intPosition As Integer = 0
@@ -740,7 +740,7 @@ Module modGedcom
                     oRdr.Close()
                 End If
 
-                cmd2.Dispose()
+                cmd.Dispose()
             End If
 
         Catch ex As Exception
@@ -796,12 +796,12 @@ Module modGedcom
         Dim lstResidences As New List(Of RESIDENCE)
 
         If conn.State = ConnectionState.Open Then
-            Dim cmd2 As New OleDb.OleDbCommand()
-            cmd2.Connection = conn
+            Dim cmd As New OleDb.OleDbCommand()
+            cmd.Connection = conn
 
-            cmd2.CommandText = "SELECT Residence, ResidenceDate FROM Residences WHERE IndividualID = " & strIndividualID & " ORDER BY ResidenceDate"
+            cmd.CommandText = "SELECT Residence, ResidenceDate FROM Residences WHERE IndividualID = " & strIndividualID & " ORDER BY ResidenceDate"
 
-            Dim oRdr As OleDb.OleDbDataReader = cmd2.ExecuteReader
+            Dim oRdr As OleDb.OleDbDataReader = cmd.ExecuteReader
             If oRdr.IsClosed = False Then
                 If oRdr.HasRows = True Then
                     Do While oRdr.Read
@@ -815,7 +815,7 @@ Module modGedcom
                 oRdr.Close()
             End If
 
-            cmd2.Dispose()
+            cmd.Dispose()
         End If
 
         Return lstResidences
@@ -1033,12 +1033,12 @@ Module modGedcom
 
         Try
             If conn.State = ConnectionState.Open Then
-                Dim cmd2 As New OleDb.OleDbCommand()
-                cmd2.Connection = conn
+                Dim cmd As New OleDb.OleDbCommand()
+                cmd.Connection = conn
 
-                cmd2.CommandText = "SELECT '1 ' & Switch (p.Gender = 'M', 'HUSB', p.Gender = 'F', 'WIFE', True, '') & ' @I' & f.IndividualID & '@' FROM [Families] f, Individuals p WHERE f.IndividualID = p.IndividualID AND f.FamilyID = " & intFamiljenr & " ORDER BY p.Gender"
+                cmd.CommandText = "SELECT '1 ' & Switch (p.Gender = 'M', 'HUSB', p.Gender = 'F', 'WIFE', True, '') & ' @I' & f.IndividualID & '@' FROM [Families] f, Individuals p WHERE f.IndividualID = p.IndividualID AND f.FamilyID = " & intFamiljenr & " ORDER BY p.Gender"
 
-                Dim oRdr As OleDb.OleDbDataReader = cmd2.ExecuteReader
+                Dim oRdr As OleDb.OleDbDataReader = cmd.ExecuteReader
                 If oRdr.IsClosed = False Then
                     Dim intPosition As Integer = 0
                     Do While oRdr.Read
@@ -1049,7 +1049,7 @@ Module modGedcom
                     oRdr.Close()
                 End If
 
-                cmd2.Dispose()
+                cmd.Dispose()
             End If
 
         Catch ex As Exception
@@ -1563,20 +1563,20 @@ Module modGedcom
         Dim bolExist As Boolean = False
 
         If conn.State = ConnectionState.Open Then
-            Dim cmd2 As New OleDb.OleDbCommand With {
+            Dim cmd As New OleDb.OleDbCommand With {
                 .Connection = conn,
                 .CommandText = "SELECT * FROM Sources WHERE Title = @Title"
             }
-            cmd2.Parameters.Add("@Title", OleDb.OleDbType.VarWChar, Len(strSourceTitle), "Title")
-            cmd2.Parameters("@Title").Value = strSourceTitle
+            cmd.Parameters.Add("@Title", OleDb.OleDbType.VarWChar, Len(strSourceTitle), "Title")
+            cmd.Parameters("@Title").Value = strSourceTitle
 
-            Dim oRdr As OleDb.OleDbDataReader = cmd2.ExecuteReader
+            Dim oRdr As OleDb.OleDbDataReader = cmd.ExecuteReader
             If oRdr.IsClosed = False Then
                 bolExist = oRdr.HasRows
                 oRdr.Close()
             End If
 
-            cmd2.Dispose()
+            cmd.Dispose()
         End If
 
         Return bolExist
