@@ -188,7 +188,7 @@ Module modGedcom
                                 fsObj.WriteLine("2 DATE " & ConvertDate(oRdr("BaptismDate")))
                             End If
 
-                            Dim lstResidences As New List(Of RESIDENCE)
+                            Dim lstResidences As List(Of RESIDENCE)
                             lstResidences = GetResidences(conn, oRdr("p.IndividualID").ToString)
                             If lstResidences.Count > 0 Then
                                 For Each resi As RESIDENCE In lstResidences
@@ -648,8 +648,7 @@ Module modGedcom
                         End If
                     Case "NOTE"
                         If recLine.intLevel = 1 Then
-                            Dim strNote As String = GetNote(strLines, i)
-                            recIndividual.IndiNote = strNote.Replace("</line><line /><line>", vbCrLf & vbCrLf)
+                            recIndividual.IndiNote = GetNote(strLines, i).Replace("</line><line /><line>", vbCrLf & vbCrLf)
                         End If
                 End Select
             End If
