@@ -576,15 +576,15 @@ Module modDatabase
             ' result is never empty while the connection is open.
             If strSourceID = "" Then
                 ' Create new record
-                Dim strNewSourceID As Integer = GetFreeSourceID(conn)
+                Dim intNewSourceID As Integer = GetFreeSourceID(conn)
                 ' OleDb binds ? placeholders by position, not by name. The Title parameter from
                 ' the lookup must be cleared, and ID must be added before Title.
                 com.Parameters.Clear()
                 com.CommandText = "INSERT INTO Sources (ID, Title) VALUES (?, ?)"
-                com.Parameters.AddWithValue("@ID", strNewSourceID)
+                com.Parameters.AddWithValue("@ID", intNewSourceID)
                 com.Parameters.AddWithValue("@Title", If(strSourceTitle, ""))
                 com.ExecuteNonQuery()
-                strSourceID = strNewSourceID.ToString
+                strSourceID = intNewSourceID.ToString
             End If
             com.Dispose()
         End If
