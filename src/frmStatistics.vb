@@ -38,18 +38,18 @@ Public Class frmStatistics
 
         Dim cmd As OleDbCommand
         Dim rdr As OleDbDataReader
-        Dim oleDb As OleDbConnection
+        Dim conn As OleDbConnection
 
         ' An empty connection string skips both queries.
         If Len(strConn) > 0 Then
-            oleDb = New OleDbConnection
-            oleDb.ConnectionString = strConn
+            conn = New OleDbConnection
+            conn.ConnectionString = strConn
             Try
-                oleDb.Open()
-                If oleDb.State = ConnectionState.Open Then
+                conn.Open()
+                If conn.State = ConnectionState.Open Then
                     ' Get the number of individuals in the database
                     cmd = New OleDbCommand
-                    cmd.Connection = oleDb
+                    cmd.Connection = conn
                     cmd.CommandText = "SELECT COUNT(IndividualID) FROM Individuals"
                     rdr = cmd.ExecuteReader()
                     If Not rdr.IsClosed Then
@@ -87,14 +87,14 @@ Public Class frmStatistics
                         rdr.Close()
                     End If
                     cmd.Dispose()
-                    oleDb.Close()
+                    conn.Close()
                 End If
             Catch ex As Exception
                 ' Errors go only to the console. The labels keep whatever was set before the
                 ' failure.
                 Console.WriteLine(ex.Message)
             End Try
-            oleDb.Dispose()
+            conn.Dispose()
         End If
 
     End Sub
