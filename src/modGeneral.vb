@@ -409,9 +409,7 @@ Module modGeneral
     End Function
 
     Public Function GetInlineStyle() As String
-        Dim x As String
-
-        x = "<style type=""text/css"">" & vbCrLf & _
+        Return "<style type=""text/css"">" & vbCrLf & _
             "body {font-family: ""Segoe UI"", Verdana;}" & vbCrLf & _
             "p {font-size: 1rem;}" & vbCrLf & _
             "table {border-collapse:collapse;} td {border:1px solid #ddd;padding:4px;}" & vbCrLf & _
@@ -427,8 +425,6 @@ Module modGeneral
             ".bg-red {background-color:#ffd1d1;}" & vbCrLf & _
             ".bg-gray {background-color:#fbfbfb;}" & vbCrLf & _
             "</style>" & vbCrLf
-
-        Return x
     End Function
 
     Public Function GetName(ByVal sConn As String, ByVal lngPersonnr As Long) As String
