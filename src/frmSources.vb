@@ -350,10 +350,10 @@ Public Class frmSources
                     If SourceExist(conn, strSourceTitle) AndAlso GetSourceID(conn, strSourceTitle) <> strID Then
 
                         'Radera nuvalande källa och skriv över ID:n
-                        Dim strSourceID As Integer = GetSourceID(conn, strSourceTitle)
+                        Dim intSourceID As Integer = GetSourceID(conn, strSourceTitle)
                         ' OleDb binds ? markers by position, so NewID must be added before OldID
                         ' to match SET before WHERE in all three UPDATE statements.
-                        cmd.Parameters.AddWithValue("@NewID", strSourceID)
+                        cmd.Parameters.AddWithValue("@NewID", intSourceID)
                         ' References to the selected source are moved to the source found under the
                         ' typed title, then the selected source row is deleted.
                         cmd.Parameters.AddWithValue("@OldID", CLng(strID))
