@@ -171,9 +171,9 @@ Public Class frmImages
                 cmd.Connection = conn
                 ' This runs on the already open connection before the INSERT, while no reader is
                 ' open on it.
-                Dim intOrdTyp As Integer = GetFreeBildOrdning(conn, lngPersonnr)
+                Dim intNewOrdning As Integer = GetFreeBildOrdning(conn, lngPersonnr)
                 cmd.CommandText = "INSERT INTO Images (IndividualID, SortOrder, ImageFile, ImageCaption) " & _
-                                  "VALUES(" & lngPersonnr & ", " & intOrdTyp & ", ?, ?)"
+                                  "VALUES(" & lngPersonnr & ", " & intNewOrdning & ", ?, ?)"
                 ' OLE DB binds "?" placeholders by position, not by name, so parameters must be
                 ' added in the same order as the columns in the statement.
                 cmd.Parameters.AddWithValue("@ImageFile", strImagePath)
