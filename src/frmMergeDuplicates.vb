@@ -289,7 +289,7 @@ Public Class frmMergeDuplicates
 
     End Sub
 
-    Private Sub GetParents(ByVal conn As OleDbConnection, ByVal lngProband As Long, ByRef lngFather As Long, ByRef lngMother As Long,
+    Private Sub GetParents(ByVal conn As OleDbConnection, ByVal lngPerson As Long, ByRef lngFather As Long, ByRef lngMother As Long,
                            ByRef strFatherText As String, ByRef strMotherText As String)
 
         If conn.State = ConnectionState.Open Then
@@ -300,7 +300,7 @@ Public Class frmMergeDuplicates
             ' the person. The parents are the Individuals listed in Families for that family.
             command.CommandText = "SELECT IndividualID, Gender, FirstName, LastName, BirthDate, DeathDate FROM Individuals WHERE IndividualID IN " &
                                   "(SELECT IndividualID FROM Families WHERE FamilyID = " &
-                                    "(SELECT FamilyID FROM Children WHERE IndividualID = " & lngProband.ToString & "))"
+                                    "(SELECT FamilyID FROM Children WHERE IndividualID = " & lngPerson.ToString & "))"
             Dim reader As OleDbDataReader = command.ExecuteReader
 
             If Not reader.IsClosed Then
