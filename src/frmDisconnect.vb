@@ -375,10 +375,10 @@ Public Class frmDisconnect
                         ' family of their own, and the proband is put back as its child.
                         If (From x As ListViewItem In lvwRelatives.Items Where x.SubItems(1).Text = "Förälder" Select x).Count = 2 And Not Marriage Then
                             ' Divorta föräldrar
-                            Dim i As Integer
+                            Dim intFamilyNumber As Integer
                             Dim intSortOrder As Integer
 
-                            i = GetFreeFamiljenr(strConn)
+                            intFamilyNumber = GetFreeFamiljenr(strConn)
                             ' When two parents are listed, exactly one row differs from the chosen
                             ' parent, so this is always 1 here.
                             If (From x As ListViewItem In lvwRelatives.Items Where x.SubItems(1).Text = "Förälder" And x.Tag <> lngParentID Select x).Count = 1 Then
@@ -386,11 +386,11 @@ Public Class frmDisconnect
                                 intSortOrder = GetMaxFamilySortOrder(conn, (From x As ListViewItem In lvwRelatives.Items Where x.SubItems(1).Text = "Förälder" And x.Tag <> lngParentID Select x)(0).Tag.ToString) + 1
 
                                 ' Lägg bara till den person som finns kvar
-                                comm.CommandText = "INSERT INTO Families (IndividualID, FamilyID, SortOrder) VALUES (" & (From x As ListViewItem In lvwRelatives.Items Where x.SubItems(1).Text = "Förälder" And x.Tag <> lngParentID Select x)(0).Tag.ToString & ", " & i.ToString & ", " & intSortOrder.ToString & ")"
+                                comm.CommandText = "INSERT INTO Families (IndividualID, FamilyID, SortOrder) VALUES (" & (From x As ListViewItem In lvwRelatives.Items Where x.SubItems(1).Text = "Förälder" And x.Tag <> lngParentID Select x)(0).Tag.ToString & ", " & intFamilyNumber.ToString & ", " & intSortOrder.ToString & ")"
                                 comm.ExecuteNonQuery()
 
                                 ' Lägg till proband också
-                                comm.CommandText = "INSERT INTO Children (IndividualID, FamilyID, SortOrder) VALUES (" & lngProband.ToString & ", " & i.ToString & ", 1)"
+                                comm.CommandText = "INSERT INTO Children (IndividualID, FamilyID, SortOrder) VALUES (" & lngProband.ToString & ", " & intFamilyNumber.ToString & ", 1)"
                                 ' The proband is the only child of the new family, so its
                                 ' SortOrder is 1.
                                 comm.ExecuteNonQuery()
