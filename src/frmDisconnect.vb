@@ -316,7 +316,7 @@ Public Class frmDisconnect
     ''' Returns True when every statement ran.
     ''' </summary>
     Private Function RemoveRelation(strConn As String, lngProband As Long, ByRef lvwItem As ListViewItem) As Boolean
-        Dim Marriage As Boolean
+        Dim bolBothParents As Boolean
 
         Dim conn As OleDbConnection
         Dim comm As OleDbCommand
@@ -344,12 +344,12 @@ Public Class frmDisconnect
                     Case "Förälder"
                         Dim lngParentID As Long
 
-                        Marriage = False   ' Det kan ändra sig
+                        bolBothParents = False   ' Det kan ändra sig
                         ' Both parents can only be removed together when exactly two parent rows
-                        ' are listed. With one parent, Marriage stays False.
+                        ' are listed. With one parent, bolBothParents stays False.
                         If (From x As ListViewItem In lvwRelatives.Items Where x.SubItems(1).Text = "Förälder" Select x).Count = 2 Then
                             If MsgBox("Vill du ta bort kopplingen till båda föräldrarna?", MsgBoxStyle.Question + MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-                                Marriage = True   ' Jepp! Kopplingen till gemålen ändras då också
+                                bolBothParents = True   ' Jepp! Kopplingen till gemålen ändras då också
                             End If
                         End If
 
@@ -366,14 +366,14 @@ Public Class frmDisconnect
 
                         lngParentID = lvwItem.Tag
 
-                        If Marriage Then
+                        If bolBothParents Then
                             comm.CommandText = "DELETE FROM Lineage WHERE IndividualID = " & (From x As ListViewItem In lvwRelatives.Items Where x.SubItems(1).Text = "Förälder" And x.Tag <> lngParentID Select x)(0).Tag.ToString
                             comm.ExecuteNonQuery()
                         End If
 
                         ' With two parents and only one chosen, the remaining parent gets a new
                         ' family of their own, and the proband is put back as its child.
-                        If (From x As ListViewItem In lvwRelatives.Items Where x.SubItems(1).Text = "Förälder" Select x).Count = 2 And Not Marriage Then
+                        If (From x As ListViewItem In lvwRelatives.Items Where x.SubItems(1).Text = "Förälder" Select x).Count = 2 And Not bolBothParents Then
                             ' Divorta föräldrar
                             Dim intFamilyNumber As Integer
                             Dim intSortOrder As Integer
@@ -399,7 +399,7 @@ Public Class frmDisconnect
 
                         ' Both parents are being removed. The other parent's row is removed here,
                         ' and the caller then removes the chosen one.
-                        If Marriage AndAlso (From x As ListViewItem In lvwRelatives.Items Where x.SubItems(1).Text = "Förälder" And x.Tag <> lngParentID Select x).Count = 1 Then
+                        If bolBothParents AndAlso (From x As ListViewItem In lvwRelatives.Items Where x.SubItems(1).Text = "Förälder" And x.Tag <> lngParentID Select x).Count = 1 Then
                             ' Kopplingen till både föräldrar har tagits bort. Om inte någon av dem
                             ' har någon annan anknytning, alltså vara gemålar till någon annan,
                             ' ska de tas bort. Hittills har kontrollen gjorts av antalet öppna
