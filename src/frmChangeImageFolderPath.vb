@@ -110,7 +110,7 @@ Public Class frmChangeImageFolderPath
         Dim cmdFunc As OleDbCommand
         Dim datFunc As OleDbDataReader
         Dim intStart As Integer
-        Dim str As String
+        Dim strFileName As String
         Dim i As Integer
 
         If Len(strConn) = 0 Then Exit Function
@@ -130,7 +130,7 @@ Public Class frmChangeImageFolderPath
                 If Not datFunc.IsClosed Then
                     If datFunc.HasRows Then
                         intStart = 0
-                        str = ""
+                        strFileName = ""
                         i = 0
 
                         While datFunc.Read
@@ -141,12 +141,12 @@ Public Class frmChangeImageFolderPath
                             If intStart > 0 Then
                                 ' The file name after the last separator goes into the new folder:
                                 ' "C:\old\a.jpg" and folder "D:\bild" yield "D:\bild\a.jpg".
-                                str = Mid(datFunc!ImageFile, intStart + 1)
+                                strFileName = Mid(datFunc!ImageFile, intStart + 1)
                                 ' Grows the array by one for each kept row.
                                 ReDim Preserve tBilder(i)
                                 tBilder(i).lngIndividualID = datFunc!IndividualID
                                 tBilder(i).intSortOrder = datFunc!SortOrder
-                                tBilder(i).strImageFile = IO.Path.Combine(strPictureFolder, str)
+                                tBilder(i).strImageFile = IO.Path.Combine(strPictureFolder, strFileName)
                                 i += 1
                             End If
                         End While
