@@ -66,15 +66,15 @@ Partial Public Class frmMain
                 Dim strVersion As String = sr.ReadToEnd
                 sr.Dispose()
 
-                Dim strSD As String() = strVersion.Split(Convert.ToChar("."))
-                Dim strSA As String() = Application.ProductVersion.Split(Convert.ToChar("."))
+                Dim arrServerVersion As String() = strVersion.Split(Convert.ToChar("."))
+                Dim arrAppVersion As String() = Application.ProductVersion.Split(Convert.ToChar("."))
 
-                If strSD.Length = strSA.Length Then
-                    For i = 0 To strSD.Length - 1
-                        If Val(strSD(i)) > Val(strSA(i)) Then
+                If arrServerVersion.Length = arrAppVersion.Length Then
+                    For i = 0 To arrServerVersion.Length - 1
+                        If Val(arrServerVersion(i)) > Val(arrAppVersion(i)) Then
                             IsVersionUpToDate = False
                             Exit For
-                        ElseIf Val(strSD(i)) < Val(strSA(i)) Then
+                        ElseIf Val(arrServerVersion(i)) < Val(arrAppVersion(i)) Then
                             Exit For
                         End If
                     Next
